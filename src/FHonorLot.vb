@@ -1,0 +1,767 @@
+Public Class FHonorLot
+
+    Dim CurrentSpace As Double = 0
+    Dim MaxSpaces As Double = 0
+    Dim StartSpaceNumber As Double = 1
+    Dim CurrentPass As Double = 0
+    Dim ShowOptions As Boolean = False
+
+#Region " Windows Form Designer generated code "
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call.
+
+    End Sub
+
+#End Region
+
+    Private Sub FHonorLot_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        GetDateTime()
+        MaxSpaces = GetLongVal(9)
+
+        StartSpaceNumber = GetLongVal(12)
+
+        'Pick the lot space. Lot spaces run from 01 to 99 or max spaces of this lot.
+        If GetCharVal(156) = "DONE" Then
+            CurrentSpace = StartSpaceNumber
+        Else
+            CurrentSpace = GetLongVal(14)
+        End If
+
+        ' CurrentPass is zero-based: a stored pass of 3 becomes index 2.
+        If GetLongVal(194) > 0 Then
+            CurrentPass = GetLongVal(194) - 1
+        Else
+            CurrentPass = HowManyPasses("") - 1
+        End If
+
+        ' The reason set by another screen is applied once to the last saved space, then cleared
+        ' so a reload does not apply it again.
+        If GetCharVal(161) = "M" Or
+        GetCharVal(161) = "O" Or
+        GetCharVal(161) = "B" Or
+        GetCharVal(161) = "Z" Or
+        GetCharVal(161) = "1" Then
+            StoreNoTicketReason(GetCharVal(161))
+            StoreCharVal(161, "")
+        End If
+
+        ' An "ERROR" record read returns to the function menu and closes this form.
+        If GetLotPlateNumber() = False Then
+            SelFuncForm = Nothing
+            If SelFuncForm Is Nothing Then
+                SelFuncForm = New FSelFunc
+                SelFuncForm.Show()
+                Dispose()
+            End If
+        End If
+
+        Label3.Text = GetCharVal(148)
+        Label1.Text = GetCharVal(45)
+
+        TextBox1.SelectAll()
+        TextBox1.Focus()
+
+    End Sub
+
+    Private Sub StoreNoTicketReason(ByVal NoTicketReason As String)
+
+        Dim MemoryLocation As Integer = 0
+
+        ' StoreNoTicketReason: (CurrentPass + 1) * 8 + 10 equals CurrentPass * 8 + 18, one past
+        ' the 3-character plate that SaveSpaceInformation writes at CurrentPass * 8 + 15. So only
+        ' the status character of this pass's slot is replaced.
+        MemoryLocation = (CurrentPass + 1) * 8 + 10
+        ' Uses space 15, the space last saved by SaveSpaceInformation, not CurrentSpace. Example:
+        ' start 1, last space 5, pass 2: 5 * 177 + 26 = 911.
+        MemoryLocation = (GetLongVal(15) - StartSpaceNumber + 1) * 177 + MemoryLocation
+
+        WriteVirtualFile(GetCharVal(257), NoTicketReason, MemoryLocation)
+
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+
+        ' An empty plate is not saved but still advances to the next space.
+        If TextBox1.Text <> "" Then
+            SaveSpaceInformation(TextBox1.Text.PadRight(3, " ").ToUpper)
+        End If
+
+        ' Last space is MaxSpaces + StartSpaceNumber - 1, and stepping past it wraps to the first.
+        ' Example: start 101, 50 spaces, 150 goes to 101.
+        If CurrentSpace = MaxSpaces + StartSpaceNumber - 1 Then
+            CurrentSpace = StartSpaceNumber
+        Else
+            CurrentSpace = CurrentSpace + 1
+        End If
+
+        'reprompt for lot space and load the next blank
+
+        If ShowOptions = True Then
+            TicketPromptForm = Nothing
+            If TicketPromptForm Is Nothing Then
+                TicketPromptForm = New FTicketPrompt
+                TicketPromptForm.Show()
+                StoreLongVal(14, CurrentSpace)
+
+                Dispose()
+            End If
+        Else
+            GetLotPlateNumber()
+        End If
+
+
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+
+        If MsgBox("Lot Check Complete?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            ' Hidden and repainted before the upload or menu opens, so the button cannot be
+            ' pressed a second time.
+            Button2.Visible = False
+            Refresh()
+
+            ' Clearing the "DONE" mark means the next load resumes at space 14 instead of the
+            ' first space.
+            StoreCharVal(156, "NO")
+
+            StampEndTime()
+
+            If GetCharVal(330) = "YES" Then
+
+                'transmit now
+                HBoxUploadForm = Nothing
+                If HBoxUploadForm Is Nothing Then
+                    HBoxUploadForm = New FHBoxUpload
+                    HBoxUploadForm.Show()
+                    Dispose()
+                End If
+
+            Else
+                SelFuncForm = Nothing
+                If SelFuncForm Is Nothing Then
+                    SelFuncForm = New FSelFunc
+                    SelFuncForm.Show()
+                    Dispose()
+                End If
+            End If
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Writes the end time into record 1 for the latest pass. At 20 passes nothing is written and
+    ''' False is returned.
+    ''' </summary>
+    Private Function StampEndTime()
+
+        Dim MemoryLocation As Double = 0
+
+        CurrentPass = HowManyPasses("")
+        If CurrentPass = 20 Then Return False
+
+        MemoryLocation = (CurrentPass - 1) * 8 + 19
+
+        WriteVirtualFile(GetCharVal(257), GetCharVal(46), MemoryLocation)
+
+        Return True
+
+    End Function
+
+    Private Function GetLotPlateNumber()
+        Dim ReadLine As String = ""
+        TextBox1.SelectAll()
+        TextBox1.Focus()
+
+        ' Record 1 holds lot-wide data (read in CheckDollarAmount), so the first space of the lot
+        ' is record 2. Example: start 101, space 101 reads record 2.
+        ReadLine = GetRecordNumberNoLength(GetCharVal(257), CurrentSpace + 1 - (StartSpaceNumber - 1))
+        If ReadLine = "ERROR" Then Return False
+
+        Dim tempstring As String = ""
+
+        tempstring = Mid(ReadLine, 12, 4)  'lot official number
+        TextBox2.Text = Val(tempstring).ToString
+
+        ' The plate entered this pass, if any, fills the entry box.
+        TextBox1.Text = Mid(ReadLine, CurrentPass * 8 + 16, 3) 'plate
+
+        ' Button5 offers the previous pass's plate for this space. A blank slot ("   ") hides it.
+        If CurrentPass >= 1 Then
+            Button5.Text = Mid(ReadLine, (CurrentPass - 1) * 8 + 16, 3) 'plate
+
+            If Button5.Text = "   " Then
+                Button5.Visible = False
+            Else
+                Button5.Visible = True
+            End If
+        Else
+            Button5.Visible = False
+        End If
+
+        Button3.Visible = False
+        TextBox1.SelectAll()
+        Refresh()
+
+        Return True
+
+    End Function
+
+    Private Sub BtnRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRight.Click
+
+        If CurrentSpace = MaxSpaces + StartSpaceNumber - 1 Then
+            CurrentSpace = StartSpaceNumber
+        Else
+            CurrentSpace = CurrentSpace + 1
+        End If
+
+        GetLotPlateNumber()
+    End Sub
+
+    Private Sub BtnLeft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnLeft.Click
+
+        If CurrentSpace = StartSpaceNumber Then
+            CurrentSpace = MaxSpaces + StartSpaceNumber - 1
+        Else
+            CurrentSpace = CurrentSpace - 1
+        End If
+
+        GetLotPlateNumber()
+    End Sub
+
+    Private Sub TextBox2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.GotFocus
+
+        TextBox2.ReadOnly = False    'allow editting background of lot space
+        TextBox2.SelectAll()
+        Button3.Visible = True
+
+    End Sub
+    Private Function TrapKey(ByVal KCode As String) As Boolean
+
+        ' Only digits and backspace (8) pass; Handled = True drops any other key.
+        If (KCode >= 48 And KCode <= 57) Or KCode = 8 Then
+            TrapKey = False
+        Else
+            TrapKey = True
+        End If
+
+    End Function
+
+    Private Function TrapKey1(ByVal KCode As String) As Boolean
+
+        ' Plates take letters, digits and backspace only.
+        If (KCode >= 48 And KCode <= 57) Or
+        (KCode >= 65 And KCode <= 90) Or
+        (KCode >= 97 And KCode <= 122) Or
+        KCode = 8 Then
+            TrapKey1 = False
+        Else
+            TrapKey1 = True
+        End If
+
+    End Function
+
+    Private Sub TextBox2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
+
+        e.Handled = TrapKey(Asc(e.KeyChar))
+
+    End Sub
+
+    Private Sub TextBox1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
+
+        e.Handled = TrapKey1(Asc(e.KeyChar))
+
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        ' This button allows the usere to type in a lot space number instead of
+        ' scrolling to it with the left/right buttons
+
+        TextBox2.ReadOnly = True    'not editting background anymore
+
+        ' Typed space numbers are clamped to the lot's range. Example: start 1, 99 spaces, 120
+        ' becomes 99.
+        If Val(TextBox2.Text) > MaxSpaces + StartSpaceNumber - 1 Then
+            MsgBox("Maximum space for this lot is " & (MaxSpaces + StartSpaceNumber - 1).ToString)
+            TextBox2.Text = (MaxSpaces + StartSpaceNumber - 1).ToString
+            CurrentSpace = MaxSpaces + StartSpaceNumber - 1
+        ElseIf Val(TextBox2.Text) < StartSpaceNumber Then
+            MsgBox("Minimum space for this lot is " & StartSpaceNumber.ToString)
+            TextBox2.Text = StartSpaceNumber.ToString
+            CurrentSpace = StartSpaceNumber
+        Else
+            CurrentSpace = Val(TextBox2.Text)
+        End If
+
+        TextBox1.SelectAll() 'could be a half filled in plate # from the previous space
+        TextBox1.Focus()
+
+        Button3.Visible = False
+
+        Refresh()
+
+        GetLotPlateNumber()
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        TextBox1.Text = ""
+        TextBox1.Focus()
+
+        ' Writing "   " makes CheckDollarAmount give "$" or "E" for this space.
+        SaveSpaceInformation("   ")
+    End Sub
+
+    Private Sub SaveSpaceInformation(ByVal NewPlateNumber As String)
+
+        Dim TicketType As String
+        Dim MemoryLocation As Double = 0
+        Dim DataToStore As String = ""
+
+        TicketType = ""
+
+        ' Each pass owns an 8-character slot: plate (3), status (1), amount in cents (4). This
+        ' offset is the plate position read by Mid(..., CurrentPass * 8 + 16) in record (space -
+        ' start + 2), less one. Example: start 1, space 5, pass 2: 5 * 177 + 31 = 916.
+        MemoryLocation = CurrentPass * 8 + 15
+        MemoryLocation = (CurrentSpace - StartSpaceNumber + 1) * 177 + MemoryLocation
+
+        TicketType = CheckDollarAmount(MemoryLocation + 4, NewPlateNumber)
+
+        ' Always 4 characters, so only plate and status are written and the amount field at slot +
+        ' 4 is left as it is.
+        DataToStore = NewPlateNumber.PadRight(3, " ") & TicketType
+        'write new plate number to file
+        StoreLongVal(15, CurrentSpace)
+        StoreCharVal(279, CurrentSpace.ToString)
+        WriteVirtualFile(GetCharVal(257), DataToStore.ToUpper, MemoryLocation)
+
+        ' Only "T" opens the ticket prompt after saving.
+        If TicketType = "T" Then
+            ShowOptions = True
+        Else
+            ShowOptions = False
+        End If
+
+
+    End Sub
+
+    Private Function CheckDollarAmount(ByVal MemoryLocation As Double, ByVal Platenumber As String)
+        Dim ThisPassAmount As String = ""
+        Dim TicketTypeString As String = ""
+
+        Dim DollarsFromFile As Double = 0
+        Dim OneDayNightlyRateAmount As Double = 0
+        Dim OneDayHonorRateAmount As Double = 0
+        Dim TwoHourNightlyRateAmount As Double = 0
+        Dim TwoHourHonorRateAmount As Double = 0
+        Dim LostNightlyRateAmount As Double = 0
+        Dim LostHonorRateAmount As Double = 0
+        Dim OnHourNightlyRateAmount As Double = 0
+        Dim OnHourHonorRateAmount As Double = 0
+        Dim ThirtyNightlyRateAmount As Double = 0
+        Dim ThirtyHonorRateAmount As Double = 0
+        Dim FifteenNightlyRateAmount As Double = 0
+        Dim FifteenHonorRateAmount As Double = 0
+        Dim TenNightlyRateAmount As Double = 0
+        Dim TenHonorRateAmount As Double = 0
+        Dim FiveNightlyRateAmount As Double = 0
+        Dim FiveHonorRateAmount As Double = 0
+        Dim FreeHonorRateAmount As Double = 0
+        Dim InsertString As String
+
+        InsertString = ""
+
+        InsertString = GetRecordNumberNoLength(GetCharVal(257), CurrentSpace + 1 - (StartSpaceNumber - 1))
+
+        ' Amount paid this pass, stored in cents: "0250" gives 2.50.
+        ThisPassAmount = Mid(InsertString, CurrentPass * 8 + 20, 4)
+        DollarsFromFile = Val(ThisPassAmount) / 100
+
+        ' A blank plate gets "$" when money was paid for an empty space, else "E"; no rate is
+        ' checked.
+        If Platenumber.Trim = "" Then
+            If DollarsFromFile > 0 Then
+                Return "$"
+            Else
+                Return "E"
+            End If
+        End If
+
+        FreeHonorRateAmount = Val(GetCharVal(301))
+        OneDayNightlyRateAmount = Val(GetCharVal(152))
+        OneDayHonorRateAmount = Val(GetCharVal(302))
+        TwoHourNightlyRateAmount = Val(GetCharVal(151))
+        TwoHourHonorRateAmount = Val(GetCharVal(303))
+        LostNightlyRateAmount = Val(GetCharVal(304))
+        LostHonorRateAmount = Val(GetCharVal(305))
+        OnHourNightlyRateAmount = Val(GetCharVal(306))
+        OnHourHonorRateAmount = Val(GetCharVal(307))
+        ThirtyNightlyRateAmount = Val(GetCharVal(308))
+        ThirtyHonorRateAmount = Val(GetCharVal(309))
+        FifteenNightlyRateAmount = Val(GetCharVal(310))
+        FifteenHonorRateAmount = Val(GetCharVal(311))
+        TenNightlyRateAmount = Val(GetCharVal(312))
+        TenHonorRateAmount = Val(GetCharVal(313))
+        FiveNightlyRateAmount = Val(GetCharVal(150))
+        FiveHonorRateAmount = Val(GetCharVal(154))
+
+        ' Order matters: the first rate that is above zero and not above the amount paid decides
+        ' the code. A rate of zero is switched off, and if none match the car gets "T".
+        If DollarsFromFile >= FiveNightlyRateAmount And FiveNightlyRateAmount > 0 Then
+            TicketTypeString = "D"
+        ElseIf DollarsFromFile >= TenHonorRateAmount And TenHonorRateAmount > 0 Then
+            TicketTypeString = "9"
+        ElseIf DollarsFromFile >= TenNightlyRateAmount And TenNightlyRateAmount > 0 Then
+            TicketTypeString = "8"
+        ElseIf DollarsFromFile >= FifteenHonorRateAmount And FifteenHonorRateAmount > 0 Then
+            TicketTypeString = "7"
+        ElseIf DollarsFromFile >= FifteenNightlyRateAmount And FifteenNightlyRateAmount > 0 Then
+            TicketTypeString = "6"
+        ElseIf DollarsFromFile >= ThirtyHonorRateAmount And ThirtyHonorRateAmount > 0 Then
+            TicketTypeString = "5"
+        ElseIf DollarsFromFile >= ThirtyNightlyRateAmount And ThirtyNightlyRateAmount > 0 Then
+            TicketTypeString = "4"
+        ElseIf DollarsFromFile >= OnHourHonorRateAmount And OnHourHonorRateAmount > 0 Then
+            TicketTypeString = "3"
+        ElseIf DollarsFromFile >= OnHourNightlyRateAmount And OnHourNightlyRateAmount > 0 Then
+            TicketTypeString = "2"
+        ElseIf DollarsFromFile >= LostHonorRateAmount And LostHonorRateAmount > 0 Then
+            TicketTypeString = "Q"
+        ElseIf DollarsFromFile >= LostNightlyRateAmount And LostNightlyRateAmount > 0 Then
+            TicketTypeString = "J"
+        ElseIf DollarsFromFile >= TwoHourHonorRateAmount And TwoHourHonorRateAmount > 0 Then
+            TicketTypeString = "K"
+        ElseIf DollarsFromFile >= TwoHourNightlyRateAmount And TwoHourNightlyRateAmount > 0 Then
+            TicketTypeString = "H"
+        ElseIf DollarsFromFile >= OneDayHonorRateAmount And OneDayHonorRateAmount > 0 Then
+            TicketTypeString = "V"
+        ElseIf DollarsFromFile >= OneDayNightlyRateAmount And OneDayNightlyRateAmount > 0 Then
+            TicketTypeString = "A"
+        ElseIf DollarsFromFile >= FreeHonorRateAmount And FreeHonorRateAmount > 0 Then
+            TicketTypeString = "W"
+        Else
+            TicketTypeString = "T"           'cannot leave the lot
+        End If
+
+        'search for multiple passes
+        If TicketTypeString = "T" And CurrentPass >= 1 Then
+            Dim Lot As Double
+            Dim LotData As String
+            Dim ThisSpaceCardData As String
+            Dim AmountPaidFromFile As String
+            Dim LotCardData As String = ""
+
+            LotCardData = GetRecordNumberNoLength(GetCharVal(257), 1)
+
+            ThisSpaceCardData = ""
+            ThisSpaceCardData = GetRecordNumberNoLength(GetCharVal(257), CurrentSpace - StartSpaceNumber + 1)
+
+            Lot = 0
+            LotData = ""
+            AmountPaidFromFile = ""
+
+            ' Runs from the newest earlier pass back to pass 1. A match with status T, D, M, O or
+            ' 1 returns at once, so the newest such match wins. AmountPaidFromFile ends up holding
+            ' record 1's field for the oldest matching pass.
+            For Lot = CurrentPass To 1 Step -1
+                LotData = Mid(InsertString, (Lot - 1) * 8 + 16, 4)
+                If Mid(LotData, 1, 3) = Platenumber Then  'check last cars recorded parking in that space
+
+                    ThisPassAmount = Mid(InsertString, (Lot - 1) * 8 + 20, 4)
+
+                    DollarsFromFile = DollarsFromFile + Val(ThisPassAmount) / 100
+
+                    'if free ticket or parked in space for free then return "P" parking permit "s" stay overnight
+
+                    AmountPaidFromFile = Mid(LotCardData, (Lot - 1) * 8 + 16, 4)
+
+                    If Mid(LotData, 4, 1) = "T" Then
+                        Return "S"
+                    ElseIf Mid(LotData, 4, 1) = "D" Then
+                        Return "P"
+                    ElseIf Mid(LotData, 4, 1) = "M" Then
+                        Return Mid(LotData, 4, 1)
+                    ElseIf Mid(LotData, 4, 1) = "O" Then
+                        Return Mid(LotData, 4, 1)
+                    ElseIf Mid(LotData, 4, 1) = "1" Then
+                        Return Mid(LotData, 4, 1)
+                    End If
+
+                End If
+
+            Next Lot
+
+            'ok he only went into one space with a paid ticket
+            If DollarsFromFile > 0 And AmountPaidFromFile.Trim <> "" Then
+                'figure out how much left is on his ticket as of now
+                'find out how much in the space and let him in without drag up
+                Dim TimeElapsed As Double = 0
+                Dim LostAmountPaid As Double = 0
+
+                'get the time elapsed
+                TimeElapsed = GetTimeElapsed(AmountPaidFromFile)
+                ' Each block below runs only while the code is still "T", in the same rate order
+                ' as above. Example: 270 minutes elapsed, rate 4.00: 270 / 540 * 4.00 = 2.00; with
+                ' 3.00 paid the car gets "L".
+                If TenHonorRateAmount > 0 And DollarsFromFile >= TenHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 540 * TenHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                Else
+                    TicketTypeString = "T" 'cannot leave lot
+                End If
+
+
+                If TicketTypeString = "T" And TenNightlyRateAmount > 0 And DollarsFromFile >= TenNightlyRateAmount Then
+                    LostAmountPaid = TimeElapsed / 480 * TenNightlyRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And FifteenHonorRateAmount > 0 And DollarsFromFile >= FifteenHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 420 * FifteenHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And FifteenNightlyRateAmount > 0 And DollarsFromFile >= FifteenNightlyRateAmount Then
+                    LostAmountPaid = TimeElapsed / 360 * FifteenNightlyRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And ThirtyHonorRateAmount > 0 And DollarsFromFile >= ThirtyHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 300 * ThirtyHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And ThirtyNightlyRateAmount > 0 And DollarsFromFile >= ThirtyNightlyRateAmount Then
+                    LostAmountPaid = TimeElapsed / 240 * ThirtyNightlyRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And OnHourHonorRateAmount > 0 And DollarsFromFile >= OnHourHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 180 * OnHourHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And OnHourNightlyRateAmount > 0 And DollarsFromFile >= OnHourNightlyRateAmount Then
+                    LostAmountPaid = TimeElapsed / 120 * OnHourNightlyRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And LostHonorRateAmount > 0 And DollarsFromFile >= LostHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 100 * LostHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And LostNightlyRateAmount > 0 And DollarsFromFile >= LostNightlyRateAmount Then
+                    LostAmountPaid = TimeElapsed / 90 * LostNightlyRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And TwoHourHonorRateAmount > 0 And DollarsFromFile >= TwoHourHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 80 * TwoHourHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And TwoHourNightlyRateAmount > 0 And DollarsFromFile >= TwoHourNightlyRateAmount Then
+                    LostAmountPaid = TimeElapsed / 60 * TwoHourNightlyRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And OneDayHonorRateAmount > 0 And DollarsFromFile >= OneDayHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 40 * OneDayHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And OneDayNightlyRateAmount > 0 And DollarsFromFile >= OneDayNightlyRateAmount Then
+                    LostAmountPaid = TimeElapsed / 30 * OneDayNightlyRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And FreeHonorRateAmount > 0 And DollarsFromFile >= FreeHonorRateAmount Then
+                    LostAmountPaid = TimeElapsed / 20 * FreeHonorRateAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+            End If
+
+            ThisPassAmount = ""
+
+            ' Remaining balance against the rate at 150, kept at 158. Example: 5.00 - 3.50 = 1.50.
+            ThisPassAmount = (FiveNightlyRateAmount - DollarsFromFile).ToString    'subtotal amount
+
+            StoreCharVal(158, (FiveNightlyRateAmount - DollarsFromFile).ToString)
+        End If
+
+        ' First pass has no history, so an unpaid car goes straight to the balance at 158.
+        If TicketTypeString = "T" And CurrentPass = 0 Then
+            ThisPassAmount = ""
+            ThisPassAmount = ((FiveNightlyRateAmount - DollarsFromFile) * 100).ToString    'subtotal amount
+
+            StoreCharVal(158, (FiveNightlyRateAmount - DollarsFromFile).ToString)
+        End If
+
+
+
+        Return TicketTypeString
+
+    End Function
+
+    ''' <summary>
+    ''' StampTime is the earlier HHMM stamp and 157 the current HHMM, despite the Begin/End names.
+    ''' Result in minutes.
+    ''' </summary>
+    Private Function GetTimeElapsed(ByVal StampTime As String)
+
+        Dim TimeNow As String = ""
+        Dim EndHour As Double = 0
+        Dim EndMinute As Double = 0
+        Dim BeginHour As Double = 0
+        Dim BeginMinute As Double = 0
+        Dim Total As Double = 0
+        Dim TotalString As String = ""
+
+        'get time now which is end time
+
+        TimeNow = GetCharVal(157)   'get time HHMM
+
+        EndHour = Val(Mid(StampTime, 1, 2))
+        EndMinute = Val(Mid(StampTime, 3, 2))
+
+        BeginHour = Val(Mid(TimeNow, 1, 2))
+        BeginMinute = Val(Mid(TimeNow, 3, 2))
+
+        'get time elapsed in minutes
+
+        Total = 0
+        ' A stamp later than now, as happens past midnight, gives 1 minute rather than a negative
+        ' or wrapped value.
+        If EndHour > BeginHour Or (EndHour = BeginHour And EndMinute > BeginMinute) Then
+            Return 1
+        End If
+        ' Example: stamp 0945, now 1120: minutes 20 < 45, so (11 - 9 - 1) * 60 + 20 + 60 - 45 =
+        ' 95.
+        If BeginMinute >= EndMinute Then
+            Total = (BeginHour - EndHour) * 60
+            Total = Total + BeginMinute - EndMinute
+        Else
+            Total = (BeginHour - EndHour - 1) * 60
+            Total = Total + BeginMinute + 60 - EndMinute
+        End If
+
+        Return Total
+    End Function
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+
+        ' Copies the previous pass's plate into this pass, with a fresh status.
+        SaveSpaceInformation(Button5.Text)
+
+        If CurrentSpace = MaxSpaces + StartSpaceNumber - 1 Then
+            CurrentSpace = StartSpaceNumber
+        Else
+            CurrentSpace = CurrentSpace + 1
+        End If
+
+        'reprompt for lot space and load the next blank
+
+        GetLotPlateNumber()
+
+        If ShowOptions = True Then
+            TicketPromptForm = Nothing
+            If TicketPromptForm Is Nothing Then
+                TicketPromptForm = New FTicketPrompt
+                TicketPromptForm.Show()
+                StoreLongVal(14, CurrentSpace)
+
+                Dispose()
+            End If
+        End If
+
+
+    End Sub
+
+    Private Sub TextBox1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyUp
+
+        ' A third character saves and advances at once; spaces are not counted.
+        If TextBox1.Text.Trim.Length = 3 And TextBox1.Text <> "  " Then
+            Button1_Click(sender, e)
+        End If
+
+    End Sub
+
+End Class

@@ -1,0 +1,139 @@
+Imports Microsoft.WindowsCE.Forms
+
+Public Class FMeter
+    Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        'Adjust position based on screen width and height
+        'Set Button2 to right side of screen
+        Button2.Left = Me.Width - Button2.Width - 5
+
+        Button1.Left = Me.Width - Button1.Width - 5
+
+        ' The soft keyboard is hidden only in rotated orientations.
+        If SystemSettings.ScreenOrientation <> ScreenOrientation.Angle0 Then
+            SIPToggle.HideKeyboard()
+        End If
+
+        Me.Refresh()
+
+    End Sub
+
+    'Process keypress from keypad
+    Private Function TrapKey(ByVal KCode As String, ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean
+        ' Enter (character 13) submits the entry as if the Enter button were tapped; other keys go
+        ' on to the text box.
+        If KCode = 13 Then
+            TrapKey = True
+
+            Button1_Click(sender, e)
+        Else
+            TrapKey = False
+        End If
+    End Function
+
+    'Handle keypress event from keypad
+    Private Sub Textbox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
+        e.Handled = TrapKey(Asc(e.KeyChar), sender, e)
+    End Sub
+
+    Private Sub FMeter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Dim a As String
+        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+            Label3.Text = "PARQUÍMETRO:"
+        End If
+
+        TextBox2.Focus()
+        ' Applied after the Spanish text, so this header setting takes precedence.
+        If WorkingStorage.GetCharVal(401) <> "" Then
+            Label3.Text = WorkingStorage.GetCharVal(401)
+        End If
+        If WorkingStorage.GetCharVal(156) = "YES" Then
+            a = WorkingStorage.GetCharVal(279)
+            TextBox2.Text = a
+        End If
+
+        ' When these settings all match, the screen moves on during Load, without waiting for
+        ' input, and disposes itself.
+        If WorkingStorage.GetCharVal(255) = "YES" And WorkingStorage.GetCharVal(253) = "YES" And WorkingStorage.GetCharVal(54) <> "1" And WorkingStorage.GetCharVal(81) <> "METER" Then
+            ProgramFlow.GetNextForm("")
+            Dispose()
+        End If
+
+
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+
+        Dim barcode As Integer
+
+        ' Hiding the button stops a second tap while the next form is being opened.
+        Button1.Visible = False
+        Me.Refresh()
+
+        ' Stored before branching so every route sees the upper-cased meter number.
+        WorkingStorage.StoreCharVal(37, TextBox2.Text.ToUpper)
+        If WorkingStorage.GetCharVal(81) = Trim("CHALK") Then
+            'Request to implement chalking for "metered" vehicle
+            If TextBox2.Text.ToUpper = "" Then
+                ' Chalking gets "NA" rather than a blank meter number.
+                WorkingStorage.StoreCharVal(325, "NA")
+            Else
+                WorkingStorage.StoreCharVal(325, TextBox2.Text.ToUpper)
+            End If
+            ProgramFlow.GetNextChalkingForm()
+            Dispose()
+        Else
+            ' Flag for "next form already opened"; each branch sets it so only the first matching
+            ' route runs.
+            barcode = 0
+            'If customer has restricted bar code scanning after enter prompt, 
+            'do not go to bar code screens
+            If WorkingStorage.GetCharVal(255) = "YES" And WorkingStorage.GetCharVal(104) <> "YES" Then
+                barcode = 1
+                ProgramFlow.GetNextForm("")
+                Dispose()
+            End If
+
+            If WorkingStorage.GetCharVal(55) = "1" And barcode = 0 And WorkingStorage.GetCharVal(238) <> "CHALKDATA" Then
+                barcode = 1
+
+                ' Cleared first, so a new chalk form is always created and shown.
+                starter.ChalkForm = Nothing
+                If starter.ChalkForm Is Nothing Then
+                    starter.ChalkForm = New FChalk
+                    starter.ChalkForm.Show()
+                End If
+                Dispose()
+            End If
+            If WorkingStorage.GetCharVal(57) = "1" And barcode = 0 Then
+                barcode = 1
+                starter.StickerForm = Nothing
+                If starter.StickerForm Is Nothing Then
+                    starter.StickerForm = New FSticker
+                    starter.StickerForm.Show()
+                    Dispose()
+                End If
+            End If
+
+            If barcode = 0 Then
+                ProgramFlow.GetNextForm("")
+                Dispose()
+            End If
+
+        End If
+
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        'Sets Select Function form active
+        starter.SelFuncForm = Nothing
+        If starter.SelFuncForm Is Nothing Then
+            starter.SelFuncForm = New FSelFunc
+            starter.SelFuncForm.Show()
+            Dispose()
+        End If
+
+    End Sub
+
+ 
+End Class

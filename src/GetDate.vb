@@ -1,0 +1,205 @@
+Module GetDate
+    Public Structure SYSTEMTIME
+        Public wYear As UInt16
+        Public wMonth As UInt16
+        Public wDayOfWeek As UInt16
+        Public wDay As UInt16
+        Public wHour As UInt16
+        Public wMinute As UInt16
+        Public wSecond As UInt16
+        Public wMilliseconds As UInt16
+    End Structure
+
+    Public Declare Function SetSystemTime Lib "CoreDll.dll" (ByRef lpSystemTime As SYSTEMTIME) As UInt32
+    Public Declare Function GetSystemTime Lib "CoreDll.dll" (ByRef lpSystemTime As SYSTEMTIME) As UInt32
+
+    ''' <summary>
+    ''' Builds each printed date and time format from the current local date and time and passes
+    ''' each to StoreCharVal under its own number. For 2010-03-07 14:05:09 the values are 43
+    ''' "03/07/2010", 44 "100307", 218 "030710", 45 "14:05", 46 and 77 "1405", 78 "140509", 165
+    ''' "2:05 PM" and 76 "20100307".
+    ''' </summary>
+    Sub GetDateTime()
+        Dim sWork As String = ""
+        Dim sHour As String
+        Dim sMin As String
+        Dim sAmPm As String
+        Dim sTax As String
+        Dim sD365 As String
+        Dim sMili As String
+        Dim sMili2 As String
+        Dim sDifDate As String
+
+        sHour = ""
+        sMin = ""
+        sAmPm = ""
+        sTax = ""
+        sD365 = ""
+        sMili = ""
+        sMili2 = ""
+        sDifDate = ""
+
+        ' *****************  2 0 1 0 0 0 7 9
+        sHour = DatePart(DateInterval.Year, Date.Today).ToString.Substring(2, 2)
+
+        ' *****************  0 0 / 0 / 0 / 0 0
+        If DatePart(DateInterval.Month, Date.Today) < 10 Then
+            sWork = "0" & DatePart(DateInterval.Month, Date.Today).ToString & "/"
+            sHour = sHour & "0" & DatePart(DateInterval.Month, Date.Today).ToString
+            sDifDate = sDifDate & "0" & DatePart(DateInterval.Month, Date.Today).ToString
+        Else
+            sWork = DatePart(DateInterval.Month, Date.Today).ToString & "/"
+            sHour = sHour & DatePart(DateInterval.Month, Date.Today).ToString
+            sDifDate = sDifDate & DatePart(DateInterval.Month, Date.Today).ToString
+        End If
+
+        'DAY
+        If DatePart(DateInterval.Day, Date.Today) < 10 Then
+            sWork = sWork & "0" & DatePart(DateInterval.Day, Date.Now).ToString & "/"
+            sHour = sHour & "0" & DatePart(DateInterval.Day, Date.Now).ToString
+            sDifDate = sDifDate & "0" & DatePart(DateInterval.Day, Date.Now).ToString
+        Else
+            sWork = sWork & DatePart(DateInterval.Day, Date.Now).ToString & "/"
+            sHour = sHour & DatePart(DateInterval.Day, Date.Now).ToString
+            sDifDate = sDifDate & DatePart(DateInterval.Day, Date.Now).ToString
+        End If
+
+        ' sDifDate ends up mmddyy, for example "030710".
+        sDifDate = sDifDate & DatePart(DateInterval.Year, Date.Today).ToString.Substring(2, 2)
+
+        sWork = sWork & DatePart(DateInterval.Year, Date.Today).ToString
+
+        sAmPm = DatePart(DateInterval.Hour, Date.Now).ToString
+        ' Hours and minutes are zero-padded to two digits, so 9:05 gives "09:05".
+        sAmPm = sAmPm.PadLeft(2, "0")
+
+        sAmPm = sAmPm & ":"
+
+        sTax = DatePart(DateInterval.Minute, Date.Now).ToString
+        sTax = sTax.PadLeft(2, "0")
+
+        sAmPm = sAmPm & sTax
+
+        ' HOUR MILI2
+        sMili2 = IIf(DatePart(DateInterval.Hour, Date.Now) <= 9, "0", "") + DatePart(DateInterval.Hour, Date.Now).ToString
+        ' MINUTE MILI II
+        sMili2 = sMili2 + IIf(DatePart(DateInterval.Minute, Date.Now) <= 9, "0", "") + DatePart(DateInterval.Minute, Date.Now).ToString
+
+        'HOUR MILI
+        sMili = IIf(DatePart(DateInterval.Hour, Date.Now) <= 9, "0", "") + DatePart(DateInterval.Hour, Date.Now).ToString
+        ' MINUTE MILI
+        sMili = sMili + IIf(DatePart(DateInterval.Minute, Date.Now) <= 9, "0", "") + DatePart(DateInterval.Minute, Date.Now).ToString
+        ' SECOND MILI
+        sMili = sMili + IIf(DatePart(DateInterval.Second, Date.Now) <= 9, "0", "") + DatePart(DateInterval.Second, Date.Now).ToString
+
+
+        'date/time for d365 (523-23)
+        If DatePart(DateInterval.Hour, Date.Now) = 0 Then
+            ' Midnight prints as 12 rather than 0, for example "12:05 AM".
+            sD365 = "12:" & sTax & " AM"
+        ElseIf DatePart(DateInterval.Hour, Date.Now) <= 11 Then
+            ' Morning hours keep the zero pad from sAmPm, for example "09:05 AM".
+            sD365 = sAmPm & " AM"
+        ElseIf DatePart(DateInterval.Hour, Date.Now) = 12 Then
+            sD365 = "12:" & sTax & " PM"
+        Else
+            ' Hours 13 to 23 become 1 to 11 with no zero pad, so 14:05 gives "2:05".
+            sD365 = (DatePart(DateInterval.Hour, Date.Now) - 12).ToString & ":"
+            sD365 = sD365 & sTax & " PM"
+        End If
+
+
+        'date dif from 2000 (76008-76013)
+        sMin = "20" & sHour
+
+        'date/time with month fully spelled (43-57)
+        If GetCharVal(266) = "YES" Then
+            sWork = DatePart(DateInterval.Year, Date.Today).ToString & "/"
+            Select Case DatePart(DateInterval.Month, Date.Today)
+                Case 1 : sWork = sWork & "JAN/"
+                Case 2 : sWork = sWork & "FEB/"
+                Case 3 : sWork = sWork & "MAR/"
+                Case 4 : sWork = sWork & "APR/"
+                Case 5 : sWork = sWork & "MAY/"
+                Case 6 : sWork = sWork & "JUN/"
+                Case 7 : sWork = sWork & "JUL/"
+                Case 8 : sWork = sWork & "AUG/"
+                Case 9 : sWork = sWork & "SEP/"
+                Case 10 : sWork = sWork & "OCT/"
+                Case 11 : sWork = sWork & "NOV/"
+                Case 12 : sWork = sWork & "DEC/"
+            End Select
+            If DatePart(DateInterval.Day, Date.Today) < 10 Then
+                sWork = sWork & "0" & DatePart(DateInterval.Day, Date.Now).ToString
+            Else
+                sWork = sWork & DatePart(DateInterval.Day, Date.Now).ToString
+            End If
+        End If
+
+        'day of week (125-127)
+        Select Case DatePart(DateInterval.Weekday, Date.Now)
+            Case 1 : StoreCharVal(125, "SUN")
+            Case 2 : StoreCharVal(125, "MON")
+            Case 3 : StoreCharVal(125, "TUE")
+            Case 4 : StoreCharVal(125, "WED")
+            Case 5 : StoreCharVal(125, "THU")
+            Case 6 : StoreCharVal(125, "FRI")
+            Case 7 : StoreCharVal(125, "SAT")
+        End Select
+
+        StoreCharVal(43, sWork)
+        StoreCharVal(44, sHour)
+        StoreCharVal(218, sDifDate)
+        StoreCharVal(45, sAmPm)
+        StoreCharVal(46, sMili2)
+
+        StoreCharVal(77, sMili2)
+        StoreCharVal(78, sMili)
+        StoreCharVal(165, sD365)
+        StoreCharVal(76, sMin)
+
+    End Sub
+
+    ''' <summary>
+    ''' Takes a local hour (0 to 23) and minute (0 to 59) and shifts the hour into the UTC value
+    ''' that GetSystemTime and SetSystemTime use. Negative inputs make CUShort throw
+    ''' OverflowException.
+    ''' </summary>
+    Public Sub SetTheTime(ByVal iHour As Integer, ByVal iMinute As Integer)
+
+        Dim SysTime As New GetDate.SYSTEMTIME
+        GetSystemTime(SysTime)
+
+        ' VB Mod keeps the sign of the dividend, so the offset needs the fix-up below. With UTC 2
+        ' and local 20, (2 - 20) Mod 24 is -18, which becomes 6.
+        Dim hourDifference As Integer = (SysTime.wHour - Now.Hour) Mod 24
+        If hourDifference < 0 Then
+            hourDifference += 24
+        End If
+
+        ' With offset 6, a requested local 20 gives 26, and this wraps to 2 below. A single
+        ' subtraction is enough because 23 + 23 is under 48.
+        SysTime.wHour = CUShort(iHour + hourDifference)
+        If SysTime.wHour >= 24 Then
+            SysTime.wHour = CUShort(SysTime.wHour - 24)
+        End If
+
+        SysTime.wMinute = CUShort(iMinute)
+
+        SetSystemTime(SysTime)
+    End Sub
+
+    ''' <summary>
+    ''' Only month, day and year are replaced. The time of day read by GetSystemTime is written back
+    ''' unchanged.
+    ''' </summary>
+    Public Sub SetTheDate(ByVal iMonth As Integer, ByVal iDay As Integer, ByVal iYear As Integer)
+
+        Dim SysTime As New GetDate.SYSTEMTIME
+        GetSystemTime(SysTime)
+        SysTime.wMonth = CUShort(iMonth)
+        SysTime.wDay = CUShort(iDay)
+        SysTime.wYear = CUShort(iYear)
+        SetSystemTime(SysTime)
+    End Sub
+End Module

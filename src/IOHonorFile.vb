@@ -1,0 +1,206 @@
+Imports System.IO
+
+
+Module IOHonorFile
+    Public Function HowManyPasses(ByVal OptionalLine As String)
+        Dim RecToFind As String
+        Dim WhereAreWe As Integer = 0
+        Dim LVTServerDate As String = ""
+        Dim TheRightRecord As String
+
+        RecToFind = ""
+        LVTServerDate = ""
+        TheRightRecord = ""
+
+        If OptionalLine = "" Then
+            RecToFind = SearchData.GetRecordNumberNoLength(GetCharVal(257), 1)
+        Else
+            RecToFind = SearchData.GetRecordNumberNoLength(OptionalLine, 1)
+            StoreCharVal(257, OptionalLine)
+        End If
+
+        If RecToFind = "ERROR" Then
+            Return 0
+        End If
+
+        If GetCharVal(258) = "MULTI" Then
+            GetDateTime()
+            LVTServerDate = GetCharVal(44)
+            TheRightRecord = Mid(RecToFind, 6, 6)
+            If LVTServerDate <> TheRightRecord Then
+                Dim HowManytoDelete As String = ""
+                HowManytoDelete = GetCharVal(46)
+                If Val(HowManytoDelete) > 600 Then
+                    Return 20
+                End If
+            End If
+        Else
+            GetDateTime()
+            LVTServerDate = GetCharVal(44)
+
+            TheRightRecord = Mid(RecToFind, 6, 6)
+
+            If LVTServerDate <> TheRightRecord Then
+                Return 20
+            End If
+        End If
+
+        If (Mid(RecToFind, 16, 4) = "    ") Then
+            WhereAreWe = 0
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 24, 4) = "    ") Then
+            WhereAreWe = 1
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 32, 4) = "    ") Then
+            WhereAreWe = 2
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 40, 4) = "    ") Then
+            WhereAreWe = 3
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 48, 4) = "    ") Then
+            WhereAreWe = 4
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 56, 4) = "    ") Then
+            WhereAreWe = 5
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 64, 4) = "    ") Then
+            WhereAreWe = 6
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 72, 4) = "    ") Then
+            WhereAreWe = 7
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 80, 4) = "    ") Then
+            WhereAreWe = 8
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 88, 4) = "    ") Then
+            WhereAreWe = 9
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 96, 4) = "    ") Then
+            WhereAreWe = 10
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 104, 4) = "    ") Then
+            WhereAreWe = 11
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 112, 4) = "    ") Then
+            WhereAreWe = 12
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 120, 4) = "    ") Then
+            WhereAreWe = 13
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 128, 4) = "    ") Then
+            WhereAreWe = 14
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 136, 4) = "    ") Then
+            WhereAreWe = 15
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 144, 4) = "    ") Then
+            WhereAreWe = 16
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 152, 4) = "    ") Then
+            WhereAreWe = 17
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 160, 4) = "    ") Then
+            WhereAreWe = 18
+            Return WhereAreWe
+        ElseIf (Mid(RecToFind, 168, 4) = "    ") Then
+            WhereAreWe = 19
+            Return WhereAreWe
+        Else
+            WhereAreWe = 20
+        End If
+
+        Return WhereAreWe
+
+    End Function
+
+
+    Public Function ExpandHonorList(ByVal WhatToWrite As String)
+        Dim StartPass As Integer = 0
+        Dim HowManyPass As Integer = 0
+        Dim FillerPrint As String = ""
+
+        Dim TicketDateTime As String = ""
+        Dim TempWrite As String = ""
+
+        Dim Looper As Integer
+        Dim FirstTime As Integer
+        Dim FileHonorList As String
+
+        FileHonorList = ""
+        Looper = 0
+        FirstTime = 0
+
+        FileHonorList = GetCharVal(257)
+
+        StartPass = Val(GetCharVal(149))
+        StoreLongVal(9, StartPass) ' Original Honor List Entry
+        HowManyPass = Val(GetCharVal(155))
+        If HowManyPass < 1 Then
+            HowManyPass = 1
+        End If
+        StoreLongVal(12, HowManyPass) ' The Increment
+
+        ' Get Date
+        Dim Loop1 As Integer = 0
+
+        If File.Exists(FileHonorList) Then
+            Return 0
+        End If
+
+        GetDateTime()
+
+        For Loop1 = HowManyPass To (StartPass + HowManyPass) - 1
+            If FirstTime = 0 Then
+                TempWrite = WhatToWrite.PadRight(5)
+                TempWrite = TempWrite + GetCharVal(44)
+                TempWrite = TempWrite + "0000" & _
+                       "    0000    0000    0000    0000    0000" & _
+                       "    0000    0000    0000    0000    0000" & _
+                       "    0000    0000    0000    0000    0000" & _
+                       "    0000    0000    0000    0000    0000"
+                FirstTime = 1
+                SaveToFile(FileHonorList, TempWrite)
+            End If
+
+            TempWrite = WhatToWrite.PadRight(5)
+            TempWrite = TempWrite + GetCharVal(44)
+            TempWrite = TempWrite + Loop1.ToString.PadLeft(4, CType("0", Char))
+            TempWrite = TempWrite + "    0000    0000    0000    0000    0000" & _
+                   "    0000    0000    0000    0000    0000" & _
+                   "    0000    0000    0000    0000    0000" & _
+                   "    0000    0000    0000    0000    0000"
+
+            SaveToFile(FileHonorList, TempWrite)
+        Next Loop1
+        Return 0
+    End Function
+
+    Public Function SaveToFile(ByVal FileName As String, ByVal WriteThis As String)
+        Dim TempFileName As String = ""
+        Dim WriteDone As Boolean = False
+
+        TempFileName = "\dordalia\WHBox\"
+
+        If Directory.Exists(TempFileName) Then
+            If File.Exists(FileName) Then
+                Dim objWriteFile3 As StreamWriter = File.AppendText(FileName)
+
+                objWriteFile3.WriteLine(WriteThis)
+
+                objWriteFile3.Flush()
+                objWriteFile3.Close()
+            Else
+                Using objWriteFile As New StreamWriter(FileName)
+                    objWriteFile.WriteLine(WriteThis)
+
+                    objWriteFile.Flush()
+                    objWriteFile.Close()
+                End Using
+            End If
+            WriteDone = True
+        End If
+
+        Return WriteDone
+    End Function
+
+End Module

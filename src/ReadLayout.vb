@@ -1,0 +1,544 @@
+Module ReadLayout
+
+    Public Sub PrintALittleBit(ByVal LayoutFileName As String)
+        'Parameters
+
+        '* LayoutFileName- File name where Ticket Layout
+        '                  information is stored - This file can contain only one
+        '                  Layout per file
+
+        'Local Variables
+
+        '* CurLine- The string read from the Ticket Layout file, the
+        '           first character is examined to find a command
+        '           that tells the program what to do with the data
+
+        '* IsGoodFileOk- This boolean value is set to true when the start line
+        '                of the Ticket Layout is found, and false if otherwise
+
+        '* k - integer Record Number of Ticket Layout to read
+        '        (first record number is 1) - incremented after each line read
+
+        Dim CurLine As String
+        Dim IsGoodFileOk As Boolean
+        Dim k As Integer
+        Dim p As Integer
+        Dim l As Integer
+        Dim PrintCount As Integer = 0
+
+        k = 1
+        CurLine = ""
+
+        'Notice that GetRecordNumberNoLength returns a string = "ERROR" when EOF reached
+
+        IsGoodFileOk = False
+        l = 0
+        p = 0
+
+        SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("A", String) + CType(Chr(0), String))
+        SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType(" ", String) + CType(Chr(4), String))
+        SetSerial.SetTheSerialBuffer(CType(Chr(18), String) + CType("p", String) + CType(Chr(0), String))
+
+        'Find start of Layout:
+        If GetCharVal(102) = "*START" Then IsGoodFileOk = True
+
+        'Read Records from Layout file, and use values and commands to
+        '     Print the Ticket
+        Do
+
+            '    Read Line from Ticket Layout file
+
+            CurLine = SearchData.GetRecordNumberNoLength(LayoutFileName, k)
+
+            'store the first layout line
+            If k = 1 Then StoreCharVal(329, CurLine.Substring(1, CurLine.Length - 1).Trim)
+
+            '    Only print if Found good Ticket layout  file
+            If IsGoodFileOk = True Then
+
+                '      If first character of CurLine is "*",
+                'the rest of the line names a ticket field to print
+
+                If CurLine.Substring(0, 1) = "*" Then
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Citation" Then
+                        If GetCharVal(81) = "REPRINT" Then
+                            PrintThisTrimmed(".")
+                        End If
+                        If GetCharVal(225) = "REGPS" Then
+                            PrintThisTrimmed("6")
+                        End If
+                        If GetCharVal(225) = "CENTRALVABEACH" Then
+                            PrintThisTrimmed("F")
+                        End If
+                        If GetCharVal(225) = "PAY2PARK" Then
+                            Dim CitString As String = ""
+                            'get Citation Number to print with a space after the third digit
+                            If GetCharVal(81) = "REPRINT" Then
+                                CitString = CType(GetCharVal(283), String)
+                            Else 'not reprint
+                                CitString = CType(GetCharVal(1), String)
+                            End If
+                            CitString = CitString.Substring(0, 3) + " " + CitString.Substring(3)
+                            'printdata
+                            p = p + PrintThisTrimmed(CitString)
+                        Else
+                            If GetCharVal(225) = "CENTRALVABEACH" Then
+                                Dim CitString As String = ""
+                                'get Citation Number to print without the first digit
+                                If GetCharVal(81) = "REPRINT" Then
+                                    CitString = CType(GetCharVal(283), String)
+                                Else 'not reprint
+                                    CitString = CType(GetCharVal(1), String)
+                                End If
+                                CitString = CitString.Substring(1)
+                                'printdata
+                                p = p + PrintThisTrimmed(CitString)
+                            Else
+                                If GetCharVal(225) = "RICHMOND" Then
+                                    Dim CitString As String = ""
+                                    'get Citation Number to print without the first digit
+                                    If GetCharVal(81) = "REPRINT" Then
+                                        CitString = CType(GetCharVal(283), String)
+                                    Else 'not reprint
+                                        CitString = CType(GetCharVal(1), String)
+                                    End If
+                                    CitString = CitString.Substring(1)
+                                    'printdata
+                                    p = p + PrintThisTrimmed(CitString)
+                                Else
+                                    If GetCharVal(81) = "REPRINT" Then
+                                        p = p + PrintThisTrimmed(CType(GetCharVal(283), String))
+                                    Else
+                                        p = p + PrintThisTrimmed(CType(GetCharVal(1), String))
+                                    End If
+                                End If
+                            End If
+                        End If
+                    End If
+
+                    'begin Ticket Data Variables
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Date" Then
+
+                        p = p + PrintThisTrimmed(CType(GetCharVal(43), String))
+
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Time" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(219), String))
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Officer" Then
+
+                        p = p + PrintThisTrimmed(CType(GetCharVal(47), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Badge" Then
+
+                        p = p + PrintThisTrimmed(CType(GetCharVal(48), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Ordinance" Then
+
+                        p = p + PrintThisTrimmed(CType(GetCharVal(49), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolDesc1" Then
+
+                        p = p + PrintThisTrimmed(CType(GetCharVal(51), String))
+
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolDesc2" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(52), String))
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment1" Then
+                        If GetCharVal(225) = "REGPS" Then
+                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
+                        End If
+                        If GetCharVal(23) <> "NO COMMENT" Then
+                            p = p + PrintThisTrimmed(CType(GetCharVal(23), String))
+                        Else
+                            p = p + PrintThisTrimmed(" ")
+                        End If
+
+                        If GetCharVal(225) = "REGPS" Then
+                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
+                        End If
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment2" Then
+                        If GetCharVal(225) = "REGPS" Then
+                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
+                        End If
+                        p = p + PrintThisTrimmed(CType(GetCharVal(24), String))
+                        If GetCharVal(225) = "REGPS" Then
+                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
+                        End If
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment3" Then
+                        If GetCharVal(225) = "REGPS" Then
+                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
+                        End If
+                        p = p + PrintThisTrimmed(CType(GetCharVal(25), String))
+                        If GetCharVal(225) = "REGPS" Then
+                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
+                        End If
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine1" Then
+                        If GetCharVal(158) <> "" Then
+                            AddFeeFine1()
+                        End If
+
+                        If GetCharVal(225) = "STEAMBOAT" And GetCharVal(19) = "0.00" Then
+                            p = p + PrintThisTrimmed("WARNING")
+                        Else
+                            p = p + PrintThisTrimmed(CType("$ " + GetCharVal(19), String))
+                        End If
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Warning" And GetCharVal(19) = "0.00" Then
+                        p = p + PrintThisTrimmed("WARNING ONLY")
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Special" Then
+                        Dim CodeString As String = CType(GetCharVal(18), String)
+                        CodeString = CodeString.Substring(1)
+                        If GetCharVal(225) = "PAY2PARK" And CodeString = "50" Then p = p + PrintThisTrimmed("Today at Meter: $ 15.00")
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fee" Then
+                        p = p + PrintThisTrimmed(CType("Fee: $ " + GetCharVal(158), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine2" Then
+                        If GetCharVal(158) <> "" Then
+                            AddFeeFine2()
+                        End If
+                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(20), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine3" Then
+                        If GetCharVal(158) <> "" Then
+                            AddFeeFine3()
+                        End If
+                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(21), String))
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Plate" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(2), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "State" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(5), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "PlateMonth" Then
+                        'does plate have decaling info.?
+                        If GetCharVal(226) <> "PR" Then
+                            p = p + PrintThisTrimmed(CType(GetCharVal(9) + "/", String))
+                        End If
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "PlateYear" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(7), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Beat" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(38), String))
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Color" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(28), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Make" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(26), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Body" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(30), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Number" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(35), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Permit" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(62), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Street" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(41), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "CrossStreet" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(131), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Direction" Then
+                        If GetCharVal(225) = "RICHMOND" And GetCharVal(39) = "" Then
+                            PrintThisTrimmed(CType("BLOCK OF ", String))
+                        End If
+                        p = p + PrintThisTrimmed(CType(GetCharVal(39), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Type" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(32), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "ExtdType" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(190), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "LicColor" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(192), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "UnitNumber" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(282), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Dept" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(175), String))
+                    End If
+                    If GetCharVal(128) <> "" Then
+                        If CurLine.Substring(1, CurLine.Length - 1).Trim = "NYVin" Then
+                            PrintThisTrimmed(CType("VIN: ", String))
+                            p = p + PrintThisTrimmed(CType(GetCharVal(128), String))
+                        End If
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Meter" Then
+                        If GetCharVal(37) <> "" Then
+
+                            If GetCharVal(401) = "" Then
+                                If GetCharVal(252) = "SPANISH" Then ' for translation to spanish
+                                    PrintThisTrimmed(CType("Numero del parquimetro: ", String))
+                                Else
+                                    PrintThisTrimmed(CType("Meter Number: ", String))
+                                End If
+                            Else
+                                PrintThisTrimmed(CType(GetCharVal(401), String))
+                            End If
+                        End If
+                        p = p + PrintThisTrimmed(CType(GetCharVal(37), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Chalk" Then
+                        If GetCharVal(11) <> "" Then
+                            If GetCharVal(225) = "MEDFORD" Then
+                                PrintThisTrimmed(CType("FIRST CLOCK TIME: ", String))
+                            Else
+                                PrintThisTrimmed(CType("Stamp/Chalk Time: ", String))
+                            End If
+                        End If
+                        p = p + PrintThisTrimmed(CType(GetCharVal(11), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "LastFour" Then
+                        PrintThisTrimmed(CType("Last Four of VIN: ", String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(60), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolCode" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(18), String))
+                    End If
+
+                    'start PERSONAL INFORMATION AREA
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "DriversLic" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(284), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "FirstName" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(285), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "LastName" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(286), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Address1" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(287), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Address2" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(288), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrCity" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(289), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrState" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(290), String))
+                    End If
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrZip" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(291), String))
+                    End If
+
+                    'print Court No if fine is not 0.00
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Court" AndAlso GetCharVal(19) <> "0.00" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(15), String))
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "HCode39BarCode" Then
+
+                        If GetCharVal(225) = "LACROSSE" Then
+                            'prepend 512 to bar code string
+                            HorizontalCode39(CType("512" & GetCharVal(1), String))
+                        Else
+                            HorizontalCode39(CType(GetCharVal(1), String))
+                        End If
+
+                    End If
+
+                    'Officer's Signature
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Signature" Then
+                        If GetCharVal(81) = "REPRINT" Then
+                            PrintSignature("\dordalia\IOUReprint.jpg")
+                        Else
+                            PrintSignature(CType("\dordalia\Pictures\" + GetCharVal(1) + "-1.jpg", String))
+                        End If
+                    End If
+
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "HCode39Plate" Then
+
+                        If GetCharVal(225) = "TAMPA" Then
+                            If GetCharVal(3) = "NOPLATE" Then
+                                HorizontalCode39(CType("NOTAG", String))
+                            Else
+                                HorizontalCode39(CType(GetCharVal(3), String))
+                            End If
+                        Else
+                            HorizontalCode39(CType(GetCharVal(3), String))
+                        End If
+                    End If
+                End If 'end curline substring = "*" query
+
+                'begin printer commands
+
+                'If CurLine starts with ! , the rest of the line is the
+                'number of dots to feed the paper
+
+                If CurLine.Substring(0, 1) = "!" Then
+
+                    SetSerial.FeedPaperDots2(CInt(Val(CurLine.Substring(1, CurLine.Length - 1).Trim)))
+
+                End If
+
+                'An insert spaces command
+
+                If CurLine.Substring(0, 1) = CType("$", String) Then
+                    Dim x As String = ""
+
+                    x = x.PadRight(CInt(Val(CurLine.Substring(1, CurLine.Length - 1).Trim)), CType(" ", Char))
+                    p = CInt(Val(CurLine.Substring(1, CurLine.Length - 1).Trim))
+                    PrintThis(x)
+                    x = Nothing
+                End If
+
+                'Print text in the line - do not add a carriage return
+
+                If CurLine.Substring(0, 1) = CType(">", String) Then
+                    If GetCharVal(225) = "SBPD" Then
+                        If GetCharVal(59) = "1" Then
+                            PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
+                        ElseIf CurLine.Substring(1, CurLine.Length - 1).Trim = "REG EXPIRES" Then
+                            PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
+                        Else
+                            PrintThisTrimmed(CType(" ", String))
+                        End If
+                    Else
+                        If GetCharVal(225) = "ORLANDO" Then
+                            If GetCharVal(19) = "0.00" And (CurLine.Substring(1, CurLine.Length - 1).Trim = "$7.00 of each Fine supports" Or _
+                                CurLine.Substring(1, CurLine.Length - 1).Trim = "School Crossing Guards") Then
+                                'To remove first line of class 2 Schedule
+                                PrintThisTrimmed(CType(" ", String))
+                            Else
+                                PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
+                            End If
+                        Else
+                            PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
+                        End If
+                    End If
+                End If
+
+                'Pad with spaces up to the given column
+
+                If CurLine.Substring(0, 1) = CType("~", String) Then
+                    Dim TxtLen As Integer
+                    Dim x As String = ""
+                    TxtLen = 0
+                    TxtLen = CInt(Val(CurLine.Substring(1, CurLine.Length - 1).Trim))
+                    TxtLen = TxtLen - p
+                    If TxtLen < 1 Then
+                        TxtLen = 0
+                    Else
+                        x = x.PadRight(TxtLen, CType(" ", Char))
+                        PrintThis(x)
+                    End If
+                    p = CInt(Val(CurLine.Substring(1, CurLine.Length - 1).Trim))
+                End If
+
+                'Turn off the reverse for the receipt printer
+
+                If CurLine.Substring(0, 1) = "%" Then
+                    SetSerial.SetTheSerialBuffer("")
+                End If
+            End If 'end IsGoodFileOk = True Do Line Printing Stuff
+
+            If PrintCount = 2 Then
+                IsGoodFileOk = True
+                PrintCount = 0
+            End If
+
+            '    Do not print this layout line, until found line with the
+            '    start string
+
+            If CurLine.Trim = GetCharVal(102) Then
+                PrintCount = 2
+            End If
+
+            '    Stop printing this layout after the line with the end string
+
+            If PrintCount = 1 Then
+                IsGoodFileOk = False
+                PrintCount = 0
+            End If
+
+            '    Stop printing Ticket Layout until line with this string
+
+            If CurLine.Trim = GetCharVal(103) Then
+                PrintCount = 1
+            End If
+
+            k = k + 1
+
+        Loop Until CurLine.ToUpper = "ERROR" 'Until Found End of File
+    End Sub
+    Public Function PrintThis(ByVal WhatToPrint As String)
+
+        SetSerial.SetTheSerialBuffer(WhatToPrint)
+        Return WhatToPrint.Length
+
+    End Function
+    Public Function PrintThisTrimmed(ByVal WhatToPrint As String)
+        SetSerial.SetTheSerialBuffer(WhatToPrint.Trim)
+        Return WhatToPrint.Length
+    End Function
+    Sub PrintLongViolation(ByVal ViolationFile As String)
+
+        'Print Long Violation Description and Comments at Bottom
+        'of a Ticket, from file on Memory Card
+
+        '**********************************************************************************
+        'variables
+
+        'j <integer> record number, CurLine <string> current line in file
+        '**********************************************************************************
+
+        Dim j As Integer = 1
+        Dim CurLine As String = ""
+
+        If IO.File.Exists("\dordalia\" + ViolationFile) Then
+
+            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("A", String) + CType(Chr(0), String))
+            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType(" ", String) + CType(Chr(4), String))
+            SetSerial.SetTheSerialBuffer(CType(Chr(18), String) + CType("p", String) + CType(Chr(0), String))
+
+            Do
+
+                CurLine = SearchData.GetRecordNumberNoLength("\dordalia\" + ViolationFile, j)
+
+                'increment record (line) counter
+                j = j + 1
+                If CurLine.ToUpper <> "ERROR" Then
+                    If CurLine.ToUpper = "-" Then
+                        SetSerial.FeedPaperDots2(30)
+                    Else
+                        PrintThisTrimmed(CurLine)
+                        SetSerial.FeedPaperDots2(2)
+                    End If
+
+                End If
+
+            Loop Until CurLine.ToUpper = "ERROR"  'Reached End Of File  
+
+            SetSerial.SetTheSerialBuffer("")
+            SetSerial.FeedPaperDots2(40)
+        End If
+
+    End Sub
+End Module

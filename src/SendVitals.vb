@@ -1,0 +1,396 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.IO
+Imports System.Windows.Forms
+Imports Microsoft.VisualBasic
+Imports System.Runtime.InteropServices
+Imports System.Net.Sockets
+
+Module SendVitals
+
+
+    Public Sub UpdateVitals(ByVal WhereAt As String)
+
+
+        'Vitals Deactivated for AlleVik
+
+
+        If GetCharVal(225) = "ALLEVIK" Then Exit Sub
+
+        Dim VitalsString As String
+        Dim DordaliaFile As String
+        Dim SingleFileTrans As String
+        Dim FilesLoaded As Boolean
+        Dim T1 As Long
+
+
+        GetDateTime()
+
+
+        VitalsString = ""
+
+        VitalsString = VitalsString + GetCharVal(282)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + GetCharVal(333)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + GetCharVal(225)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + GetCharVal(48)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + GetCharVal(47)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + GetCharVal(334)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString & WhereAt
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + GetCharVal(43)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + GetCharVal(45)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + "UI:" + GetCharVal(281)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + "AI:" + GetCharVal(292)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + "S1:" + GetCharVal(293)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + "S2:" + GetCharVal(294)
+
+        VitalsString = VitalsString & "|"
+        VitalsString = VitalsString + "CI:" + GetCharVal(295)
+
+        VitalsString = VitalsString & "|"
+
+        DordaliaFile = ""
+
+        DordaliaFile = "\dordalia\VITALS" + GetCharVal(282) + ".R"
+
+        SingleFileTrans = ""
+        SingleFileTrans = "\dordalia\DORDALIA.J"
+
+        If File.Exists(DordaliaFile) Then
+            File.Delete(DordaliaFile)
+        End If
+
+        Using sw As StreamWriter = New StreamWriter(DordaliaFile)
+            sw.WriteLine(VitalsString)
+            sw.Flush()
+            sw.Close()
+        End Using
+
+
+        T1 = 0
+        FilesLoaded = False
+
+        'see if we can get to VITALS.ASP file on Primary Server
+
+        T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/vitals.asp")
+
+        'File found
+        If T1 = 8 Then
+            'Transfer Vitals file
+            FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(293) + "/VITALS/VITALS" + GetCharVal(282) + ".R")
+
+            'Transfer Single File Transaction (multipart)
+            FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(293) + "/VITALS/DORDALIA" + GetCharVal(282) + ".R")
+
+        Else
+
+            'Not Found, try Secondary Server
+            T1 = HTTPGetFileSize("http://" + GetCharVal(294) + "/Vitals/vitals.asp")
+
+            'Found it
+            If T1 = 8 Then
+                'Transfer Vitals File
+                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(294) + "/VITALS/VITALS" + GetCharVal(282) + ".R")
+
+                'Transfer Single File Transaction (multipart)
+                FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(293) + "/VITALS/DORDALIA" + GetCharVal(282) + ".R")
+            End If
+
+        End If
+
+        '*********************************
+        'if we just called it the refreshme form, don't call it again in here
+
+        If WhereAt <> "Attempting Refresh" And GetCharVal(156) <> "YES" Then
+
+            'see if we can get to Refresh file on Primary Server
+            T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/UPDATE" + GetCharVal(282) + ".R")
+
+            'File Found
+            'If refresh file found, transfer vitals file to primary server signalling the refesh PC
+            If T1 = 6 Then
+                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(293) + "/VITALS/UPDATE" + GetCharVal(282) + ".R")
+
+                If FilesLoaded Then
+                    RefreshForm = Nothing
+                    If RefreshForm Is Nothing Then
+                        RefreshForm = New FRefresh
+                        RefreshForm.Show()
+                    End If
+                End If
+            Else
+
+                'Not Found, try secondary server
+                T1 = HTTPGetFileSize("http://" + GetCharVal(294) + "/Vitals/UPDATE" + GetCharVal(282) + ".R")
+
+                'Refresh file found
+                'If refresh file found, transfer vitals file to secondary server
+                'Secondary will figure out if its the primary or secondary Refresh computer
+                If T1 = 6 Then
+                    FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(294) + "/VITALS/UPDATE" + GetCharVal(282) + ".R")
+
+                    If FilesLoaded Then
+                        RefreshForm = Nothing
+                        If RefreshForm Is Nothing Then
+                            RefreshForm = New FRefresh
+                            RefreshForm.Show()
+                        End If
+                    End If
+                End If
+            End If
+        End If
+        '*************************************
+
+        '*******************************************
+        'check whether a reboot is requested
+        If WhereAt <> "Attempting Refresh" And GetCharVal(156) <> "YES" Then
+
+            'see if we can get to reboot file on Primary Server
+            T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/REBOOT" + GetCharVal(282) + ".R")
+
+            'File found
+            'If boot file found, transfer vitals file to primary server signalling to reboot
+            If T1 = 6 Then
+                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(293) + "/VITALS/REBOOT" + GetCharVal(282) + ".R")
+
+                SoftReset()
+            Else
+
+                'Not Found, try secondary server
+                T1 = HTTPGetFileSize("http://" + GetCharVal(294) + "/Vitals/REBOOT" + GetCharVal(282) + ".R")
+
+                'Found it
+                'If boot file found, reboot
+                If T1 = 6 Then
+                    SoftReset()
+                End If
+
+            End If
+
+        End If
+        '**********************************************
+
+        '******************************************
+        'if we just called it the refreshme form, don't call it again in here
+
+        If WhereAt <> "Attempting Refresh" And GetCharVal(156) <> "YES" Then
+
+            'see if we can get to Refresh file on Primary Server
+            T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/CITEMAINT" + GetCharVal(282) + ".R")
+
+            'File Found
+            'If refresh file found, transfer vitals file to primary server signalling the refesh PC
+            If T1 > 20 Then
+
+                Dim END1 As Integer
+                Dim S1, S2 As String
+
+                'transfer to memory
+                If File.Exists("\dordalia\DORDALIA.TMP") Then
+                    File.Delete("\dordalia\DORDALIA.TMP")
+                End If
+
+                'write out the "response form the ADMINISTRATIVE Server.
+                DownloadFile("\dordalia\DORDALIA.TMP", "http://" + GetCharVal(293) + "/Vitals/CITEMAINT" + GetCharVal(282) + ".R")
+
+                'flag to note that this is the last file on vitals
+                END1 = 0
+
+                If File.Exists("\dordalia\DORDALIA.TMP") Then
+                    S2 = ""
+                    Dim objReader As StreamReader
+
+                    objReader = New StreamReader("\dordalia\DORDALIA.TMP")
+
+                    S2 = objReader.ReadLine()
+
+                    END1 = S2.Length
+                    objReader.Close()
+                End If
+
+                'set up file to transmit call back file to UIC
+                S1 = ""
+                S1 = "CITEMAINT" + GetCharVal(282) + ".R"
+
+                'write out to dordalia directory
+                Using sw As StreamWriter = New StreamWriter("\dordalia\" & S1)
+                    sw.WriteLine(282)
+                    sw.Flush()
+                    sw.Close()
+                End Using
+
+                'transfer file, call back file
+                FilesLoaded = UploadFile("\dordalia\" & S1, "http://" + GetCharVal(293) + "/VITALS/CITEMAINT" + GetCharVal(282) + ".R")
+
+                'delete call back file
+                If File.Exists("\dordalia\" & S1) Then
+                    File.Delete("\dordalia\" & S1)
+                End If
+
+                T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/CITEMAINT" + GetCharVal(282) + ".R")
+
+                'if end of file flag END1 is set to greater than 200 characters
+                'and we cannot find file on server (has been deleted) MUST BE LAST FILE ON VITALS
+                'copy to DORDALIA.J file and delete exisitng DORDALIA.J file
+
+                If END1 > 200 And T1 <= 6 Then
+                    If File.Exists("\dordalia\DORDALIA.OLD") Then
+                        File.Delete("\dordalia\DORDALIA.OLD")
+                    End If
+
+                    If File.Exists("\dordalia\DORDALIA.J") Then
+                        File.Copy("\dordalia\DORDALIA.J", "\dordalia\DORDALIA.OLD", True)
+
+                        If File.Exists("\dordalia\DORDALIA.OLD") Then
+                            File.Delete("\dordalia\DORDALIA.J")
+                        End If
+                    End If
+
+                    File.Copy("\dordalia\DORDALIA.TMP", "\dordalia\DORDALIA.J", True)
+
+                    If File.Exists("\dordalia\DORDALIA.J") Then
+                        File.Delete("\dordalia\DORDALIA.TMP")
+                    End If
+                End If
+
+
+            End If
+
+
+        End If
+        '*************************************
+
+    End Sub
+
+
+    Sub GetPhoneNumber()
+
+        Dim S1 As String
+        S1 = ""
+
+        Dim regK2 As Microsoft.Win32.RegistryKey
+        regK2 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("ControlPanel\PhoneExtendFunction\CDMA", True)
+
+        If Not Object.Equals(regK2, Nothing) Then
+            S1 = regK2.GetValue("SubcribeNum")
+        End If
+
+        If S1 <> Nothing Then
+            If S1.Length > 7 Then
+                StoreCharVal(333, S1)
+                Exit Sub
+            End If
+        End If
+
+        'try second location
+        regK2 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Inbox\Settings", True)
+
+        If Not Object.Equals(regK2, Nothing) Then
+            S1 = regK2.GetValue("SmsCallbackNumber")
+        End If
+
+        If S1 <> Nothing Then
+            If S1.Length > 7 Then
+                StoreCharVal(333, S1)
+                Exit Sub
+            End If
+        End If
+
+        'try third location
+        regK2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\HTC\PhoneInfo", True)
+
+        If Not Object.Equals(regK2, Nothing) Then
+            S1 = regK2.GetValue("PhoneNo")
+        End If
+
+        If S1 <> Nothing Then
+            If S1.Length > 7 Then
+                StoreCharVal(333, S1)
+                Exit Sub
+            End If
+        End If
+
+        'try 4th location if NULL (maybe 1st time unit turned on)
+
+        If S1 = Nothing Then
+            S1 = GetSimPhoneNumber()
+
+            StoreCharVal(333, S1)
+        Else
+            StoreCharVal(333, "UNKNOWN")
+        End If
+
+    End Sub
+
+
+    Sub GetPhoneModel()
+
+        Dim S1 As String
+        S1 = ""
+
+        Dim regK2 As Microsoft.Win32.RegistryKey
+        regK2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\ActiveSync", True)
+
+        If Not Object.Equals(regK2, Nothing) Then
+            S1 = regK2.GetValue("DeviceModel")
+        End If
+
+        If S1 = "" Then
+
+            regK2 = Nothing
+
+            regK2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Motorola\DWStartUP", True)
+
+            If Not Object.Equals(regK2, Nothing) Then
+
+                S1 = regK2.GetValue("DontLoadOnStartUp")
+
+                If S1 <> Nothing Then
+
+                    StoreCharVal(343, "MC65")
+
+                Else
+
+                    StoreCharVal(343, "UNKNOWN")
+
+                End If
+
+            Else
+
+                StoreCharVal(343, "UNKNOWN")
+
+
+            End If
+
+
+        Else
+            StoreCharVal(343, S1)
+        End If
+
+    End Sub
+
+End Module
