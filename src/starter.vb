@@ -78,6 +78,7 @@ Module starter
     Public HBoxPhotosForm As FHBoxPhotos
     Public HonorLotForm As FHonorLot
     Public IPAddressForm As FIPAddress
+    Public JallerioNumberForm As FJallerioNumber
     Public IOUPrintForm As FIOUPrint
     Public IOUUploadForm As FIOUUpload
     Public LAMTAPermitForm As FLAMTAPermit

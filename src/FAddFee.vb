@@ -1,0 +1,2 @@
+Public Class FAddFee
+End Class

@@ -1,0 +1,2 @@
+Public Class FAddrCity
+End Class

@@ -1,0 +1,2 @@
+Public Class FAddrState
+End Class

@@ -1,0 +1,2 @@
+Public Class FAddrZip
+End Class

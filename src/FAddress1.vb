@@ -1,0 +1,2 @@
+Public Class FAddress1
+End Class

@@ -1,0 +1,2 @@
+Public Class FAddress2
+End Class

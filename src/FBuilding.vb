@@ -1,0 +1,2 @@
+Public Class FBuilding
+End Class

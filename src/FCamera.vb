@@ -1,0 +1,2 @@
+Public Class FCamera
+End Class

@@ -1,0 +1,2 @@
+Public Class FCameraDL
+End Class

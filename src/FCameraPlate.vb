@@ -1,0 +1,2 @@
+Public Class FCameraPlate
+End Class

@@ -1,0 +1,2 @@
+Public Class FComment1
+End Class

@@ -1,0 +1,2 @@
+Public Class FComment2
+End Class

@@ -1,0 +1,2 @@
+Public Class FComment3
+End Class

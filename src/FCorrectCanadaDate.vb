@@ -1,0 +1,2 @@
+Public Class FCorrectCanadaDate
+End Class

@@ -1,0 +1,2 @@
+Public Class FCorrectDate
+End Class

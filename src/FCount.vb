@@ -1,0 +1,2 @@
+Public Class FCount
+End Class

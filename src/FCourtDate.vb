@@ -1,0 +1,2 @@
+Public Class FCourtDate
+End Class

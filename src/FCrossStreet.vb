@@ -1,0 +1,2 @@
+Public Class FCrossStreet
+End Class

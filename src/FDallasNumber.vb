@@ -1,0 +1,2 @@
+Public Class FDallasNumber
+End Class

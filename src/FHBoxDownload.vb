@@ -1,0 +1,2 @@
+Public Class FHBoxDownload
+End Class

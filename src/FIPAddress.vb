@@ -1,0 +1,2 @@
+Public Class FIPAddress
+End Class

@@ -1,0 +1,2 @@
+Public Class FJallerioNumber
+End Class

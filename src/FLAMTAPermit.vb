@@ -1,0 +1,2 @@
+Public Class FLAMTAPermit
+End Class

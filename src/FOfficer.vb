@@ -1,0 +1,2 @@
+Public Class FOfficer
+End Class

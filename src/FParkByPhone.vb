@@ -1,0 +1,2 @@
+Public Class FParkByPhone
+End Class

@@ -1,0 +1,2 @@
+Public Class FPassword
+End Class

@@ -1,0 +1,2 @@
+Public Class FPrintForm
+End Class

@@ -1,0 +1,2 @@
+Public Class FRefresh
+End Class

@@ -1,0 +1,2 @@
+Public Class FSelFunc
+End Class

@@ -1,0 +1,2 @@
+Public Class FShowDate
+End Class

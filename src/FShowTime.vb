@@ -1,0 +1,2 @@
+Public Class FShowTime
+End Class

@@ -1,0 +1,2 @@
+Public Class FSignature
+End Class

@@ -1,0 +1,2 @@
+Public Class FSticker
+End Class

@@ -1,0 +1,2 @@
+Public Class FSwipeDL
+End Class

@@ -1,0 +1,2 @@
+Public Class FTicketPrompt
+End Class

@@ -1,0 +1,2 @@
+Public Class FTimeDay
+End Class

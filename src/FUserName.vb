@@ -1,0 +1,2 @@
+Public Class FUserName
+End Class

@@ -1,0 +1,2 @@
+Public Class FVehicleHistory
+End Class

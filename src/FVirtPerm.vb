@@ -1,0 +1,2 @@
+Public Class FVirtPerm
+End Class

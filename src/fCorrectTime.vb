@@ -1,0 +1,2 @@
+Public Class fCorrectTime
+End Class
