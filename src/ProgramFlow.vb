@@ -194,6 +194,18 @@ Module ProgramFlow
                     YearForm = New FPlateYear
                     YearForm.Show()
                 End If
+            Case Is = "IPAddressForm"
+                IPAddressForm = Nothing
+                If IPAddressForm Is Nothing Then
+                    IPAddressForm = New FIPAddress
+                    IPAddressForm.Show()
+                End If
+            Case Is = "UserNameForm"
+                UserNameForm = Nothing
+                If UserNameForm Is Nothing Then
+                    UserNameForm = New FUserName
+                    UserNameForm.Show()
+                End If
             Case Is = "CourtForm"
             Case Is = "CrossStreetForm"
             Case Is = "EmailForm"
@@ -328,8 +340,15 @@ Module ProgramFlow
                         ChalkForm.Show()
                     End If
                 Case Is = "CollegeCodeForm"
+                Case Is = "DallasNumberForm"
+                    DallasNumberForm = Nothing
+                    If DallasNumberForm Is Nothing Then
+                        DallasNumberForm = New FDallasNumber
+                        DallasNumberForm.Show()
+                    End If
                 Case Is = "CommentForm"
-                    ' The comment screen is shown only when slot 56 is exactly 1.
+                    ' The comment screen is shown only when slot 56 is exactly 1; otherwise the
+                    ' flow goes on with the next record.
                     If GetCharVal(56) = "1" Then
                         CommentForm = Nothing
                         If CommentForm Is Nothing Then
@@ -337,6 +356,7 @@ Module ProgramFlow
                             CommentForm.Show()
                         End If
                     Else
+                        GetNextForm("")
                     End If
                 Case Is = "CustomDateForm"
                 Case Is = "CustomTimeForm"
