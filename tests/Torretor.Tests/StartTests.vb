@@ -1,0 +1,15 @@
+Public Class StartTests
+    <Fact>
+    Sub StartReadsCustomAndTheUnitNumberThenOpensPairing()
+        Device.Run(Sub()
+                       WriteDeviceFile("CUSTOM.A", "USTESTCITY", "UI127.0.0.1:8080", "SP4321")
+                       WriteDeviceFile("DORDALIA.J", "0042".PadRight(244))
+                       Dim start As New Form1
+                       start.Show()
+                       WaitFor(Of FUnitNumber)()
+                       Assert.Equal("TESTCITY", GetCharVal(225))
+                       Assert.Equal("127.0.0.1:8080", GetCharVal(281))
+                       Assert.Equal("0042", GetCharVal(282))
+                   End Sub)
+    End Sub
+End Class
