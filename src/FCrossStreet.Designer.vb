@@ -22,29 +22,54 @@ Partial Class FCrossStreet
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FCrossStreet))
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox
+        Me.Label1 = New System.Windows.Forms.Label
         Me.TextBox2 = New System.Windows.Forms.TextBox
+        Me.BtnRight = New System.Windows.Forms.Button
+        Me.BtnLeft = New System.Windows.Forms.Button
         Me.Label3 = New System.Windows.Forms.Label
         Me.Button1 = New System.Windows.Forms.Button
         Me.Button2 = New System.Windows.Forms.Button
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
         Me.SuspendLayout()
         '
-        'PictureBox1
+        'Label1
         '
-        Me.PictureBox1.Image = CType(resources.GetObject("PictureBox1.Image"), System.Drawing.Image)
-        Me.PictureBox1.Location = New System.Drawing.Point(2, 2)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(100, 29)
-        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        Me.Label1.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
+        Me.Label1.Location = New System.Drawing.Point(0, 105)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(232, 28)
+        Me.Label1.Text = " "
         '
         'TextBox2
         '
         Me.TextBox2.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
         Me.TextBox2.Location = New System.Drawing.Point(0, 70)
-        Me.TextBox2.MaxLength = 6
+        Me.TextBox2.MaxLength = 16
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(237, 29)
-        Me.TextBox2.TabIndex = 73
+        Me.TextBox2.Size = New System.Drawing.Size(234, 29)
+        Me.TextBox2.TabIndex = 50
+        '
+        'BtnRight
+        '
+        Me.BtnRight.BackColor = System.Drawing.SystemColors.Info
+        Me.BtnRight.Font = New System.Drawing.Font("Tahoma", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.BtnRight.Location = New System.Drawing.Point(54, 140)
+        Me.BtnRight.Name = "BtnRight"
+        Me.BtnRight.Size = New System.Drawing.Size(50, 26)
+        Me.BtnRight.TabIndex = 54
+        Me.BtnRight.TabStop = False
+        Me.BtnRight.Text = ">>>"
+        '
+        'BtnLeft
+        '
+        Me.BtnLeft.BackColor = System.Drawing.SystemColors.Info
+        Me.BtnLeft.Font = New System.Drawing.Font("Tahoma", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.BtnLeft.Location = New System.Drawing.Point(0, 140)
+        Me.BtnLeft.Name = "BtnLeft"
+        Me.BtnLeft.Size = New System.Drawing.Size(50, 26)
+        Me.BtnLeft.TabIndex = 53
+        Me.BtnLeft.TabStop = False
+        Me.BtnLeft.Text = "<<<"
         '
         'Label3
         '
@@ -52,15 +77,15 @@ Partial Class FCrossStreet
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Cross Street:"
         '
         'Button1
         '
         Me.Button1.BackColor = System.Drawing.SystemColors.Info
-        Me.Button1.Location = New System.Drawing.Point(167, 140)
+        Me.Button1.Location = New System.Drawing.Point(170, 140)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(67, 26)
-        Me.Button1.TabIndex = 76
+        Me.Button1.TabIndex = 52
         Me.Button1.TabStop = False
         Me.Button1.Text = "Enter"
         '
@@ -69,9 +94,16 @@ Partial Class FCrossStreet
         Me.Button2.Location = New System.Drawing.Point(170, 3)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(67, 26)
-        Me.Button2.TabIndex = 74
+        Me.Button2.TabIndex = 51
         Me.Button2.TabStop = False
         Me.Button2.Text = " ESC"
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.Image = CType(resources.GetObject("PictureBox1.Image"), System.Drawing.Image)
+        Me.PictureBox1.Location = New System.Drawing.Point(2, 2)
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.Size = New System.Drawing.Size(100, 29)
         '
         'FCrossStreet
         '
@@ -80,7 +112,10 @@ Partial Class FCrossStreet
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.BtnRight)
+        Me.Controls.Add(Me.BtnLeft)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)
@@ -90,10 +125,12 @@ Partial Class FCrossStreet
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents BtnRight As System.Windows.Forms.Button
+    Friend WithEvents BtnLeft As System.Windows.Forms.Button
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
-
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
 End Class

@@ -22,20 +22,12 @@ Partial Class FJallerioNumber
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FJallerioNumber))
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox
         Me.TextBox2 = New System.Windows.Forms.TextBox
         Me.Label3 = New System.Windows.Forms.Label
         Me.Button1 = New System.Windows.Forms.Button
         Me.Button2 = New System.Windows.Forms.Button
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
         Me.SuspendLayout()
-        '
-        'PictureBox1
-        '
-        Me.PictureBox1.Image = CType(resources.GetObject("PictureBox1.Image"), System.Drawing.Image)
-        Me.PictureBox1.Location = New System.Drawing.Point(2, 2)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(100, 29)
-        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         '
         'TextBox2
         '
@@ -43,8 +35,8 @@ Partial Class FJallerioNumber
         Me.TextBox2.Location = New System.Drawing.Point(0, 70)
         Me.TextBox2.MaxLength = 6
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(237, 29)
-        Me.TextBox2.TabIndex = 73
+        Me.TextBox2.Size = New System.Drawing.Size(148, 29)
+        Me.TextBox2.TabIndex = 62
         '
         'Label3
         '
@@ -52,7 +44,7 @@ Partial Class FJallerioNumber
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Street Number:"
         '
         'Button1
         '
@@ -60,7 +52,7 @@ Partial Class FJallerioNumber
         Me.Button1.Location = New System.Drawing.Point(167, 140)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(67, 26)
-        Me.Button1.TabIndex = 76
+        Me.Button1.TabIndex = 65
         Me.Button1.TabStop = False
         Me.Button1.Text = "Enter"
         '
@@ -69,9 +61,17 @@ Partial Class FJallerioNumber
         Me.Button2.Location = New System.Drawing.Point(170, 3)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(67, 26)
-        Me.Button2.TabIndex = 74
+        Me.Button2.TabIndex = 63
         Me.Button2.TabStop = False
         Me.Button2.Text = " ESC"
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.Image = CType(resources.GetObject("PictureBox1.Image"), System.Drawing.Image)
+        Me.PictureBox1.Location = New System.Drawing.Point(2, 2)
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.Size = New System.Drawing.Size(100, 29)
+        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         '
         'FJallerioNumber
         '
@@ -90,10 +90,9 @@ Partial Class FJallerioNumber
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
-
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
 End Class

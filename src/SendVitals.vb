@@ -117,7 +117,7 @@ Module SendVitals
                 FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(294) + "/VITALS/VITALS" + GetCharVal(282) + ".R")
 
                 'Transfer Single File Transaction (multipart)
-                FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(293) + "/VITALS/DORDALIA" + GetCharVal(282) + ".R")
+                FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(294) + "/VITALS/DORDALIA" + GetCharVal(282) + ".R")
             End If
 
         End If
@@ -238,7 +238,7 @@ Module SendVitals
 
                 'write out to dordalia directory
                 Using sw As StreamWriter = New StreamWriter("\dordalia\" & S1)
-                    sw.WriteLine(282)
+                    sw.WriteLine(GetCharVal(282))
                     sw.Flush()
                     sw.Close()
                 End Using
