@@ -1,0 +1,4 @@
+NNORTH     
+SSOUTH     
+EEAST      
+WWEST      

@@ -1,0 +1,7 @@
+AZARIZONA         
+CACALIFORNIA      
+FLFLORIDA         
+NMNEW MEXICO      
+NYNEW YORK        
+OKOKLAHOMA        
+TXTEXAS           
