@@ -158,7 +158,7 @@ Public Class FPrintPics
         If Directory.Exists("\dordalia\pictures") Then
             If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-1.jpg") Then
                 Dim strPath As String = "\dordalia\pictures\" + GetCharVal(1) + "-1.jpg"
-                Dim imTest As Bitmap = New Bitmap(strPath)
+                Dim imTest As Bitmap = New Bitmap(strPath.Replace("\", "/"))
                 FirstPicture.Image = imTest
                 IsPicture1 = True
             Else
@@ -166,7 +166,7 @@ Public Class FPrintPics
             End If
             If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-2.jpg") Then
                 Dim strPath As String = "\dordalia\pictures\" + GetCharVal(1) + "-2.jpg"
-                Dim imTest As Bitmap = New Bitmap(strPath)
+                Dim imTest As Bitmap = New Bitmap(strPath.Replace("\", "/"))
                 SecondPicture.Image = imTest
                 IsPicture2 = True
             Else
@@ -174,7 +174,7 @@ Public Class FPrintPics
             End If
             If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-3.jpg") Then
                 Dim strPath As String = "\dordalia\pictures\" + GetCharVal(1) + "-3.jpg"
-                Dim imTest As Bitmap = New Bitmap(strPath)
+                Dim imTest As Bitmap = New Bitmap(strPath.Replace("\", "/"))
                 ThirdPicture.Image = imTest
                 IsPicture3 = True
             Else

@@ -23,7 +23,7 @@ Module PrintPicture
         Dim ptr As IntPtr
         Dim rect As Rectangle
         Dim rgbValues() As Byte
-        bmp = New Bitmap(PictureName)
+        bmp = New Bitmap(PictureName.Replace("\", "/"))
         If WorkingStorage.GetCharVal(340) <> "" Then
             starter.SerialPortDelay = Val(WorkingStorage.GetCharVal(340))
         Else
@@ -698,7 +698,7 @@ Module PrintPicture
         Dim ptr As IntPtr
         Dim rect As Rectangle
         Dim rgbValues() As Byte
-        bmp = New Bitmap(PictureName)
+        bmp = New Bitmap(PictureName.Replace("\", "/"))
         starter.SerialPortDelay = 10
         Dim bmpWidth As Integer = 144
         Dim bmpHeight = 40

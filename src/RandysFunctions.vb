@@ -201,9 +201,9 @@ Module RandysFunctions
         Declare Function RandyReturnNumberOfDevices Lib "BtStkIf.dll" Alias "ReturnNumberOfDevices" (ByVal DLLPointer As IntPtr) As Integer 'ULONG  STDCALL ReturnNumberOfDevices(HANDLE BtPointer);
         Declare Function RandyReturnDeviceInfo Lib "BtStkIf.dll" Alias "ReturnDeviceInfo" (ByVal DLLPointer As IntPtr, ByVal DLLIndex As Integer, ByVal DLLBtAddr() As Byte, ByVal DLLBtName As StringBuilder, ByVal DLLBtService As StringBuilder) As Integer  '/**/BOOL STDCALL ReturnDeviceInfo(HANDLE BtPointer,ULONG Index, BYTE *BtAddr, PBYTE BtName, PBYTE BtService);
         Declare Function RandyReadDLLVersion Lib "BtStkIf.dll" Alias "ReadDLLVersion" (ByVal DLLPointer As IntPtr) As Integer '/**/int STDCALL ReadDLLVersion(HANDLE BtPointer);
-        Declare Function RandyConnectSerialFromAddr Lib "BtStkIf.dll" Alias "ConnectSerialFromAddr" (ByVal DLLPointer As IntPtr, ByVal DLLAddress() As Byte, ByRef DLLServiceName As String, ByRef DLLindex As Integer) As Integer '/**/BOOL STDCALL ConnectSerialFromAddr(HANDLE BtPointer,unsigned char *Address,PBYTE Service,unsigned long *SerialIndex);
+        Declare Function RandyConnectSerialFromAddr Lib "BtStkIf.dll" Alias "ConnectSerialFromAddr" (ByVal DLLPointer As IntPtr, ByVal DLLAddress() As Byte, ByVal DLLServiceName As String, ByRef DLLindex As Integer) As Integer '/**/BOOL STDCALL ConnectSerialFromAddr(HANDLE BtPointer,unsigned char *Address,PBYTE Service,unsigned long *SerialIndex);
         Declare Function RandyReturnDeviceConnectedStatus Lib "BtStkIf.dll" Alias "ReturnDeviceConnectedStatus" (ByVal DLLPointer As IntPtr, ByVal DLLIndex As Integer, ByVal DLLPortString As StringBuilder) As Boolean 'BOOL STDCALL ReturnDeviceConnectedStatus(HANDLE BtPointer,ULONG Index,PBYTE PortString);
-        Declare Function RandyProgramPairingPin Lib "BtStkIf.dll" Alias "ProgramPairingPin" (ByVal DLLPointer As IntPtr, ByVal DLLIndex As Integer, ByRef DLLPin As String) As Integer   '/**/BOOL STDCALL ProgramPairingPin(HANDLE BtPointer,unsigned long InIndex,PBYTE Pin);
+        Declare Function RandyProgramPairingPin Lib "BtStkIf.dll" Alias "ProgramPairingPin" (ByVal DLLPointer As IntPtr, ByVal DLLIndex As Integer, ByVal DLLPin As String) As Integer   '/**/BOOL STDCALL ProgramPairingPin(HANDLE BtPointer,unsigned long InIndex,PBYTE Pin);
 
 
         ''' <summary>

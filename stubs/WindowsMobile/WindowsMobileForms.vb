@@ -25,7 +25,10 @@ Namespace Microsoft.WindowsMobile.Forms
                     g.Clear(Color.Gray)
                     g.DrawString(DateTime.Now.ToString("HH:mm:ss"), SystemFonts.DefaultFont, Brushes.White, 2, 16)
                 End Using
-                picture.Save(FileName, ImageFormat.Jpeg)
+                ' Through a stream, so the device path's backslashes are mapped as for every file.
+                Using output As New FileStream(FileName, FileMode.Create)
+                    picture.Save(output, ImageFormat.Jpeg)
+                End Using
             End Using
             Return DialogResult.OK
         End Function

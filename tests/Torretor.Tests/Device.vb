@@ -22,6 +22,7 @@ Module Device
     ''' </summary>
     Sub Run(ByVal body As Action)
         If UiThread Is Nothing Then
+            Torretor.My.MyApplication.UseDeviceLineEnds()
             UiThread = New Thread(AddressOf Loop_)
             UiThread.IsBackground = True
             UiThread.SetApartmentState(ApartmentState.STA)
