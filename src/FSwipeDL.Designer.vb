@@ -27,6 +27,7 @@ Partial Class FSwipeDL
         Me.Label3 = New System.Windows.Forms.Label
         Me.Button1 = New System.Windows.Forms.Button
         Me.Button2 = New System.Windows.Forms.Button
+        Me.Timer1 = New System.Windows.Forms.Timer
         Me.SuspendLayout()
         '
         'PictureBox1
@@ -41,8 +42,8 @@ Partial Class FSwipeDL
         '
         Me.TextBox2.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
         Me.TextBox2.Location = New System.Drawing.Point(0, 70)
-        Me.TextBox2.MaxLength = 6
         Me.TextBox2.Name = "TextBox2"
+        Me.TextBox2.ReadOnly = True
         Me.TextBox2.Size = New System.Drawing.Size(237, 29)
         Me.TextBox2.TabIndex = 73
         '
@@ -52,7 +53,7 @@ Partial Class FSwipeDL
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Swipe Drivers License"
         '
         'Button1
         '
@@ -72,6 +73,11 @@ Partial Class FSwipeDL
         Me.Button2.TabIndex = 74
         Me.Button2.TabStop = False
         Me.Button2.Text = " ESC"
+        '
+        'Timer1
+        '
+        Me.Timer1.Enabled = True
+        Me.Timer1.Interval = 10
         '
         'FSwipeDL
         '
@@ -95,5 +101,6 @@ Partial Class FSwipeDL
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
 
 End Class
