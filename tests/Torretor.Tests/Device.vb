@@ -130,9 +130,9 @@ Module Device
     End Function
 
     ''' <summary>Every message box text raised since the test began, in order.</summary>
-    ReadOnly Messages As New List(Of String)
+    Friend ReadOnly Messages As New List(Of String)
     ''' <summary>Buttons to press on the coming message boxes, in order (OK when none is left).</summary>
-    ReadOnly Answers As New Queue(Of DialogResult)
+    Friend ReadOnly Answers As New Queue(Of DialogResult)
     Private WithEvents Watcher As System.Windows.Forms.Timer
 
     ''' <summary>
