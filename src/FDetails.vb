@@ -112,7 +112,7 @@ Public Class FDetails
             ' While GetBootList reports a hit and z is at most 10, each Enter moves z on and the
             ' form stays, so z runs from 2 to 11. Any other result resets z to 2 and leaves the
             ' form.
-            If CBool(BootRoutines.GetBootList(PrintBoot, 1, z)) = 1 And z <= 10 Then
+            If BootRoutines.GetBootList(PrintBoot, 1, z) = 1 And z <= 10 Then
                 z = z + 1
             Else
                 z = 2

@@ -4,7 +4,7 @@ Partial Class FLAMTAPermit
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
-    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
@@ -41,10 +41,10 @@ Partial Class FLAMTAPermit
         '
         Me.TextBox2.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
         Me.TextBox2.Location = New System.Drawing.Point(0, 70)
-        Me.TextBox2.MaxLength = 6
+        Me.TextBox2.MaxLength = 16
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(237, 29)
-        Me.TextBox2.TabIndex = 73
+        Me.TextBox2.Size = New System.Drawing.Size(234, 29)
+        Me.TextBox2.TabIndex = 67
         '
         'Label3
         '
@@ -52,7 +52,7 @@ Partial Class FLAMTAPermit
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Permit:"
         '
         'Button1
         '
@@ -60,16 +60,16 @@ Partial Class FLAMTAPermit
         Me.Button1.Location = New System.Drawing.Point(167, 140)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(67, 26)
-        Me.Button1.TabIndex = 76
-        Me.Button1.TabStop = False
+        Me.Button1.TabIndex = 70
         Me.Button1.Text = "Enter"
         '
         'Button2
         '
+        Me.Button2.ForeColor = System.Drawing.Color.Black
         Me.Button2.Location = New System.Drawing.Point(170, 3)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(67, 26)
-        Me.Button2.TabIndex = 74
+        Me.Button2.TabIndex = 68
         Me.Button2.TabStop = False
         Me.Button2.Text = " ESC"
         '
@@ -95,5 +95,4 @@ Partial Class FLAMTAPermit
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
-
 End Class

@@ -1,2 +1,60 @@
 Public Class FTimeDay
+    Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        Button2.Left = Me.Width - Button2.Width - 5
+        Button1.Left = Me.Width - Button1.Width - 5
+        If Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation <> _
+            Microsoft.WindowsCE.Forms.ScreenOrientation.Angle0 Then
+            SIPToggle.HideKeyboard()
+        End If
+        Refresh()
+    End Sub
+    Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
+        Select Case KCode
+            Case 13
+                TrapKey = True
+                Button1_Click(sender, e) '"ok"
+            Case Else
+                TrapKey = False
+        End Select
+    End Function
+    Private Sub Textbox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
+        e.Handled = TrapKey(Asc(e.KeyChar), sender, e)
+    End Sub
+
+    Private Sub FTimeDay_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        If GetCharVal(252) = "SPANISH" Then
+            Label3.Text = "Fecha:"
+            Label4.Text = "Hora:"
+            Label5.Text = "Día:"
+        End If
+        GetDate.GetDateTime()
+        Label1.Text = GetCharVal(43)
+        ' Slot 260 = "YES" shows the am/pm form of the time.
+        If GetCharVal(260) = "YES" Then
+            Label2.Text = GetCharVal(165)
+        Else
+            Label2.Text = GetCharVal(45)
+        End If
+        Label6.Text = GetCharVal(125)
+        TextBox1.Focus()
+    End Sub
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        SelFuncForm = Nothing
+        If SelFuncForm Is Nothing Then
+            SelFuncForm = New FSelFunc
+            SelFuncForm.Show()
+            Me.Dispose()
+        End If
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Button1.Visible = False
+        Refresh()
+        SelFuncForm = Nothing
+        If SelFuncForm Is Nothing Then
+            SelFuncForm = New FSelFunc
+            SelFuncForm.Show()
+            Me.Dispose()
+        End If
+    End Sub
 End Class
