@@ -8,3 +8,4 @@ export MONO_IOMAP=all
 export LD_LIBRARY_PATH=$REPO/stubs/device/build${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
 # Preloaded into the program: the pty line shim and the device folder's file-name stand-in.
 SERIALLINE="$REPO/stubs/device/build/libserialline.so $REPO/stubs/device/build/libdevicefs.so"
+export FONTCONFIG_FILE=$REPO/stubs/fonts.conf
