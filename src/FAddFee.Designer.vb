@@ -52,7 +52,7 @@ Partial Class FAddFee
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Fee:"
         '
         'Button1
         '

@@ -13,7 +13,6 @@ Partial Class FCamera
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
-    Private mainMenu1 As System.Windows.Forms.MainMenu
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -23,9 +22,9 @@ Partial Class FCamera
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FCamera))
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
-        Me.TextBox2 = New System.Windows.Forms.TextBox
+        Me.BTNYes = New System.Windows.Forms.Button
         Me.Label3 = New System.Windows.Forms.Label
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.BtnNo = New System.Windows.Forms.Button
         Me.Button2 = New System.Windows.Forms.Button
         Me.SuspendLayout()
         '
@@ -37,14 +36,14 @@ Partial Class FCamera
         Me.PictureBox1.Size = New System.Drawing.Size(100, 29)
         Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         '
-        'TextBox2
+        'BTNYes
         '
-        Me.TextBox2.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.TextBox2.Location = New System.Drawing.Point(0, 70)
-        Me.TextBox2.MaxLength = 6
-        Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(237, 29)
-        Me.TextBox2.TabIndex = 73
+        Me.BTNYes.BackColor = System.Drawing.SystemColors.Info
+        Me.BTNYes.Location = New System.Drawing.Point(97, 140)
+        Me.BTNYes.Name = "BTNYes"
+        Me.BTNYes.Size = New System.Drawing.Size(67, 26)
+        Me.BTNYes.TabIndex = 70
+        Me.BTNYes.Text = "YES"
         '
         'Label3
         '
@@ -52,24 +51,23 @@ Partial Class FCamera
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Take a Picture?"
         '
-        'Button1
+        'BtnNo
         '
-        Me.Button1.BackColor = System.Drawing.SystemColors.Info
-        Me.Button1.Location = New System.Drawing.Point(167, 140)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(67, 26)
-        Me.Button1.TabIndex = 76
-        Me.Button1.TabStop = False
-        Me.Button1.Text = "Enter"
+        Me.BtnNo.BackColor = System.Drawing.SystemColors.Info
+        Me.BtnNo.Location = New System.Drawing.Point(170, 140)
+        Me.BtnNo.Name = "BtnNo"
+        Me.BtnNo.Size = New System.Drawing.Size(67, 26)
+        Me.BtnNo.TabIndex = 69
+        Me.BtnNo.Text = "NO"
         '
         'Button2
         '
         Me.Button2.Location = New System.Drawing.Point(170, 3)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(67, 26)
-        Me.Button2.TabIndex = 74
+        Me.Button2.TabIndex = 68
         Me.Button2.TabStop = False
         Me.Button2.Text = " ESC"
         '
@@ -80,9 +78,9 @@ Partial Class FCamera
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.PictureBox1)
-        Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.BTNYes)
         Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.BtnNo)
         Me.Controls.Add(Me.Button2)
         Me.Menu = Me.mainMenu1
         Me.Name = "FCamera"
@@ -90,10 +88,10 @@ Partial Class FCamera
         Me.ResumeLayout(False)
 
     End Sub
+    Private mainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents BTNYes As System.Windows.Forms.Button
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents BtnNo As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
-
 End Class

@@ -22,12 +22,24 @@ Partial Class FComment
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FComment))
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
+        Me.Label1 = New System.Windows.Forms.Label
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
-        Me.TextBox2 = New System.Windows.Forms.TextBox
+        Me.BTNYes = New System.Windows.Forms.Button
         Me.Label3 = New System.Windows.Forms.Label
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.BtnNo = New System.Windows.Forms.Button
         Me.Button2 = New System.Windows.Forms.Button
+        Me.TextBox1 = New System.Windows.Forms.TextBox
         Me.SuspendLayout()
+        '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.Label1.ForeColor = System.Drawing.SystemColors.ActiveBorder
+        Me.Label1.Location = New System.Drawing.Point(1, 105)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(234, 22)
+        Me.Label1.Text = "Press Y or N on the keypad"
+        Me.Label1.Visible = False
         '
         'PictureBox1
         '
@@ -37,14 +49,15 @@ Partial Class FComment
         Me.PictureBox1.Size = New System.Drawing.Size(100, 29)
         Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         '
-        'TextBox2
+        'BTNYes
         '
-        Me.TextBox2.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.TextBox2.Location = New System.Drawing.Point(0, 70)
-        Me.TextBox2.MaxLength = 6
-        Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(237, 29)
-        Me.TextBox2.TabIndex = 73
+        Me.BTNYes.BackColor = System.Drawing.SystemColors.Info
+        Me.BTNYes.Location = New System.Drawing.Point(97, 140)
+        Me.BTNYes.Name = "BTNYes"
+        Me.BTNYes.Size = New System.Drawing.Size(67, 26)
+        Me.BTNYes.TabIndex = 69
+        Me.BTNYes.TabStop = False
+        Me.BTNYes.Text = "YES"
         '
         'Label3
         '
@@ -52,26 +65,34 @@ Partial Class FComment
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Comment?"
         '
-        'Button1
+        'BtnNo
         '
-        Me.Button1.BackColor = System.Drawing.SystemColors.Info
-        Me.Button1.Location = New System.Drawing.Point(167, 140)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(67, 26)
-        Me.Button1.TabIndex = 76
-        Me.Button1.TabStop = False
-        Me.Button1.Text = "Enter"
+        Me.BtnNo.BackColor = System.Drawing.SystemColors.Info
+        Me.BtnNo.Location = New System.Drawing.Point(170, 140)
+        Me.BtnNo.Name = "BtnNo"
+        Me.BtnNo.Size = New System.Drawing.Size(67, 26)
+        Me.BtnNo.TabIndex = 71
+        Me.BtnNo.TabStop = False
+        Me.BtnNo.Text = "NO"
         '
         'Button2
         '
         Me.Button2.Location = New System.Drawing.Point(170, 3)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(67, 26)
-        Me.Button2.TabIndex = 74
+        Me.Button2.TabIndex = 73
         Me.Button2.TabStop = False
         Me.Button2.Text = " ESC"
+        '
+        'TextBox1
+        '
+        Me.TextBox1.Location = New System.Drawing.Point(48, 41)
+        Me.TextBox1.Name = "TextBox1"
+        Me.TextBox1.Size = New System.Drawing.Size(26, 21)
+        Me.TextBox1.TabIndex = 74
+        Me.TextBox1.Text = "TextBox1"
         '
         'FComment
         '
@@ -79,21 +100,25 @@ Partial Class FComment
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(240, 268)
+        Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.PictureBox1)
-        Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.BTNYes)
         Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.BtnNo)
         Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.TextBox1)
         Me.Menu = Me.mainMenu1
         Me.Name = "FComment"
         Me.Text = "FComment"
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
-    Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
 
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents BTNYes As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents BtnNo As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
 End Class

@@ -1,2 +1,53 @@
+''' <summary>
+''' Comment line 1, stored in slot 23 (*Comment1, addi CO1).
+''' </summary>
 Public Class FComment1
+    Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        Button2.Left = Me.Width - Button2.Width - 5
+        Button1.Left = Me.Width - Button1.Width - 5
+        If Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation <> _
+            Microsoft.WindowsCE.Forms.ScreenOrientation.Angle0 Then
+            SIPToggle.HideKeyboard()
+        End If
+        Refresh()
+    End Sub
+    Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
+        Select Case KCode
+            Case 13
+                TrapKey = True
+                Button1_Click(sender, e)
+            Case Else
+                TrapKey = False
+        End Select
+    End Function
+    Private Sub Textbox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
+        e.Handled = TrapKey(Asc(e.KeyChar), sender, e)
+    End Sub
+
+    Private Sub FComment1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        If GetCharVal(252) = "SPANISH" Then
+            Label3.Text = "COMENTARIO 1:"
+        End If
+        TextBox2.Focus()
+    End Sub
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        SelFuncForm = Nothing
+        If SelFuncForm Is Nothing Then
+            SelFuncForm = New FSelFunc
+            SelFuncForm.Show()
+            Me.Dispose()
+        End If
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Button1.Visible = False
+        Refresh()
+        StoreCharVal(23, TextBox2.Text.ToUpper)
+        Comment2Form = Nothing
+        If Comment2Form Is Nothing Then
+            Comment2Form = New FComment2
+            Comment2Form.Show()
+        End If
+        Me.Dispose()
+    End Sub
 End Class

@@ -41,7 +41,7 @@ Partial Class FComment3
         '
         Me.TextBox2.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
         Me.TextBox2.Location = New System.Drawing.Point(0, 70)
-        Me.TextBox2.MaxLength = 6
+        Me.TextBox2.MaxLength = 30
         Me.TextBox2.Name = "TextBox2"
         Me.TextBox2.Size = New System.Drawing.Size(237, 29)
         Me.TextBox2.TabIndex = 73
@@ -52,7 +52,7 @@ Partial Class FComment3
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Comment 3:"
         '
         'Button1
         '

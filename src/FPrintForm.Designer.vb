@@ -23,10 +23,10 @@ Partial Class FPrintForm
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FPrintForm))
         Me.mainMenu1 = New System.Windows.Forms.MainMenu
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
-        Me.TextBox2 = New System.Windows.Forms.TextBox
         Me.Label3 = New System.Windows.Forms.Label
-        Me.Button1 = New System.Windows.Forms.Button
-        Me.Button2 = New System.Windows.Forms.Button
+        Me.BTNYes = New System.Windows.Forms.Button
+        Me.BtnNo = New System.Windows.Forms.Button
+        Me.Timer1 = New System.Windows.Forms.Timer
         Me.SuspendLayout()
         '
         'PictureBox1
@@ -37,41 +37,40 @@ Partial Class FPrintForm
         Me.PictureBox1.Size = New System.Drawing.Size(100, 29)
         Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         '
-        'TextBox2
-        '
-        Me.TextBox2.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.TextBox2.Location = New System.Drawing.Point(0, 70)
-        Me.TextBox2.MaxLength = 6
-        Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(237, 29)
-        Me.TextBox2.TabIndex = 73
-        '
         'Label3
         '
         Me.Label3.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
         Me.Label3.Location = New System.Drawing.Point(0, 40)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(234, 22)
-        Me.Label3.Text = "Badge Number:"
+        Me.Label3.Text = "Printing Ticket"
         '
-        'Button1
+        'BTNYes
         '
-        Me.Button1.BackColor = System.Drawing.SystemColors.Info
-        Me.Button1.Location = New System.Drawing.Point(167, 140)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(67, 26)
-        Me.Button1.TabIndex = 76
-        Me.Button1.TabStop = False
-        Me.Button1.Text = "Enter"
+        Me.BTNYes.BackColor = System.Drawing.SystemColors.Info
+        Me.BTNYes.Location = New System.Drawing.Point(97, 140)
+        Me.BTNYes.Name = "BTNYes"
+        Me.BTNYes.Size = New System.Drawing.Size(67, 26)
+        Me.BTNYes.TabIndex = 69
+        Me.BTNYes.TabStop = False
+        Me.BTNYes.Text = "YES"
+        Me.BTNYes.Visible = False
         '
-        'Button2
+        'BtnNo
         '
-        Me.Button2.Location = New System.Drawing.Point(170, 3)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(67, 26)
-        Me.Button2.TabIndex = 74
-        Me.Button2.TabStop = False
-        Me.Button2.Text = " ESC"
+        Me.BtnNo.BackColor = System.Drawing.SystemColors.Info
+        Me.BtnNo.Location = New System.Drawing.Point(170, 140)
+        Me.BtnNo.Name = "BtnNo"
+        Me.BtnNo.Size = New System.Drawing.Size(67, 26)
+        Me.BtnNo.TabIndex = 71
+        Me.BtnNo.TabStop = False
+        Me.BtnNo.Text = "NO"
+        Me.BtnNo.Visible = False
+        '
+        'Timer1
+        '
+        Me.Timer1.Enabled = True
+        Me.Timer1.Interval = 10
         '
         'FPrintForm
         '
@@ -80,10 +79,9 @@ Partial Class FPrintForm
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.PictureBox1)
-        Me.Controls.Add(Me.TextBox2)
         Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.Button1)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.BTNYes)
+        Me.Controls.Add(Me.BtnNo)
         Me.Menu = Me.mainMenu1
         Me.Name = "FPrintForm"
         Me.Text = "FPrintForm"
@@ -91,9 +89,8 @@ Partial Class FPrintForm
 
     End Sub
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-
+    Friend WithEvents BTNYes As System.Windows.Forms.Button
+    Friend WithEvents BtnNo As System.Windows.Forms.Button
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
 End Class
