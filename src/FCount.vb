@@ -29,7 +29,12 @@ Public Class FCount
             ' COUNTD: citations issued from this book, next number less starting number.
             Dim DordaliaData As Torretor.sDordaliaJ
             DordaliaData.WholeLine = SearchData.GetRecordNumber("\dordalia\DORDALIA.J", 1, 247)
-            count = Val(DordaliaData.NextCiteNum) - Val(DordaliaData.StartingCiteNum)
+            ' With the "7  " check-digit scheme the last of the 8 characters is the check digit.
+            If DordaliaData.WholeLine.Substring(43, 3) = "7  " Then
+                count = Val(DordaliaData.NextCiteNum.Substring(0, 7)) - Val(DordaliaData.StartingCiteNum.Substring(0, 7))
+            Else
+                count = Val(DordaliaData.NextCiteNum) - Val(DordaliaData.StartingCiteNum)
+            End If
             If GetCharVal(252) = "SPANISH" Then
                 Label3.Text = "Boletos emitidos:"
             Else

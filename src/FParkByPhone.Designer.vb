@@ -33,9 +33,9 @@ Partial Class FParkByPhone
         'Label1
         '
         Me.Label1.Font = New System.Drawing.Font("Tahoma", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.Label1.Location = New System.Drawing.Point(3, 110)
+        Me.Label1.Location = New System.Drawing.Point(3, 172)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(234, 22)
+        Me.Label1.Size = New System.Drawing.Size(234, 66)
         '
         'PictureBox1
         '
