@@ -11,6 +11,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
+            UseDeviceLineEnds()
             Me.MainForm = Global.Torretor.Form1
         End Sub
     End Class

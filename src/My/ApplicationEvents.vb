@@ -4,12 +4,11 @@ Namespace My
         ''' The device's files end their lines in CR LF, as Windows CE writes them, and their fixed
         ''' records count both bytes. Mono on Linux would end WriteLine with LF alone.
         ''' </summary>
-        Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
-            UseDeviceLineEnds()
-        End Sub
-
         Friend Shared Sub UseDeviceLineEnds()
-            GetType(Environment).GetField("nl", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, vbCrLf)
+            Dim hidden As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
+            GetType(Environment).GetField("nl", hidden).SetValue(Nothing, vbCrLf)
+            ' Writers take their line end from this copy, made when the first one was created.
+            GetType(IO.TextWriter).GetField("s_coreNewLine", hidden).SetValue(Nothing, vbCrLf.ToCharArray())
         End Sub
     End Class
 End Namespace

@@ -74,3 +74,22 @@ Partial Class FViolate
         End Try
     End Sub
 End Class
+
+' On the handheld a screen's hidden entry box still takes the keys typed on the screen; under
+' Mono a hidden box can't take the focus. These boxes are shown above the top edge of the screen,
+' so they take the keys as on the handheld and are still not seen.
+Partial Class FRates
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        TextBox2.Top = -TextBox2.Height - 10
+        TextBox2.Visible = True
+        MyBase.OnLoad(e)
+    End Sub
+End Class
+
+Partial Class FHonorCash
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        TextBox1.Top = -TextBox1.Height - 10
+        TextBox1.Visible = True
+        MyBase.OnLoad(e)
+    End Sub
+End Class
