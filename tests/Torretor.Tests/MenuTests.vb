@@ -126,7 +126,7 @@ Public Class MenuTests
                            Dim menu As FSelFunc = StartAtMenu()
                            Assert.Equal("1234", GetCharVal(239))
                            Pick(menu, "REFRESH LISTS")
-                           WaitFor(Of FRefresh)()
+                           Assert.Single(Application.OpenForms.OfType(Of FRefresh)())
                            WaitFor(Of FSelFunc)()
                            Assert.Equal("|TXNEWBOOT  1", DeviceLines("allboot.a").Last)
                            Assert.Equal("4321", GetCharVal(239))
