@@ -1,8 +1,9 @@
 #!/bin/bash
 # Starts the stand-ins in the run folder: builds the handheld's native libraries, lays the device
-# folder, starts the agency server (nginx on 127.0.0.1:8080), the printer ports COM8 and COM7
-# (every byte printed lands in printer.out) and the card reader's port COM5 (one swipe line each
-# time it is opened). Their process ids go to stubs.pids; stubs/down.sh stops them.
+# folder when there is none yet, starts the agency server (nginx on 127.0.0.1:8080), the printer
+# ports COM8 and COM7 (every byte printed lands in printer.out) and the card reader's port COM5
+# (one swipe line each time it is opened). Their process ids go to stubs.pids; stubs/down.sh
+# stops them.
 set -e
 . "$(dirname "$0")/env.sh"
 bash "$REPO/stubs/down.sh"
@@ -10,7 +11,7 @@ bash "$REPO/stubs/device/build.sh"
 mkdir -p "$TORRETOR_RUN"
 cd "$TORRETOR_RUN"
 cp "$REPO/stubs/device/devices.txt" devices.txt
-bash "$REPO/stubs/device/lay-device.sh"
+bash "$REPO/stubs/device/lay-device.sh" --keep
 
 # The server: a fresh copy of www, with the files RefreshFile downloads taken from dordalia/
 # (under the names the program asks for) and the officers' message files (<badge>.A).

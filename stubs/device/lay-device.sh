@@ -1,5 +1,6 @@
 #!/bin/bash
-# Lays the handheld's device folder afresh (tests call it to reset): the run folder's dordalia/,
+# Lays the handheld's device folder afresh (tests call it to reset; the start, with --keep, only
+# when there is none yet, as the handheld's storage lasts): the run folder's dordalia/,
 # a copy of the repo's dordalia/ data, reached as /dordalia and /DORDALIA; /windows holding the
 # Widcomm stack's BtStkIf.dll, an empty placeholder (the program only checks that it is there);
 # and an empty state/ for the handheld stand-ins (clock, keyboard, radio, soft reset).
@@ -10,8 +11,11 @@ set -e
 repo=$(cd "$(dirname "$0")/../.." && pwd)
 run=${TORRETOR_RUN:-$repo/run}
 mkdir -p "$run"
-rm -rf "$run/dordalia" "$run/state" "$run/windows"
-cp -r "$repo/dordalia" "$run/dordalia"
+rm -rf "$run/state" "$run/windows"
+if [ "$1" != --keep ] || [ ! -d "$run/dordalia" ]; then
+    rm -rf "$run/dordalia"
+    cp -r "$repo/dordalia" "$run/dordalia"
+fi
 mkdir -p "$run/dordalia/pictures" "$run/dordalia/WHBox" "$run/state" "$run/windows"
 : > "$run/windows/BtStkIf.dll"
 for link in /dordalia /DORDALIA; do
