@@ -138,6 +138,12 @@ Public Class FSelFunc
             Case ParkingIOUMenu
                 ClearIOUVariables()
                 GetDateTime()
+                If GetCharVal(260) = "YES" Then
+                    StoreCharVal(219, GetCharVal(165))
+                Else
+                    StoreCharVal(219, GetCharVal(45))
+                End If
+                StoreCharVal(220, GetCharVal(46))
                 StoreLongVal(16, 0)
                 GetNextIOUForm()
                 Me.Dispose()

@@ -79,6 +79,7 @@ Public Class IouTests
         Device.Run(Sub()
                        Dim menu As FSelFunc = StartAtMenu()
                        Dim mark As Integer = Printed().Length
+                       Dim started As String = Date.Now.ToString("HHmm")
                        FromStubNumber(ToStubNumber(menu, "ABC123"), "555", True)
                        Dim cite As String = GetCharVal(283)
                        Assert.Equal("110", GetCharVal(18))
@@ -88,7 +89,10 @@ Public Class IouTests
                        Assert.Contains("PLATE: ABC123", paper)
                        Assert.Contains("STUB NO: 555", paper)
                        Assert.Contains(SignatureMark, paper)
-                       Assert.Contains("ABC123", File.ReadAllText(Directory.GetFiles(Server(), "TICK*").Single()))
+                       Dim record As String = File.ReadAllText(Directory.GetFiles(Server(), "TICK*").Single())
+                       Assert.Contains("ABC123", record)
+                       ' The IOU is saved with the time it was written, in columns 35-38.
+                       Assert.Contains(record.Substring(35, 4), {started, Date.Now.ToString("HHmm")})
                        Assert.Equal(Swipe & vbCrLf, File.ReadAllText(Server("DL-" & cite & "-ABC123-TX.r")))
                        For Each n As String In {"-1.jpg", "-2.jpg", "-3.jpg"}
                            Assert.True(File.Exists(Server("pictures/" & cite & n)), n)
