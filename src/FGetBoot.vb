@@ -141,7 +141,7 @@ Public Class FGetBoot
             End If
 
             ' The chalk file named after values 282 and 218 alone is skipped and kept. Every other
-            ' CHAL* file is sent under the shared CHAL suffix name.
+            ' CHAL* file is sent under its own name.
             strRsqHeader = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
 
             For Each fname As String In System.IO.Directory.GetFiles("\dordalia", "CHAL*")
@@ -149,7 +149,7 @@ Public Class FGetBoot
 
                 strFileName = "\dordalia\" & strFileFound
                 If (strFileFound <> strRsqHeader) Then
-                    blnReturn = HTTPFileTransfer.UploadFileBinary(strFileName, "http://" & starter.CurrentIpAddress.Trim & "/DemoTickets/CHAL" & strWork.ToUpper & ".R")
+                    blnReturn = HTTPFileTransfer.UploadFileBinary(strFileName, "http://" & starter.CurrentIpAddress.Trim & "/DemoTickets/" & strFileFound)
                     If (blnReturn = True) Then
                         System.IO.File.Delete("\dordalia\" & strFileFound)
                     End If

@@ -125,14 +125,14 @@ Public Class FIOUUpload
             End If
 
             ' The CHAL file named from the current slots 282 and 218 is skipped. Every other CHAL
-            ' file is uploaded.
+            ' file is uploaded under its own name.
             FileName = "CHAL" + GetCharVal(282) + "_" + GetCharVal(218) + ".R"
             Dim arrayFiles As String() = Directory.GetFiles("\dordalia", "CHAL*")
             For Each MyFile In arrayFiles
                 MyFilePat = System.IO.Path.GetFileName(MyFile)
                 If MyFilePat <> FileName Then
                     Dim UploadSourceFilef As String = "\dordalia\" & MyFilePat
-                    Dim UploadDestUrlff As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/CHAL" & ReportFielName.ToUpper & ".R"
+                    Dim UploadDestUrlff As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/" & MyFilePat
                     Syncd = HTTPFileTransfer.UploadFileBinary(UploadSourceFilef, UploadDestUrlff)
                     If Syncd = True Then
                         File.Delete("\dordalia\" & MyFilePat)

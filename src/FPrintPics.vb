@@ -273,7 +273,7 @@ Public Class FPrintPics
                 Next
             End If
             ' The CHAL file named from the current 282 and 218 values stays on the device. Every
-            ' other CHAL file is sent under the same server name, CHAL plus the qualifier plus .R.
+            ' other CHAL file is sent under its own name.
             chalname = "CHAL" + GetCharVal(282) + "_" + GetCharVal(218) + ".R"
             Dim temp() As String = System.IO.Directory.GetFiles("\dordalia", "CHAL*")
             For Each s2 As String In temp
@@ -281,7 +281,7 @@ Public Class FPrintPics
                 If fname <> chalname Then
                     XferResult = HTTPFileTransfer.UploadFileBinary("\dordalia\" + fname, "http://" + _
                                                                   starter.CurrentIpAddress.Trim + _
-                                                                   "/DemoTickets/CHAL" + TimeQualier.ToUpper + ".R")
+                                                                   "/DemoTickets/" + fname)
                     If XferResult Then
                         System.IO.File.Delete("\dordalia\" + fname)
                     End If

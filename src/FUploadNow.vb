@@ -149,9 +149,8 @@ Public Class FUploadNow
             For Each filePath In Directory.GetFiles("\dordalia", "CHAL*")
                 fileName = Path.GetFileName(filePath)
                 If fileName <> strcurrentChallange Then
-                    ' Every other CHAL file is sent to the same remote name, CHAL plus ConName, so
-                    ' several of them land on one URL.
-                    uploaded = HTTPFileTransfer.UploadFileBinary("\dordalia\" + fileName, "http://" + CurrentIpAddress.Trim + "/DemoTickets/CHAL" + ConName.ToUpper + ".R") 'upload files
+                    ' Every other CHAL file is sent under its own name.
+                    uploaded = HTTPFileTransfer.UploadFileBinary("\dordalia\" + fileName, "http://" + CurrentIpAddress.Trim + "/DemoTickets/" + fileName) 'upload files
                     If uploaded Then
                         File.Delete("\dordalia\" + fileName)
                     End If

@@ -180,8 +180,9 @@ Public Class TicketTests
                        Assert.Contains(ticket, onServer("TICK0001_*.R"))
                        Assert.Empty(DeviceLines("ticket.r").Concat(DeviceLines("addi.r")).Concat(Directory.GetFiles("/dordalia/pictures", "*.jpg")))
 
-                       ' End of day: every file of the day goes up except today's chalks.
-                       Dim files() As String = {"ticket.r", "addi.r", "void.r", "hitt.r", "chec.r", "pict.r", "CHAL0001_010125.R", "DL0001_1.r"}
+                       ' End of day: every file of the day goes up except today's chalks; older chalk files go
+                       ' up under their own names.
+                       Dim files() As String = {"ticket.r", "addi.r", "void.r", "hitt.r", "chec.r", "pict.r", "CHAL0001_010125.R", "CHAL0001_010225.R", "DL0001_1.r"}
                        For Each name As String In files
                            WriteDeviceFile(name, name & " LINE")
                        Next
