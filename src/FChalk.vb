@@ -67,11 +67,11 @@ Public Class FChalk
 
         Me.Button1.Visible = False
         Me.Refresh()
-        ' The time is stored as HHMM with no colon, e.g. "07" and "30" give "0730". The load code
-        ' reads it back as two 2-character halves.
-        WorkingStorage.StoreCharVal(12, starter.ChalkForm.TextBox1.Text & starter.ChalkForm.TextBox2.Text) ' store chalk time
-        WorkingStorage.StoreCharVal(107, starter.ChalkForm.TextBox1.Text & starter.ChalkForm.TextBox2.Text) ' Save the actual Chalk Time for auditing
-        WorkingStorage.StoreCharVal(11, starter.ChalkForm.TextBox1.Text & ":" & starter.ChalkForm.TextBox2.Text) 'display chalk time
+        ' The time is stored as HHMM with no colon, each box as two digits, e.g. "7" and "30" give
+        ' "0730". The load code reads it back as two 2-character halves.
+        WorkingStorage.StoreCharVal(12, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) ' store chalk time
+        WorkingStorage.StoreCharVal(107, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) ' Save the actual Chalk Time for auditing
+        WorkingStorage.StoreCharVal(11, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & ":" & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) 'display chalk time
 
         ' When slot 57 is "1", the sticker screen comes next instead of the normal flow.
         If WorkingStorage.GetCharVal(57) = "1" Then

@@ -86,6 +86,10 @@ Public Class ChalkTests
                        Enter(stem.TextBox1, "3", stem.Button1)
                        Dim chalk As FChalk = WaitFor(Of FChalk)()
                        Assert.Equal("09:15", chalk.TextBox1.Text & ":" & chalk.TextBox2.Text)
+                       ' A one-digit hour and a blank minute are kept as two digits each.
+                       chalk.TextBox1.Text = "7"
+                       Enter(chalk.TextBox2, "", chalk.Button1)
+                       Assert.Equal({"0700", "07:00"}, {GetCharVal(12), GetCharVal(11)})
                    End Sub)
     End Sub
 
