@@ -217,7 +217,7 @@ Public Class FHBoxMain
             HBoxMainDesc = FindRecordLine(TextBox2.Text.ToUpper, TextBox2.Text.Length, "honorlot.a")
             ' A record shorter than 16 characters counts as NOT FOUND.
             If HBoxMainDesc.Length >= 16 Then
-                Label1.Text = HBoxMainDesc.Substring(5, 20)
+                Label1.Text = Mid(HBoxMainDesc, 6, 20)
                 NumberOfPasses = HowManyPasses("\dordalia\WHBox\" + Mid(HBoxMainDesc, 1, 5).Trim + "_" + GetCharVal(218) + ".HON")
                 Label2.Text = "Checks: " & NumberOfPasses.ToString
 
@@ -238,7 +238,7 @@ Public Class FHBoxMain
 
     Private Sub ShowData()
         If HBoxMainDesc.Length >= 16 Then
-            Label1.Text = HBoxMainDesc.Substring(5, 20)
+            Label1.Text = Mid(HBoxMainDesc, 6, 20)
             ' Setting TextBox2.Text raises TextChanged, which looks the lot up again and recounts
             ' its passes.
             TextBox2.Text = HBoxMainDesc.Substring(0, 5)

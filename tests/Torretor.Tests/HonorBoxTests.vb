@@ -141,6 +141,14 @@ Public Class HonorBoxTests
     End Sub
 
     <Fact>
+    Sub ALotRecordWithAShortNameIsShown()
+        Device.Run(Sub()
+                       WriteDeviceFile("honorlot.a", "LOT3 BACK ALLEY LOT")
+                       Assert.Equal("BACK ALLEY LOT", OpenHonorBox().Label1.Text)
+                   End Sub)
+    End Sub
+
+    <Fact>
     Sub HowManyPassesCountsStampedPassesAndCallsAnotherDayFull()
         Device.Run(Sub()
                        SetCustom("WH", "NO")
