@@ -127,6 +127,12 @@ Public Class FPrintPics
             SaveTicket.SavePicTFile(GetCharVal(1) + "-3.jpg")
             PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(1) + "-3.jpg")
         End If
+        ' The photos are printed: the screen lets go of their pictures, so that the upload can
+        ' delete the files.
+        For Each box As PictureBox In New PictureBox() {FirstPicture, SecondPicture, ThirdPicture}
+            If box.Image IsNot Nothing Then box.Image.Dispose()
+            box.Image = Nothing
+        Next
         ' Uploading starts only after all printing is done, and only when char value 328 is
         ' "UPLOAD".
         If GetCharVal(328) = "UPLOAD" Then
