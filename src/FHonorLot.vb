@@ -127,8 +127,8 @@ Public Class FHonorLot
             Button2.Visible = False
             Refresh()
 
-            ' Clearing the "DONE" mark means the next load resumes at space 14 instead of the
-            ' first space.
+            ' The "DONE" mark is cleared; FHBoxMain sets it again when the next check begins, so
+            ' that check starts at the first space.
             StoreCharVal(156, "NO")
 
             StampEndTime()
