@@ -36,6 +36,7 @@ Public Class FHonorCash
                 SelFuncForm = New FSelFunc
                 SelFuncForm.Show()
                 Me.Dispose()
+                Exit Sub
             End If
         End If
         If GetLotNumber() = False Then
@@ -199,7 +200,7 @@ Public Class FHonorCash
         If Label4.Text.Length = 2 Or Label4.Text.Length = 3 Then
             Label4.Text = "$" + (CDbl(Val(MoneyVal) / 100)).ToString + ".00"
         End If
-        If Label4.Text.Length = 4 And Mid(Label4.Text, 3, 1) = "." Then
+        If Mid(Label4.Text, Label4.Text.Length - 1, 1) = "." Then
             Label4.Text = "$" + (CDbl(Val(MoneyVal) / 100)).ToString + "0"
         End If
         Button3.Visible = False
