@@ -72,9 +72,9 @@ Public Class FRates
         Dim ms As Integer = 0
         Dim ps As String = 0
         Dim r As String = ""
-        ' Pads to at least five characters: "  1.25" becomes "01.25", while "123.45" stays six
-        ' characters long.
-        ps = TextBox2.Text.Trim.PadLeft(5, "0")
+        ' Pads to at least five characters: "  1.25" becomes "01.25" and "   . 5" becomes "00.05",
+        ' while "123.45" stays six characters long.
+        ps = TextBox2.Text.Trim.Replace(" ", "0").PadLeft(5, "0")
         ' The empty mask and an all-zero entry both give 0, so a zero price is never stored or
         ' written.
         If Val(TextBox2.Text) > 0 Then
