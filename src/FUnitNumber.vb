@@ -83,6 +83,8 @@ Public Class FUnitNumber
         Else
             Label3.Text = "Failed. Try Again?"
             Button1.Visible = True
+            Button3.Visible = WorkingStorage.GetCharVal(354) <> ""
+            Button4.Visible = Button3.Visible
             Me.Refresh()
         End If
     End Sub
