@@ -45,6 +45,7 @@ Public Class FHBoxPhotos
         If Not Directory.Exists("\dordalia\pictures\whbox") Then Directory.CreateDirectory("\dordalia\pictures\whbox")
         dlg.InitialDirectory = "\dordalia\pictures\whbox"
         dlg.ShowDialog()
+        dlg.Dispose()
         ' After the fifth picture YES is hidden and NO becomes Next, so no sixth file can be
         ' taken.
         If PictureCount < 5 Then
