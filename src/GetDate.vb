@@ -161,45 +161,42 @@ Module GetDate
     End Sub
 
     ''' <summary>
-    ''' Takes a local hour (0 to 23) and minute (0 to 59) and shifts the hour into the UTC value
-    ''' that GetSystemTime and SetSystemTime use. Negative inputs make CUShort throw
-    ''' OverflowException.
+    ''' Takes a local hour (0 to 23) and minute (0 to 59) on the clock's local date and writes them
+    ''' as the UTC date and time that GetSystemTime and SetSystemTime use.
     ''' </summary>
     Public Sub SetTheTime(ByVal iHour As Integer, ByVal iMinute As Integer)
 
         Dim SysTime As New GetDate.SYSTEMTIME
         GetSystemTime(SysTime)
 
-        ' VB Mod keeps the sign of the dividend, so the offset needs the fix-up below. With UTC 2
-        ' and local 20, (2 - 20) Mod 24 is -18, which becomes 6.
-        Dim hourDifference As Integer = (SysTime.wHour - Now.Hour) Mod 24
-        If hourDifference < 0 Then
-            hourDifference += 24
-        End If
+        ' The local date and time are turned into UTC whole, so a local hour on the other side of
+        ' UTC midnight moves the UTC day too: local 20:00 six hours behind UTC is 2:00 UTC of the
+        ' next day.
+        Dim UtcTime As Date = New Date(SysTime.wYear, SysTime.wMonth, SysTime.wDay, SysTime.wHour, SysTime.wMinute, SysTime.wSecond, DateTimeKind.Utc).ToLocalTime.Date.AddHours(iHour).AddMinutes(iMinute).ToUniversalTime
+        SysTime.wYear = CUShort(UtcTime.Year)
+        SysTime.wMonth = CUShort(UtcTime.Month)
+        SysTime.wDay = CUShort(UtcTime.Day)
+        SysTime.wHour = CUShort(UtcTime.Hour)
 
-        ' With offset 6, a requested local 20 gives 26, and this wraps to 2 below. A single
-        ' subtraction is enough because 23 + 23 is under 48.
-        SysTime.wHour = CUShort(iHour + hourDifference)
-        If SysTime.wHour >= 24 Then
-            SysTime.wHour = CUShort(SysTime.wHour - 24)
-        End If
-
-        SysTime.wMinute = CUShort(iMinute)
+        SysTime.wMinute = CUShort(UtcTime.Minute)
 
         SetSystemTime(SysTime)
     End Sub
 
     ''' <summary>
-    ''' Only month, day and year are replaced. The time of day read by GetSystemTime is written back
-    ''' unchanged.
+    ''' Takes a local month, day and year. The time of day read by GetSystemTime is written back
+    ''' unchanged, with the UTC date that the given local date has at the local time now.
     ''' </summary>
     Public Sub SetTheDate(ByVal iMonth As Integer, ByVal iDay As Integer, ByVal iYear As Integer)
 
         Dim SysTime As New GetDate.SYSTEMTIME
         GetSystemTime(SysTime)
-        SysTime.wMonth = CUShort(iMonth)
-        SysTime.wDay = CUShort(iDay)
-        SysTime.wYear = CUShort(iYear)
+        ' Where the local date and the UTC date differ now, the UTC date written differs from the
+        ' local date given in the same way.
+        Dim UtcTime As Date = New Date(iYear, iMonth, iDay).Add(New Date(SysTime.wYear, SysTime.wMonth, SysTime.wDay, SysTime.wHour, SysTime.wMinute, SysTime.wSecond, DateTimeKind.Utc).ToLocalTime.TimeOfDay).ToUniversalTime
+        SysTime.wMonth = CUShort(UtcTime.Month)
+        SysTime.wDay = CUShort(UtcTime.Day)
+        SysTime.wYear = CUShort(UtcTime.Year)
         SetSystemTime(SysTime)
     End Sub
 End Module

@@ -163,6 +163,41 @@ Public Class SetupTests
         WaitFor(Of FSelFunc)()
     End Sub
 
+    ''' <summary>
+    ''' Before 11:00 UTC the clock runs 12 hours behind UTC, from then on 14 hours ahead: either way
+    ''' the local date is not the UTC date, and the hour set lies across UTC midnight from the hour now.
+    ''' </summary>
+    <Fact>
+    Sub TheCorrectedDateAndTimeAreLocalWhereUtcIsOnAnotherDay()
+        Dim west As Boolean = Date.UtcNow.Hour < 11
+        Dim zone As String = Environment.GetEnvironmentVariable("TZ")
+        Environment.SetEnvironmentVariable("TZ", If(west, "Etc/GMT+12", "Etc/GMT-14"))
+        TimeZoneInfo.ClearCachedData()
+        Try
+            Device.Run(Sub()
+                           WriteDeviceFile("offorder.a", "ShowDateForm", "ShowTimeForm", "MainForm")
+                           LogInWith("1234")
+                           WaitFor(Of FShowDate)().Button3.PerformClick()
+                           Dim fix As FCorrectDate = WaitFor(Of FCorrectDate)()
+                           fix.TextBox2.Text = "15"
+                           fix.TextBox3.Text = "2031"
+                           Enter(fix.TextBox1, "07", fix.Button1)
+                           WaitFor(Of FShowDate)().Button1.PerformClick()
+                           WaitFor(Of FShowTime)().Button3.PerformClick()
+                           Dim clock As fCorrectTime = WaitFor(Of fCorrectTime)()
+                           clock.TextBox2.Text = "30"
+                           Enter(clock.TextBox1, If(west, "6", "18"), clock.Button1)
+                           Dim utc As New GetDate.SYSTEMTIME
+                           GetDate.GetSystemTime(utc)
+                           Dim local As Date = New Date(utc.wYear, utc.wMonth, utc.wDay, utc.wHour, utc.wMinute, 0, DateTimeKind.Utc).ToLocalTime()
+                           Assert.Equal(If(west, "07/15/2031 06", "07/15/2031 18"), local.ToString("MM/dd/yyyy HH", CultureInfo.InvariantCulture))
+                       End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("TZ", zone)
+            TimeZoneInfo.ClearCachedData()
+        End Try
+    End Sub
+
     <Fact>
     Sub CanadaDateIsCorrectedYearFirst()
         Device.Run(Sub()
