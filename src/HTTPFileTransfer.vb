@@ -1,6 +1,6 @@
 Module HTTPFileTransfer
     ''' <summary>
-    ''' Sends a text file line by line with HTTP PUT. Returns False if the file is missing, the PUT
+    ''' Sends a text file's bytes with HTTP PUT. Returns False if the file is missing, the PUT
     ''' throws a WebException, or the server size differs from the local file length.
     ''' </summary>
     Function UploadFile(ByVal localFile As String, ByVal uploadUrl As String)
@@ -45,16 +45,9 @@ Module HTTPFileTransfer
 
         tmp = ""
 
-        ' An empty string equals vbNullString in VB comparisons, so blank lines are not sent.
-        ' Every line that is sent ends with CRLF from WriteLine.
-        Do
-            tmp = reader.ReadLine()
-            If tmp <> vbNullString Then
-
-                sw.WriteLine(tmp)
-
-            End If
-        Loop Until tmp Is Nothing
+        ' The file's bytes go as they are, blank lines and line ends included, so the size on the
+        ' server is the local length.
+        reader.BaseStream.CopyTo(reqstream)
 
         reader.Close()
 

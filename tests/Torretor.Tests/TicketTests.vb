@@ -201,6 +201,20 @@ Public Class TicketTests
     End Sub
 
     <Fact>
+    Sub AVoidFileWithABlankLineAndABareLineFeedGoesUpAsItIs()
+        Device.Run(Sub()
+                       Dim voids As String = "10000001 VOID" & vbCrLf & vbCrLf & "10000002 VOID" & vbLf
+                       File.WriteAllText("/dordalia/void.r", voids)
+                       LogIn()
+                       Pick("END OF DAY UPLOAD")
+                       Walk("FUploadNow:Button2")
+                       WaitFor(Of FSelFunc)()
+                       Assert.False(File.Exists("/dordalia/void.r"))
+                       Assert.Contains(voids, Directory.GetFiles(Path.Combine(RunFolder(), "www", "DemoTickets"), "VOID*").Select(Function(f) File.ReadAllText(f)))
+                   End Sub)
+    End Sub
+
+    <Fact>
     Sub TheLayoutPrintsBySectionOrWholeAtTheEndAndASecondTicketFollows()
         Device.Run(Sub()
                        WriteDeviceFile("ticorder.a", "PlateForm", "*VEHICLE", "ViolateForm", "CommentForm", "PrintForm")
