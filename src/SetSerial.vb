@@ -74,7 +74,7 @@ Module SetSerial
 
                 'maybe if we wait a moment we can open up without the locking error
                 Thread.Sleep(60)
-                OpenPortDynamic(PortNum)
+                Return OpenPortDynamic(PortNum)
             Else
                 Return 1
             End If
@@ -158,7 +158,7 @@ Module SetSerial
 
                 'maybe if we wait a moment we can open up without the locking error
                 Thread.Sleep(60)
-                OpenPortNew(PairTypeFileName)
+                Return OpenPortNew(PairTypeFileName)
             Else
                 ' The exception text is shown only when slot 225 holds this value. Otherwise the
                 ' failure is reported only by returning 1.

@@ -149,6 +149,24 @@ Public Class TicketTests
     End Sub
 
     <Fact>
+    Sub APrinterPortThatWillNotOpenKeepsTheTicketAtTheConnection()
+        Device.Run(Sub()
+                       LogIn()
+                       Pick("ISSUE TICKET")
+                       Dim printerOn As FPrinterOn = WaitFor(Of FPrinterOn)()
+                       Dim port As String = Path.Combine(RunFolder(), "COM8")
+                       File.Move(port, port & ".off")
+                       Try
+                           printerOn.Button2.PerformClick()
+                       Finally
+                           File.Move(port & ".off", port)
+                       End Try
+                       Assert.Equal("Connection Failed, Please Reset the Printer", printerOn.Label3.Text)
+                       Assert.False(printerOn.IsDisposed)
+                   End Sub)
+    End Sub
+
+    <Fact>
     Sub ReprintPrintsTheLastSavedTicketAgain()
         Device.Run(Sub()
                        WriteDeviceFile("ticorder.a", "PlateForm", "*VEHICLE", "ViolateForm", "PrintForm")
