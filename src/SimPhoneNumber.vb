@@ -6,13 +6,13 @@ Module SimPhoneNumber
     End Function
 
     ''' <summary>
-    ''' Returns the SIM number without its first character. Returns "UNKNOWN" when the call throws
-    ''' or gives a nonzero status.
+    ''' Returns the SIM number without its first character. Returns "UNKNOWN" when the call throws,
+    ''' gives a nonzero status or no number.
     ''' </summary>
     Public Function GetSimPhoneNumber()
-        ' The 512 bytes receive the address structure filled by SmsGetPhoneNumber, and they are
-        ' freed on every path before returning.
-        Dim ppAddress As IntPtr = Marshal.AllocHGlobal(512)
+        ' The 516 bytes receive the address structure filled by SmsGetPhoneNumber (a 4-byte type and
+        ' 256 UTF-16 characters), and they are freed on every path before returning.
+        Dim ppAddress As IntPtr = Marshal.AllocHGlobal(516)
         Dim rc As IntPtr = IntPtr.Zero
         Dim number As String
         Try
@@ -31,6 +31,7 @@ Module SimPhoneNumber
         Dim start As Integer = Marshal.SizeOf(GetType(Integer)) + ppAddress.ToInt32()
         number = Marshal.PtrToStringUni(New IntPtr(start))
         Marshal.FreeHGlobal(ppAddress)
+        If number = "" Then Return "UNKNOWN"
         number = number.Substring(1) 'remove the leading +
 
         ppAddress = Nothing : rc = Nothing
