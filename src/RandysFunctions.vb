@@ -23,6 +23,10 @@ Module RandysFunctions
         Dim bInqBusy As Boolean
 
         'Fire up the Widcomm stack  ***STEP 1****
+        If starter.WidCommPort <> Nothing Then
+            ' WidCommStart overwrites starter.WidCommPort, so an open handle is stopped first.
+            WidcommCloseConnection()
+        End If
         Dim w As New WidCommDll
         If w.WidCommStart = False Then
             Return False
@@ -129,6 +133,7 @@ Module RandysFunctions
             WorkingStorage.StoreCharVal(356, AddressStr)
         Else
             MsgBox("No Bluetooth Device discovered yet.")
+            w.WidCommStop()
             Return "ERROR"
         End If
 
@@ -138,6 +143,7 @@ Module RandysFunctions
         iCount = w.WidCommConnectSerialFromAddr()
         ' Any nonzero result counts as failure, including 125 when the native call throws.
         If iCount > 0 Then
+            w.WidCommStop()
             w = Nothing
             Return sReturnValue
         End If
@@ -211,7 +217,7 @@ Module RandysFunctions
         ''' out.
         ''' </summary>
         Public addr(255) As Byte
-        Public SomeIndex As Integer = 0                         'Will hold connection index
+        Public Shared SomeIndex As Integer = 0                  'Will hold connection index
         Private oEncoder As New System.Text.ASCIIEncoding
         Private oEnc As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
 
@@ -320,9 +326,9 @@ Module RandysFunctions
             Dim iReturnValue As Integer = 125    'Set to an arbtirary error number to start
             Dim sService As String = "SPP"
             Try
-                ' SomeIndex receives the connection index by reference. The status and pairing pin
-                ' calls read it from the same instance, so they must run on the object that made
-                ' the connection.
+                ' SomeIndex receives the connection index by reference. Like the handle it is kept
+                ' for every instance, so the status and pairing pin calls of a later instance read
+                ' the same connection.
                 iReturnValue = RandyConnectSerialFromAddr(starter.WidCommPort, SmallAddr, sService, SomeIndex)
             Catch
             End Try
