@@ -16,18 +16,19 @@ Module MemoryCard
 
         If Directory.Exists("\dordalia\WHBox\") Then
             If File.Exists(cFileName) Then
-                Dim fs As New FileStream(cFileName, FileMode.Open, FileAccess.Write, FileShare.Write)
-                fs.Seek(StartPos, SeekOrigin.Begin)
+                Using fs As New FileStream(cFileName, FileMode.Open, FileAccess.Write, FileShare.Write)
+                    fs.Seek(StartPos, SeekOrigin.Begin)
 
-                value = cLineBuffer.ToCharArray
+                    value = cLineBuffer.ToCharArray
 
-                For Each element In value
+                    For Each element In value
 
-                    fs.WriteByte(Asc(element))
+                        fs.WriteByte(Asc(element))
 
-                Next
+                    Next
 
-                fs.Close()
+                    fs.Close()
+                End Using
                 WriteDone = True
             Else
                 WriteDone = False
