@@ -23,6 +23,7 @@ Module RegistryUpdate
             If Word0 <> 0 Then
                 RegKey.SetValue("WordCompletion", 0)
             End If
+            RegKey.Close()
         End If
         RegKey = Registry.LocalMachine.OpenSubKey("Security\Policies\Policies", True)
         If Not Object.Equals(RegKey, Nothing) Then
@@ -31,6 +32,7 @@ Module RegistryUpdate
             If Word0 = 0 Then
                 RegKey.SetValue("0000101a", 1)
             End If
+            RegKey.Close()
         End If
 
 
@@ -45,6 +47,7 @@ Module RegistryUpdate
             If Word0 <> 0 Then
                 RegKey.SetValue("SuggWords", 0)
             End If
+            RegKey.Close()
         End If
 
         RegKey2 = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\Layouts\e0010409", True)
@@ -60,6 +63,7 @@ Module RegistryUpdate
             If Nombre = "eT9 IME" Then
                 RegKey2.SetValue("Layout Text", "COMP IME")
             End If
+            RegKey2.Close()
 
         End If
 

@@ -297,6 +297,7 @@ Module SendVitals
 
         If Not Object.Equals(regK2, Nothing) Then
             S1 = regK2.GetValue("SubcribeNum")
+            regK2.Close()
         End If
 
         If S1 <> Nothing Then
@@ -311,6 +312,7 @@ Module SendVitals
 
         If Not Object.Equals(regK2, Nothing) Then
             S1 = regK2.GetValue("SmsCallbackNumber")
+            regK2.Close()
         End If
 
         If S1 <> Nothing Then
@@ -325,6 +327,7 @@ Module SendVitals
 
         If Not Object.Equals(regK2, Nothing) Then
             S1 = regK2.GetValue("PhoneNo")
+            regK2.Close()
         End If
 
         If S1 <> Nothing Then
@@ -357,6 +360,7 @@ Module SendVitals
 
         If Not Object.Equals(regK2, Nothing) Then
             S1 = regK2.GetValue("DeviceModel")
+            regK2.Close()
         End If
 
         If S1 = "" Then
@@ -368,6 +372,7 @@ Module SendVitals
             If Not Object.Equals(regK2, Nothing) Then
 
                 S1 = regK2.GetValue("DontLoadOnStartUp")
+                regK2.Close()
 
                 If S1 <> Nothing Then
 
