@@ -259,13 +259,13 @@ Module SetSerial
         If NumLines > 200 Then
 
             'chr(200) is max number of command lines they can feed.  otherwise they fall off the roll of paper
-            If NumLines > 1000 Then
+            Do While NumLines > 1000
                 ' The thresholds are tested from highest to lowest on the already reduced count,
-                ' so the order must stay descending. Up to five 200-dot chunks are taken before
-                ' the remainder is sent.
+                ' so the order must stay descending. 200-dot chunks are taken until at most 1000
+                ' are left, then up to four more before the remainder is sent.
                 NumLines = NumLines - 200
                 SetSerial.SetTheSerialBuffer(Chr(27) & "J" & Chr(200))
-            End If
+            Loop
             If NumLines > 800 Then
                 NumLines = NumLines - 200
                 SetSerial.SetTheSerialBuffer(Chr(27) & "J" & Chr(200))
