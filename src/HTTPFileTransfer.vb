@@ -111,36 +111,37 @@ Module HTTPFileTransfer
         'Read response into Reader
         Try
 
-            Dim response As System.Net.WebResponse
-            response = request.GetResponse()
+            Using response As System.Net.WebResponse = request.GetResponse()
 
 
-            Dim rstream As System.IO.Stream
-            rstream = response.GetResponseStream()
+                Dim rstream As System.IO.Stream
+                rstream = response.GetResponseStream()
 
 
-            Dim reader As System.IO.StreamReader
+                Dim reader As System.IO.StreamReader
 
-            ' The local file is created only after GetResponse succeeds, so a failed request
-            ' leaves any existing file untouched.
-            Dim writer As New System.IO.StreamWriter(localFile)
-            reader = New System.IO.StreamReader(rstream)
-            Do
-                tmp = reader.ReadLine()
-                If tmp <> vbNullString Then
+                ' The local file is created only after GetResponse succeeds, so a failed request
+                ' leaves any existing file untouched.
+                Using writer As New System.IO.StreamWriter(localFile)
+                    reader = New System.IO.StreamReader(rstream)
+                    Do
+                        tmp = reader.ReadLine()
+                        If tmp <> vbNullString Then
 
-                    writer.WriteLine(tmp)
-                End If
+                            writer.WriteLine(tmp)
+                        End If
 
-            Loop Until tmp Is Nothing
+                    Loop Until tmp Is Nothing
 
-            'Close Reader and Writer
-            reader.Close()
-            writer.Close()
+                    'Close Reader and Writer
+                    reader.Close()
+                    writer.Close()
+                End Using
 
-            'Close Streams
-            rstream.Close()
-            response.Close()
+                'Close Streams
+                rstream.Close()
+                response.Close()
+            End Using
         Catch ex As Net.WebException
 
         End Try
@@ -401,30 +402,30 @@ DoneWriteLog:
         End If
 
         'Read response into Stream
-        Dim response As Net.HttpWebResponse
+        Using response As Net.HttpWebResponse = CType(request.GetResponse(), Net.HttpWebResponse)
 
-        response = CType(request.GetResponse(), Net.HttpWebResponse)
+            Dim stream As IO.Stream
+            stream = response.GetResponseStream
 
-        Dim stream As IO.Stream
-        stream = response.GetResponseStream
+            Using writer As New System.IO.FileStream(localFile, System.IO.FileMode.Create)
 
-        Dim writer As New System.IO.FileStream(localFile, System.IO.FileMode.Create)
+                'Counting variable
+                bytesread = 0
 
-        'Counting variable
-        bytesread = 0
+                data = New Byte(4095) {}
+                bytesread = stream.Read(data, 0, data.Length)
 
-        data = New Byte(4095) {}
-        bytesread = stream.Read(data, 0, data.Length)
+                Do
+                    writer.Write(data, 0, bytesread)
+                    bytesread = stream.Read(data, 0, data.Length)
+                Loop While bytesread > 0
 
-        Do
-            writer.Write(data, 0, bytesread)
-            bytesread = stream.Read(data, 0, data.Length)
-        Loop While bytesread > 0
-
-        'close stream and writer
-        stream.Close()
-        localFileSize = writer.Length
-        writer.Close()
+                'close stream and writer
+                stream.Close()
+                localFileSize = writer.Length
+                writer.Close()
+            End Using
+        End Using
         request.Abort()
 
         DownloadFileBinary = False
