@@ -67,7 +67,7 @@ Partial Public Class FDept
 
             DeptDesc = SearchData.FindRecordLine(TextBox2.Text.ToUpper, TextBox2.Text.Length, "dept.t")
 
-            If DeptDesc.Length >= 4 Then
+            If DeptDesc.Length >= 19 Then
 
                 ' A record starts with the two-character code, followed by the description.
                 Label1.Text = DeptDesc.Substring(2)
@@ -80,6 +80,8 @@ Partial Public Class FDept
             TextBox2.SelectAll()
             TextBox2.Focus()
 
+        Else
+            Label1.Text = "NOT FOUND"
         End If
 
     End Sub
@@ -120,7 +122,7 @@ Partial Public Class FDept
     End Sub
     Private Sub ShowData()
 
-        If DeptDesc.Length >= 11 Then
+        If DeptDesc.Length >= 19 Then
 
             Label1.Text = DeptDesc.Substring(2)
             ' Setting the text raises TextChanged, which looks the code up again and replaces

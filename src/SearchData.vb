@@ -134,6 +134,10 @@ Module SearchData
             Exit Function
         End If
         Dim FileSize As Integer = GetFileSize("\DORDALIA\" & FileName)
+        ' A file smaller than one record has no record to compare.
+        If FileSize < 14 Then
+            Exit Function
+        End If
         Dim NumberOfRecords As Integer = FileSize / 14
         Dim TicketMidPoint As Integer
         Dim CompletedSort As Boolean = False
@@ -329,6 +333,7 @@ Module SearchData
         Loop Until LineCounter = RecordPointer
         If ALine = Nothing OrElse ALine.Length <= 1 Then
             AFileStream.BaseStream.Seek(0, IO.SeekOrigin.Begin)
+            AFileStream.DiscardBufferedData()
             ALine = AFileStream.ReadLine()
         End If
         If ALine = Nothing Then
@@ -350,25 +355,27 @@ Module SearchData
         Dim AFileStream As IO.StreamReader
         Dim CheckedLine As String = ""
         Dim AStream As New IO.StreamReader(FileName)
-        ' Stepping back past the first line wraps to the last line: the pointer becomes the count
-        ' of lines longer than one character.
+        ' Stepping back past the first line wraps to the last line: the pointer becomes the line
+        ' number of the last line longer than one character.
         If RecordPointer <= 0 Then
             RecordPointer = 0
             Do
                 CheckedLine = AStream.ReadLine()
+                LineCounter = LineCounter + 1
                 If CheckedLine = Nothing = False AndAlso CheckedLine.Length > 1 Then
-                    RecordPointer = RecordPointer + 1
+                    RecordPointer = LineCounter
                 End If
 
             Loop Until AStream.Peek < 0
-            AStream.Close()
+            LineCounter = 0
 
         End If
+        AStream.Close()
         AFileStream = New IO.StreamReader(FileName)
         Do
             ALine = AFileStream.ReadLine()
             LineCounter = LineCounter + 1
-        Loop Until LineCounter = RecordPointer
+        Loop Until LineCounter >= RecordPointer
         If ALine = Nothing Then
             AFileStream.Close()
             Return "Error"

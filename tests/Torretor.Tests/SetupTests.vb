@@ -199,6 +199,33 @@ Public Class SetupTests
     End Sub
 
     <Fact>
+    Sub DepartmentTakesWholeRecordsOnlyAndScrollingLeavesNoFileOpen()
+        Device.Run(Sub()
+                       WriteDeviceFile("offorder.a", "DeptForm", "MainForm")
+                       WriteDeviceFile("dept.t", "01PARKING ENFORCE P", "02POLICE PATROL   T", "03SHORT")
+                       LogInWith("1234")
+                       Dim dept As FDept = WaitFor(Of FDept)()
+                       Dim open = Function() Directory.GetFileSystemEntries("/proc/self/fd").Length
+                       Dim before As Integer = open()
+                       For i As Integer = 1 To 10
+                           dept.BtnLeft.PerformClick()
+                       Next
+                       Assert.InRange(open(), 0, before + 1)
+                       ' A record too short for the screen, or a code cut to one character, is refused.
+                       Enter(dept.TextBox2, "03", dept.Button1)
+                       Assert.Equal("Invalid Department", Messages.Last)
+                       dept.TextBox2.Text = "01"
+                       Enter(dept.TextBox2, "0", dept.Button1)
+                       Assert.False(dept.IsDisposed)
+                       Assert.Equal("", GetCharVal(174))
+                       ' Down past the first line of a file with no record.
+                       WriteDeviceFile("dept.t")
+                       dept.BtnLeft.PerformClick()
+                       Assert.Equal("NOT FOUND", dept.Label1.Text)
+                   End Sub)
+    End Sub
+
+    <Fact>
     Sub CanadaDateIsCorrectedYearFirst()
         Device.Run(Sub()
                        SetCustom("DC", "YES")
