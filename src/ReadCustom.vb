@@ -68,10 +68,9 @@ Module ReadCustom
             If Custom.CodeField() = "CM" Then : WorkingStorage.StoreCharVal(335, Custom.Descrip()) : End If
             If Custom.CodeField() = "CP" Then : WorkingStorage.StoreCharVal(262, Custom.Descrip()) : End If
             If Custom.CodeField() = "CS" Then : WorkingStorage.StoreCharVal(263, Custom.Descrip()) : End If
-            ' D1, D2 and D3 all write slot 338, so only the last of them in the file is kept.
             If Custom.CodeField() = "D1" Then : WorkingStorage.StoreCharVal(338, Custom.Descrip()) : End If
-            If Custom.CodeField() = "D2" Then : WorkingStorage.StoreCharVal(338, Custom.Descrip()) : End If
-            If Custom.CodeField() = "D3" Then : WorkingStorage.StoreCharVal(338, Custom.Descrip()) : End If
+            If Custom.CodeField() = "D2" Then : WorkingStorage.StoreCharVal(339, Custom.Descrip()) : End If
+            If Custom.CodeField() = "D3" Then : WorkingStorage.StoreCharVal(340, Custom.Descrip()) : End If
             If Custom.CodeField() = "DC" Then : WorkingStorage.StoreCharVal(266, Custom.Descrip()) : End If
             If Custom.CodeField() = "DD" Then : WorkingStorage.StoreCharVal(336, Custom.Descrip()) : End If
             If Custom.CodeField() = "DR" Then : WorkingStorage.StoreCharVal(259, Custom.Descrip()) : End If
@@ -143,8 +142,7 @@ NextLine:
         ' If there is no AI value, it falls back to the UI value just read.
         If WorkingStorage.GetCharVal(292) = "" Then : WorkingStorage.StoreCharVal(292, starter.CurrentIpAddress) : End If
         ' A default is applied only when the slot is still empty. A code given with only spaces
-        ' stores "", so it also gets the default. No code in the file sets 339 or 340, so those
-        ' two always take their defaults here unless something else has already filled them.
+        ' stores "", so it also gets the default.
         If WorkingStorage.GetCharVal(338) = "" Then : WorkingStorage.StoreCharVal(338, "30") : End If
         If WorkingStorage.GetCharVal(339) = "" Then : WorkingStorage.StoreCharVal(339, "50") : End If
         If WorkingStorage.GetCharVal(340) = "" Then : WorkingStorage.StoreCharVal(340, "60") : End If
