@@ -34,6 +34,9 @@ Public Class FDetails
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        ' The timers are not disposed with the form, so they are stopped before it goes.
+        Timer1.Enabled = False
+        Timer2.Enabled = False
         starter.SelFuncForm = Nothing
         If starter.SelFuncForm Is Nothing Then
             starter.SelFuncForm = New FSelFunc

@@ -47,6 +47,19 @@ Public Class LookupTests
     End Sub
 
     <Fact>
+    Sub EscOnAClearPlateStaysOnTheMenu()
+        Device.Run(Sub()
+                       Menu("BOOT LOOKUP")
+                       WaitFor(Of FState)().Button1.PerformClick()
+                       WaitFor(Of FBoot)().TextBox1.Text = "CLEAR99"
+                       WaitFor(Of FDetails)().Button2.PerformClick()
+                       Pump(2500)
+                       Assert.Empty(Application.OpenForms.OfType(Of FState)())
+                       WaitFor(Of FSelFunc)()
+                   End Sub)
+    End Sub
+
+    <Fact>
     Sub PermitLookupShowsAListedPermitAndGoesOnForAClearOne()
         Device.Run(Sub()
                        Menu("PERMIT LOOKUP")
