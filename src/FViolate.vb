@@ -215,28 +215,31 @@ Public Class FViolate
             Dim CurTime As String = ""
 
             NewTime = ""
-            StoreCharVal(18, ViolateDesc.Substring(0, 3))
-            StoreCharVal(49, ViolateDesc.Substring(3, 25)) 'This should be the desc here
-            StoreCharVal(51, ViolateDesc.Substring(44, 25)) 'This should be the desc here
-            StoreCharVal(52, ViolateDesc.Substring(69, 25)) 'This should be the desc here
-            StoreCharVal(53, ViolateDesc.Substring(94, 1)) 'Should be "1" or "0"
-            StoreCharVal(54, ViolateDesc.Substring(95, 1)) 'Should be "1" or "0"
-            StoreCharVal(55, ViolateDesc.Substring(96, 1)) 'Should be "1" or "0"
-            StoreCharVal(56, ViolateDesc.Substring(97, 1)) 'Should be "1" or "0"
-            StoreCharVal(57, ViolateDesc.Substring(98, 1)) 'Should be "1" or "0"
-            StoreCharVal(58, ViolateDesc.Substring(99, 1)) 'Should be "1" or "0"
-            StoreCharVal(100, ViolateDesc.Substring(100, 2))
-            StoreCharVal(101, ViolateDesc.Substring(102, 2))
-            StoreCharVal(59, ViolateDesc.Substring(110, 1))
-            StoreCharVal(123, ViolateDesc.Substring(114, 13))
-            StoreCharVal(124, ViolateDesc.Substring(127, 10))
-            StoreCharVal(19, ViolateDesc.Substring(138, 6))
-            StoreCharVal(20, ViolateDesc.Substring(144, 6))
-            StoreCharVal(21, ViolateDesc.Substring(150, 6))
-            If GetCharVal(56) = "0" Then
-                StoreCharVal(23, "")
-                StoreCharVal(24, "")
-                StoreCharVal(25, "")
+            ' A code not in the violation file (or a short line) leaves the slots as they are.
+            If ViolateDesc.Length >= 156 Then
+                StoreCharVal(18, ViolateDesc.Substring(0, 3))
+                StoreCharVal(49, ViolateDesc.Substring(3, 25)) 'This should be the desc here
+                StoreCharVal(51, ViolateDesc.Substring(44, 25)) 'This should be the desc here
+                StoreCharVal(52, ViolateDesc.Substring(69, 25)) 'This should be the desc here
+                StoreCharVal(53, ViolateDesc.Substring(94, 1)) 'Should be "1" or "0"
+                StoreCharVal(54, ViolateDesc.Substring(95, 1)) 'Should be "1" or "0"
+                StoreCharVal(55, ViolateDesc.Substring(96, 1)) 'Should be "1" or "0"
+                StoreCharVal(56, ViolateDesc.Substring(97, 1)) 'Should be "1" or "0"
+                StoreCharVal(57, ViolateDesc.Substring(98, 1)) 'Should be "1" or "0"
+                StoreCharVal(58, ViolateDesc.Substring(99, 1)) 'Should be "1" or "0"
+                StoreCharVal(100, ViolateDesc.Substring(100, 2))
+                StoreCharVal(101, ViolateDesc.Substring(102, 2))
+                StoreCharVal(59, ViolateDesc.Substring(110, 1))
+                StoreCharVal(123, ViolateDesc.Substring(114, 13))
+                StoreCharVal(124, ViolateDesc.Substring(127, 10))
+                StoreCharVal(19, ViolateDesc.Substring(138, 6))
+                StoreCharVal(20, ViolateDesc.Substring(144, 6))
+                StoreCharVal(21, ViolateDesc.Substring(150, 6))
+                If GetCharVal(56) = "0" Then
+                    StoreCharVal(23, "")
+                    StoreCharVal(24, "")
+                    StoreCharVal(25, "")
+                End If
             End If
             GetNextIOUForm()
             Me.Dispose()

@@ -46,6 +46,15 @@ Public Class IouTests
         Return WaitFor(Of FStubNumber)()
     End Function
 
+    <Fact>
+    Sub AnIouViolationCodeNotOnFileLeavesTheViolationEmpty()
+        Device.Run(Sub()
+                       SetCustom("IO", "999")
+                       ToStubNumber(StartAtMenu(), "abc123")
+                       Assert.Equal("", GetCharVal(18))
+                   End Sub)
+    End Sub
+
     ''' <summary>
     ''' The rest of the IOU: stub number, fee, the licence scan and both photos (all or none),
     ''' a signature drawn with the mouse; then printing and upload run and the menu comes back.
