@@ -42,6 +42,12 @@ Partial Module BarCodes
     Dim HorizontalCode39X As String
     Dim HorizontalCode39Y As String
     Dim HorizontalCode39Z As String
+    Dim HorizontalCode39Dash As String
+    Dim HorizontalCode39Period As String
+    Dim HorizontalCode39Dollar As String
+    Dim HorizontalCode39Slash As String
+    Dim HorizontalCode39Plus As String
+    Dim HorizontalCode39Percent As String
 
     Sub HorizontalCode39(ByVal ParseString As String)
         Dim DistinctString As String = ""
@@ -193,6 +199,18 @@ Partial Module BarCodes
                     SetSerial.SetTheSerialBuffer(HorizontalCode39Y)
                 Case "Z"
                     SetSerial.SetTheSerialBuffer(HorizontalCode39Z)
+                Case "-"
+                    SetSerial.SetTheSerialBuffer(HorizontalCode39Dash)
+                Case "."
+                    SetSerial.SetTheSerialBuffer(HorizontalCode39Period)
+                Case "$"
+                    SetSerial.SetTheSerialBuffer(HorizontalCode39Dollar)
+                Case "/"
+                    SetSerial.SetTheSerialBuffer(HorizontalCode39Slash)
+                Case "+"
+                    SetSerial.SetTheSerialBuffer(HorizontalCode39Plus)
+                Case "%"
+                    SetSerial.SetTheSerialBuffer(HorizontalCode39Percent)
             End Select
         Next I
     End Sub

@@ -52,6 +52,12 @@ Partial Module BarCodes
         HorizontalCode39X = Code39Glyph("nwnnwnnnw")
         HorizontalCode39Y = Code39Glyph("wwnnwnnnn")
         HorizontalCode39Z = Code39Glyph("nwwnwnnnn")
+        HorizontalCode39Dash = Code39Glyph("nwnnnnwnw")
+        HorizontalCode39Period = Code39Glyph("wwnnnnwnn")
+        HorizontalCode39Dollar = Code39Glyph("nwnwnwnnn")
+        HorizontalCode39Slash = Code39Glyph("nwnwnnnwn")
+        HorizontalCode39Plus = Code39Glyph("nwnnnwnwn")
+        HorizontalCode39Percent = Code39Glyph("nnnwnwnwn")
         Return True
     End Function
 

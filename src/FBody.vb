@@ -127,7 +127,7 @@ Public Class FBody
         If BodyDesc.Length >= 13 Then
             Me.Label1.Text = BodyDesc.Substring(0, 12)
         Else
-            Me.Label1.Text = Me.TextBox2.Text.ToUpper
+            Me.Label1.Text = V
         End If
     End Sub
     Private Sub BtnRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRight.Click

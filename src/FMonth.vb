@@ -57,6 +57,7 @@ Public Class FMonth
             ' step during Load.
             ProgramFlow.GetNextForm("")
             Me.Dispose()
+            Exit Sub
         End If
 
         ' Both spellings, with and without the trailing space, count as a missing plate. No month
@@ -160,9 +161,7 @@ Public Class FMonth
                 End If
             End If
 
-            ' This branch does not test MeterFlag, so it is reached even after an earlier branch
-            ' has opened a screen.
-            If WorkingStorage.GetCharVal(231) = "YES" Then
+            If WorkingStorage.GetCharVal(231) = "YES" And MeterFlag = 0 Then
                 MeterFlag = 1
                 ProgramFlow.GetNextForm("")
                 Me.Dispose()

@@ -111,7 +111,7 @@ Partial Public Class FNewPlateType
     Private Sub ShowData()
 
         ' Short records show NOT FOUND, which also stops Enter from storing anything.
-        If NewPlateTypeDesc.Length >= 11 Then
+        If NewPlateTypeDesc.Length >= 15 Then
             Label1.Text = NewPlateTypeDesc.Substring(0, 14)
             TextBox2.Focus()
         Else
@@ -167,7 +167,7 @@ Partial Public Class FNewPlateType
             ' leading characters must match. Clearing the box leaves the last record shown.
             NewPlateTypeDesc = SearchData.FindRecordLine(TextBox2.Text.ToUpper, TextBox2.Text.Length, "type.t")
 
-            If NewPlateTypeDesc.Length >= 13 Then
+            If NewPlateTypeDesc.Length >= 15 Then
                 Label1.Text = NewPlateTypeDesc.Substring(0, 14)
             Else
                 Label1.Text = "NOT FOUND"

@@ -174,7 +174,7 @@ Public Class FState
 
         ' A RECORD HOLDS A 2 CHARACTER CODE FOLLOWED BY A 16 CHARACTER DESCRIPTION. SHORTER
         ' RECORDS SHOW NOT FOUND.
-        If StateDesc.Length >= 16 Then
+        If StateDesc.Length >= 18 Then
             Label1.Text = StateDesc.Substring(2, 16)
         Else
             Label1.Text = "NOT FOUND"
@@ -206,7 +206,11 @@ Public Class FState
 
         ' PARSE RETRIEVED STRING
         StateCode = StateDesc.Substring(0, 2)
-        Label1.Text = StateDesc.Substring(2, 16)
+        If StateDesc.Length >= 18 Then
+            Label1.Text = StateDesc.Substring(2, 16)
+        Else
+            Label1.Text = "NOT FOUND"
+        End If
 
         TextBox2.Focus()
 
@@ -221,7 +225,11 @@ Public Class FState
 
         ' PARSE RETRIEVED STRING
         StateCode = StateDesc.Substring(0, 2)
-        Label1.Text = StateDesc.Substring(2, 16)
+        If StateDesc.Length >= 18 Then
+            Label1.Text = StateDesc.Substring(2, 16)
+        Else
+            Label1.Text = "NOT FOUND"
+        End If
 
         TextBox2.Focus()
 
@@ -242,7 +250,7 @@ Public Class FState
 
             ' PARSE RETRIEVED STRING
             StateCode = StateDesc.Substring(0, 2)
-            If StateDesc.Length >= 16 Then
+            If StateDesc.Length >= 18 Then
                 Label1.Text = StateDesc.Substring(2, 16)
             Else
                 Label1.Text = "NOT FOUND"

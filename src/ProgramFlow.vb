@@ -289,7 +289,7 @@ Module ProgramFlow
 
 
         'Check if TSKIP FLAG IS SET.  IF SO, skip this form since it's for loop purposes only
-        If data.Trim.Substring(0, 1) = "*" And GetCharVal(297) <> "YES" Then
+        If data.Trim.StartsWith("*") And GetCharVal(297) <> "YES" Then
             StoreCharVal(103, data.Trim)
             PrintALittleBit("\dordalia\playout.a")
             StoreCharVal(102, data.Trim)

@@ -270,6 +270,75 @@ Public Class TicketTests
     End Sub
 
     <Fact>
+    Sub TicketLookupsRefuseRecordsTooShortAndABodyTypedFreeIsKept()
+        Device.Run(Sub()
+                       WriteDeviceFile("ticorder.a", "PlateForm", "NewTypeForm", "ViolateForm", "BodyForm", "PrintForm")
+                       WriteDeviceFile("state.t", "CACALIFORNIA      ", "TXTEXAS         ")
+                       WriteDeviceFile("type.t", "P  PASSENGER  P", "C  COMMERCIAL", "M  MOTORCYCLE ")
+                       LogIn()
+                       Pick("ISSUE TICKET")
+                       Walk("FPrinterOn:Button2", "FPlate=new111")
+                       ' Records shorter than a screen reads show NOT FOUND, and Enter refuses them.
+                       Dim state As FState = WaitFor(Of FState)()
+                       Assert.Equal("NOT FOUND", state.Label1.Text)
+                       state.TextBox2.Text = "TX"
+                       Assert.Equal("NOT FOUND", state.Label1.Text)
+                       Walk("FState=CA")
+                       Dim type As FNewPlateType = WaitFor(Of FNewPlateType)()
+                       type.BtnRight.PerformClick()
+                       Assert.Equal("NOT FOUND", type.Label1.Text)
+                       type.BtnRight.PerformClick()
+                       type.Button1.PerformClick()
+                       Assert.Equal("Invalid Type", Messages.Last)
+                       type.TextBox2.Text = "C"
+                       Assert.Equal("NOT FOUND", type.Label1.Text)
+                       ' A body matching no record is kept when the screen comes back for a second ticket.
+                       Walk("FNewPlateType=P", "FViolate=101", "FBody=zzz", "FPrintForm:BTNYes", "FViolate=101")
+                       Assert.Equal("ZZZ", WaitFor(Of FBody)().Label1.Text)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Sub TheOrderSkipsABlankRecordAndTheMonthScreenOpensOneScreen()
+        Device.Run(Sub()
+                       WriteDeviceFile("ticorder.a", "PlateForm", "   ", "ViolateForm", "MonthForm", "BeatForm", "PermitForm", "PrintForm")
+                       WriteDeviceFile("vboot.t")
+                       LogIn()
+                       ' An empty vboot list (VB) holds no plate. No plate, and the month bypassed (MR,
+                       ' violation without plate month): the beat alone.
+                       SetCustom("VB", "VBOOT")
+                       SetCustom("MR", "YES")
+                       Pick("ISSUE TICKET")
+                       Walk("FPrinterOn:Button2", "FPlate=noplate", "FState", "FViolate=101", "FBeat:Button2", "FLineCount")
+                       Assert.Empty(Application.OpenForms.OfType(Of FPermit)())
+                       ' A client with a year screen after the month: that screen alone.
+                       SetCustom("MR", "NO")
+                       SetCustom("US", "ARTECH")
+                       Pick("ISSUE TICKET")
+                       Walk("FPrinterOn:Button2", "FPlate=abc123", "FState", "FViolate=101", "FMonth=6")
+                       WaitFor(Of FPlateYear)()
+                       Pump()
+                       Assert.Empty(Application.OpenForms.OfType(Of FBeat)())
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Sub ABarcodeWithPunctuationGetsAGlyphForEachCharacter()
+        Device.Run(Sub()
+                       WriteDeviceFile("playout.a", "*START", "*HCode39Plate", "*END")
+                       WriteDeviceFile("Reprint.txt", "", "", "AB-1.2")
+                       LogIn()
+                       Dim before As Integer = Printed().Length
+                       Pick("REPRINT LAST TICKET")
+                       ' "-.12AB": glyphs 176 to 182, the asterisk and then the dash (bar 1, space 3, bar 1 ...).
+                       Dim glyphs As String = Regex.Match(Printed().Substring(before), Chr(18) & "P" & Chr(176) & Chr(182) & Chr(24) & Chr(24) & "(.*?)" & Chr(18) & "O", RegexOptions.Singleline).Groups(1).Value
+                       Assert.Equal(7 * 72, glyphs.Length)
+                       Dim dash As String = String.Concat("100010101110111".PadRight(24, "0"c).Select(Function(c) If(c = "1"c, New String(Chr(255), 3), New String(Chr(0), 3))))
+                       Assert.Equal(dash, glyphs.Substring(72, 72))
+                   End Sub)
+    End Sub
+
+    <Fact>
     Sub CitationNumbersCarryTheBooksCheckDigitAndAUsedUpBookIsRefused()
         Device.Run(Sub()
                        Dim book As String = DeviceLines("DORDALIA.J")(0)
