@@ -124,10 +124,9 @@ Public Class FMonth
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim MeterFlag As Integer
 
-        ' Val returns 0 for empty text, so the empty check is needed or a blank entry would pass
-        ' as month 0. Val reads only the leading number, so "1x" counts as 1; with MaxLength 2,
-        ' "-1" gives -1 and is rejected.
-        If (Val(Me.TextBox1.Text) >= 0 And Val(Me.TextBox1.Text) <= 12) And Me.TextBox1.Text <> "" Then
+        ' Val returns 0 for empty text, letters or zero, and month 0 is rejected. Val reads only
+        ' the leading number, so "1x" counts as 1; with MaxLength 2, "-1" gives -1 and is rejected.
+        If (Val(Me.TextBox1.Text) >= 1 And Val(Me.TextBox1.Text) <= 12) And Me.TextBox1.Text <> "" Then
             ' Field 9 keeps the month exactly as typed, without padding.
             WorkingStorage.StoreCharVal(9, Me.TextBox1.Text)
 

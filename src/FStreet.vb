@@ -142,7 +142,7 @@ Public Class FStreet
         If StreetDesc.Length >= 34 Then
             Label1.Text = StreetDesc.Substring(0, 16)
         Else
-            Label1.Text = TextBox2.Text.ToUpper
+            Label1.Text = FoundStreet
         End If
     End Sub
 

@@ -496,7 +496,7 @@ Module ReadLayout
     End Function
     Public Function PrintThisTrimmed(ByVal WhatToPrint As String)
         SetSerial.SetTheSerialBuffer(WhatToPrint.Trim)
-        Return WhatToPrint.Length
+        Return WhatToPrint.Trim.Length
     End Function
     Sub PrintLongViolation(ByVal ViolationFile As String)
 
