@@ -73,8 +73,8 @@ Partial Module BarCodes
 
         ' The serial delay is raised while the glyphs are downloaded and set back afterwards.
         ' Empty settings fall back to 50 and 30.
-        If WorkingStorage.GetCharVal(339) <> "" Then
-            Starter.SerialPortDelay = Val(WorkingStorage.GetCharVal(339))
+        If WorkingStorage.GetCharVal(SerialDelay2) <> "" Then
+            Starter.SerialPortDelay = Val(WorkingStorage.GetCharVal(SerialDelay2))
         Else
             Starter.SerialPortDelay = 50
         End If
@@ -84,7 +84,7 @@ Partial Module BarCodes
         DefineOnlyUsedChars(ParseString, DistinctString)
         SetSerial.SetTheSerialBuffer(Chr(18) + "O" + Chr(1))
         ' BURNABY indents the barcode by six spaces instead of three.
-        If WorkingStorage.GetCharVal(225) = "BURNABY" Then
+        If WorkingStorage.GetCharVal(ClientName) = "BURNABY" Then
             SetSerial.SetTheSerialBuffer("      ")
             SetSerial.SetTheSerialBuffer(Chr(176))
         Else
@@ -105,8 +105,8 @@ Partial Module BarCodes
         Next I
         SetSerial.SetTheSerialBuffer(Chr(176))
 
-        If WorkingStorage.GetCharVal(338) <> "" Then
-            Starter.SerialPortDelay = Val(WorkingStorage.GetCharVal(338))
+        If WorkingStorage.GetCharVal(SerialDelay1) <> "" Then
+            Starter.SerialPortDelay = Val(WorkingStorage.GetCharVal(SerialDelay1))
         Else
             Starter.SerialPortDelay = 30
         End If
@@ -233,7 +233,7 @@ Module BootRoutines
         ResultOfFunction = 2        'Default to no data found, as this is the only way to regain system.
         SearchString = ""
         ' Slot 134 is reset on every call, so it only reflects this search.
-        WorkingStorage.StoreCharVal(134, "NO")
+        WorkingStorage.StoreCharVal(OnBootListVal, "NO")
         PlateBeingChecked = VariableVal
 
         If SearchComplete = 1 Then
@@ -245,11 +245,11 @@ Module BootRoutines
 
         ' "NIF" is the not-found result of the search.
         If SearchString = "NIF" Then ' Not found in boot file
-            WorkingStorage.StoreCharVal(72, VariableVal)
-            If WorkingStorage.GetCharVal(81) = "PERMIT" Then
-                WorkingStorage.StoreCharVal(73, ">" + "PERMIT CLEAR" + "<")
+            WorkingStorage.StoreCharVal(PrintBootListPlateVal, VariableVal)
+            If WorkingStorage.GetCharVal(MenuProgramVal) = "PERMIT" Then
+                WorkingStorage.StoreCharVal(PrintBootListReasonVal, ">" + "PERMIT CLEAR" + "<")
             Else
-                WorkingStorage.StoreCharVal(73, ">" + "PLATE CLEAR" + "<")
+                WorkingStorage.StoreCharVal(PrintBootListReasonVal, ">" + "PLATE CLEAR" + "<")
             End If
         Else
             ' An occurrence of 1 or less reads the first record.
@@ -266,8 +266,8 @@ Module BootRoutines
             End If
             ' The reason code is the last character of the 13-character record.
             ValInTable = RecordReturned.Substring(12, 1)
-            WorkingStorage.StoreCharVal(72, VariableVal)
-            WorkingStorage.StoreCharVal(134, "YES")
+            WorkingStorage.StoreCharVal(PrintBootListPlateVal, VariableVal)
+            WorkingStorage.StoreCharVal(OnBootListVal, "YES")
             ' Later occurrences still mark the plate found but leave slot 73 as it was.
             If SearchComplete = 1 Then          'If on the first plate check, then do the reason code.
                 SeekTheReason(ValInTable)
@@ -284,11 +284,11 @@ Module BootRoutines
         SearchReturn = SearchData.FindRecordLine(ReasonPassed, ReasonPassed.Length, "reason.t")
         ' A reason code missing from reason.t still gives a message in slot 73.
         If SearchReturn = "NIF" Then
-            WorkingStorage.StoreCharVal(73, "UNKNOWN REASON")
+            WorkingStorage.StoreCharVal(PrintBootListReasonVal, "UNKNOWN REASON")
         Else
             ' The first character of the reason line is dropped, and the rest is stored as the
             ' text.
-            WorkingStorage.StoreCharVal(73, SearchReturn.Substring(1))
+            WorkingStorage.StoreCharVal(PrintBootListReasonVal, SearchReturn.Substring(1))
         End If
     End Sub
 

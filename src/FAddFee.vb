@@ -26,14 +26,14 @@ Public Class FAddFee
     End Sub
 
     Private Sub FAddFee_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "CARGO:"
         End If
         ' A message in slot 403 (CUSTOM.A) overrides both captions.
-        If GetCharVal(403) <> "" Then
-            Label3.Text = GetCharVal(403)
+        If GetCharVal(AddFeeMessage) <> "" Then
+            Label3.Text = GetCharVal(AddFeeMessage)
         End If
-        TextBox2.Text = GetCharVal(158)
+        TextBox2.Text = GetCharVal(PrintFeeVal)
         TextBox2.SelectAll()
         TextBox2.Focus()
     End Sub
@@ -50,8 +50,8 @@ Public Class FAddFee
         Button1.Visible = False
         Refresh()
         ' An empty entry is stored as 0.00.
-        StoreCharVal(158, Format(Val(TextBox2.Text), "0.00"))
-        If GetCharVal(81) = "PARKIOU" Then
+        StoreCharVal(PrintFeeVal, Format(Val(TextBox2.Text), "0.00"))
+        If GetCharVal(MenuProgramVal) = "PARKIOU" Then
             GetNextIOUForm()
         Else
             GetNextForm("")

@@ -44,7 +44,7 @@ Public Class FAddress1
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Stored uppercased in slot 287; an empty entry is accepted.
-        StoreCharVal(287, TextBox1.Text.ToUpper)
+        StoreCharVal(SaveAddress1Val, TextBox1.Text.ToUpper)
         TextBox1.Visible = False
         Me.Refresh()
         GetNextForm("")
@@ -56,7 +56,7 @@ Public Class FAddress1
 
         ' Slot 252 holds the language; only "SPANISH" changes the label, otherwise the designer's
         ' English text stays.
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
 
             Me.Label3.Text = "DIRECCIÓN 1:"
 

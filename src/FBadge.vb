@@ -30,7 +30,7 @@ Public Class FBadge
     End Sub
 
     Private Sub FOfficer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        TextBox2.Text = GetCharVal(48)
+        TextBox2.Text = GetCharVal(PrintBadgeVal)
         TextBox2.SelectAll()
         TextBox2.Focus()
     End Sub
@@ -48,7 +48,7 @@ Public Class FBadge
             ' Hidden and repainted first so it cannot be tapped again while the next screen loads.
             Button1.Visible = False
             Refresh()
-            StoreCharVal(48, TextBox2.Text.ToUpper)
+            StoreCharVal(PrintBadgeVal, TextBox2.Text.ToUpper)
             GetNextSetupForm()
             ' Dispose comes last so the badge is stored and the next screen is set up before this
             ' form goes away.

@@ -38,18 +38,18 @@ Public Class FBeat
     Private Sub FBeat_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Order matters: the Reading caption overwrites the Spanish one, and a non-empty
         ' configured caption (402) overrides both.
-        If GetCharVal(252) = "SPANISH" Then : Label3.Text = "ENTRE RONDA:" : End If
-        If GetCharVal(225) = "READING" Then : Label3.Text = "DJ (1-6):" : End If
-        TextBox2.Text = GetCharVal(38)
+        If GetCharVal(LanguageType) = "SPANISH" Then : Label3.Text = "ENTRE RONDA:" : End If
+        If GetCharVal(ClientName) = "READING" Then : Label3.Text = "DJ (1-6):" : End If
+        TextBox2.Text = GetCharVal(PrintBeatVal)
         TextBox2.SelectAll()
         TextBox2.Focus()
-        If GetCharVal(402) <> "" Then : Label3.Text = GetCharVal(402) : End If
+        If GetCharVal(BeatMessage) <> "" Then : Label3.Text = GetCharVal(BeatMessage) : End If
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         ' Only Reading mode checks the range; an empty box skips the check and is stored empty.
-        If GetCharVal(225) = "READING" Then
+        If GetCharVal(ClientName) = "READING" Then
             'Need to verify if DJ number enter is 1-6 otherwise error message      
             If TextBox2.Text <> "" Then
                 ' Val reads the leading number: "3A" passes as 3, "ABC" reads as 0 and fails, "7"
@@ -67,7 +67,7 @@ Public Class FBeat
         ' Hidden and repainted so it cannot be tapped again while the next screen loads.
         Button1.Visible = False
         Refresh()
-        StoreCharVal(38, TextBox2.Text.ToUpper)
+        StoreCharVal(PrintBeatVal, TextBox2.Text.ToUpper)
         GetNextForm("")
         Me.Dispose()
 

@@ -91,11 +91,11 @@ Public Class FBody
             Button1.Visible = False
             Me.Refresh()
             If BodyDesc.Length >= 13 Then
-                StoreCharVal(31, BodyDesc.Substring(12, 1))
+                StoreCharVal(SaveBodyVal, BodyDesc.Substring(12, 1))
             Else
-                StoreCharVal(31, "X")
+                StoreCharVal(SaveBodyVal, "X")
             End If
-            StoreCharVal(30, Label1.Text.ToUpper)
+            StoreCharVal(PrintBodyVal, Label1.Text.ToUpper)
             GetNextForm("")
             Me.Dispose()
         Else
@@ -106,16 +106,16 @@ Public Class FBody
     End Sub
 
     Private Sub FBody_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Me.Label3.Text = "ENTRE CUERPO:"
         End If
         Me.TextBox2.SelectAll()
         Me.TextBox2.Focus()
 
         Dim V As String = ""
-        V = GetCharVal(351)
+        V = GetCharVal(AutoBodyVal)
         ' Slot 351 takes precedence over slot 30 when the screen reopens.
-        If V = "" Then V = GetCharVal(30) 'Grab Description
+        If V = "" Then V = GetCharVal(PrintBodyVal) 'Grab Description
         If V = "" Then
             ' With nothing saved, the pointer is reset so the first entry shown comes from
             ' position 0.

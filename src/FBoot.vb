@@ -53,7 +53,7 @@ Public Class FBoot
     End Sub
 
     Private Sub FBoot_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Me.Label3.Text = "NÚMERO DE TABLILLA:"
         End If
 
@@ -73,10 +73,10 @@ Public Class FBoot
             ' The search key is a bar, then slot 6, then the upper-case plate. For example, "5"
             ' and "ABC123" give "|5ABC123".
             Bootlist = "|"
-            Bootlist += GetCharVal(6)      'Parm code (usually 5)
+            Bootlist += GetCharVal(SaveStateVal)      'Parm code (usually 5)
             Bootlist += Me.TextBox1.Text.ToUpper
             ' The plate is saved to slot 2 before the search runs.
-            StoreCharVal(2, Me.TextBox1.Text.ToUpper)
+            StoreCharVal(PrintPlateVal, Me.TextBox1.Text.ToUpper)
             BootListLength = GetBootList(Bootlist, 0, 1)
             If BootListLength = 2 Then
                 DetailsForm = Nothing
@@ -102,8 +102,8 @@ Public Class FBoot
             Dim BootListLength As Integer = 0
             Dim Bootlist As String = ""
 
-            Bootlist = "|" + GetCharVal(6) + Me.TextBox1.Text.ToUpper      'Parm code (usually 5)
-            StoreCharVal(2, Me.TextBox1.Text.ToUpper)
+            Bootlist = "|" + GetCharVal(SaveStateVal) + Me.TextBox1.Text.ToUpper      'Parm code (usually 5)
+            StoreCharVal(PrintPlateVal, Me.TextBox1.Text.ToUpper)
 
             BootListLength = GetBootList(Bootlist, 1, 1)
             If BootListLength = 0 Then

@@ -6,8 +6,8 @@ Public Class FBuilding
         Me.Refresh()
         ' Sets long slots 9 and 12 (spaces and first space) and writes the day's list in slot 257
         ' when it is not there yet.
-        ExpandHonorList(GetCharVal(147))
-        If GetCharVal(337) = "YES" Then
+        ExpandHonorList(GetCharVal(SaveHBoxCodeVal))
+        If GetCharVal(TakeHBoxPhoto) = "YES" Then
             HBoxPhotosForm = Nothing
             If HBoxPhotosForm Is Nothing Then
                 HBoxPhotosForm = New FHBoxPhotos

@@ -21,7 +21,7 @@ Public Class FCamera
     Private Sub FCamera_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Slot 1 gets this ticket's citation number, which names the photos.
         NextCiteNum.GetNextCitationNumber(0)
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "¿TOMARÁ UNA FOTO?"
         End If
     End Sub
@@ -39,7 +39,7 @@ Public Class FCamera
         PictureCount = PictureCount + 1
         Dim dlg As Microsoft.WindowsMobile.Forms.CameraCaptureDialog
         dlg = New Microsoft.WindowsMobile.Forms.CameraCaptureDialog()
-        dlg.DefaultFileName = GetCharVal(1) + "-" + PictureCount.ToString + ".jpg"
+        dlg.DefaultFileName = GetCharVal(PrintCitationVal) + "-" + PictureCount.ToString + ".jpg"
         dlg.Mode = Microsoft.WindowsMobile.Forms.CameraCaptureMode.Still
         If Not Directory.Exists("\dordalia\pictures") Then Directory.CreateDirectory("\dordalia\pictures")
         dlg.InitialDirectory = "\dordalia\pictures"

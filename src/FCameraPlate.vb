@@ -10,7 +10,7 @@ Public Class FCameraPlate
     End Sub
 
     Private Sub FCameraPlate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Tomar una foto de"
             Label1.Text = "la placa?"
         End If
@@ -34,7 +34,7 @@ Public Class FCameraPlate
         NextCiteNum.GetNextCitationNumber(0)
         Dim dlg As Microsoft.WindowsMobile.Forms.CameraCaptureDialog
         dlg = New Microsoft.WindowsMobile.Forms.CameraCaptureDialog()
-        dlg.DefaultFileName = WorkingStorage.GetCharVal(1) + "-3.jpg"
+        dlg.DefaultFileName = WorkingStorage.GetCharVal(PrintCitationVal) + "-3.jpg"
         dlg.Mode = Microsoft.WindowsMobile.Forms.CameraCaptureMode.Still
         If Not Directory.Exists("\dordalia\pictures") Then Directory.CreateDirectory("\dordalia\pictures")
         dlg.InitialDirectory = "\dordalia\pictures"

@@ -69,12 +69,12 @@ Public Class FChalk
         Me.Refresh()
         ' The time is stored as HHMM with no colon, each box as two digits, e.g. "7" and "30" give
         ' "0730". The load code reads it back as two 2-character halves.
-        WorkingStorage.StoreCharVal(12, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) ' store chalk time
-        WorkingStorage.StoreCharVal(107, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) ' Save the actual Chalk Time for auditing
-        WorkingStorage.StoreCharVal(11, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & ":" & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) 'display chalk time
+        WorkingStorage.StoreCharVal(SaveChalkVal, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) ' store chalk time
+        WorkingStorage.StoreCharVal(DefaultChalkVal, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) ' Save the actual Chalk Time for auditing
+        WorkingStorage.StoreCharVal(PrintChalkVal, Format(Val(starter.ChalkForm.TextBox1.Text), "00") & ":" & Format(Val(starter.ChalkForm.TextBox2.Text), "00")) 'display chalk time
 
         ' When slot 57 is "1", the sticker screen comes next instead of the normal flow.
-        If WorkingStorage.GetCharVal(57) = "1" Then
+        If WorkingStorage.GetCharVal(StickerFlagVal) = "1" Then
             starter.StickerForm = Nothing
             If starter.StickerForm Is Nothing Then
                 starter.StickerForm = New FSticker
@@ -90,21 +90,21 @@ Public Class FChalk
 
     Private Sub fChalk_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Determine if the chalk is to be enabled, 0=No, 1=Yes
-        If WorkingStorage.GetCharVal(55) = "0" Then
+        If WorkingStorage.GetCharVal(ChalkFlagVal) = "0" Then
             ProgramFlow.GetNextForm("")
             Me.Dispose()
             Exit Sub
         End If
 
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             starter.ChalkForm.Label1.Text = "LA HORA SE MARCÓ CON TIZA:"
         End If
 
-        If WorkingStorage.GetCharVal(238) = "CHALKDATA" Then
-            SeekChalkTicketPlate(WorkingStorage.GetCharVal(3), WorkingStorage.GetCharVal(42), WorkingStorage.GetCharVal(40), _
-                WorkingStorage.GetCharVal(37), WorkingStorage.GetCharVal(6), WorkingStorage.GetCharVal(162), WorkingStorage.GetCharVal(36))
+        If WorkingStorage.GetCharVal(ChalkData) = "CHALKDATA" Then
+            SeekChalkTicketPlate(WorkingStorage.GetCharVal(SavePlateVal), WorkingStorage.GetCharVal(SaveStreetVal), WorkingStorage.GetCharVal(SaveDirectionVal), _
+                WorkingStorage.GetCharVal(PrintMeterVal), WorkingStorage.GetCharVal(SaveStateVal), WorkingStorage.GetCharVal(SaveStemVal), WorkingStorage.GetCharVal(SaveNumberVal))
             Dim CT As String = ""
-            CT = WorkingStorage.GetCharVal(110)
+            CT = WorkingStorage.GetCharVal(ChalkTimeVal)
             If CT <> "NONE" Then
                 ' Values shorter than four characters leave both boxes empty.
                 If CT.Length >= 4 Then
@@ -116,9 +116,9 @@ Public Class FChalk
 
         ' This runs after the file lookup, so when both flags are set the time stored in slot 107
         ' replaces any time found in the file.
-        If WorkingStorage.GetCharVal(234) = "STORECHALK" Then
+        If WorkingStorage.GetCharVal(RememberChalk) = "STORECHALK" Then
             Dim CT As String = ""
-            CT = WorkingStorage.GetCharVal(107)
+            CT = WorkingStorage.GetCharVal(DefaultChalkVal)
             If CT <> "NONE" Then
                 If CT.Length >= 4 Then
                     TextBox1.Text = CT.Substring(0, 2)
@@ -149,7 +149,7 @@ Public Class FChalk
         Dim TimeResult As String = "NONE"
         ' Slot 110 is reset to "NONE" before any early exit, so a time found for an earlier plate
         ' is never reused.
-        WorkingStorage.StoreCharVal(110, TimeResult)
+        WorkingStorage.StoreCharVal(ChalkTimeVal, TimeResult)
         If PlatePassed = Nothing Or PlatePassed = "" Then 'how the heck did you get here?
             Exit Sub
         End If
@@ -159,7 +159,7 @@ Public Class FChalk
 
         Dim m As ChalkTimeRecord
         m = New ChalkTimeRecord
-        TableName = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
+        TableName = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
         If File.Exists("\DORDALIA\" & TableName) = True Then
             Using streamreader As StreamReader = New StreamReader("\DORDALIA\" & TableName)
                 ' ReadLine returns Nothing at end of file, which ends the loop.
@@ -171,13 +171,13 @@ Public Class FChalk
                         ' blank direction, meter, number or stem in the record matches anything. A
                         ' meter or number of "NA" also matches an empty passed value. The first
                         ' matching line wins.
-                        If (PlatePassed = m.PlateField And StatePassed = m.StateField And StreetPassed = m.StreetField) And m.DateField = WorkingStorage.GetCharVal(44) Then
+                        If (PlatePassed = m.PlateField And StatePassed = m.StateField And StreetPassed = m.StreetField) And m.DateField = WorkingStorage.GetCharVal(SaveDateVal) Then
                             If (IIf(m.DirectionField = "", True, IIf(DirectionPassed = m.DirectionField, True, False))) And _
                                 (IIf(m.MeterField = "", True, IIf(MeterPassed = m.MeterField, True, IIf(m.MeterField = "NA" And MeterPassed = "", True, False)))) And _
                                 (IIf(m.NumberField = "", True, IIf(NumberPassed = m.NumberField, True, IIf(m.NumberField = "NA" And NumberPassed = "", True, False)))) And _
                                 (IIf(m.StemField = "", True, IIf(StemPassed = m.StemField, True, False))) Then
                                 TimeResult = m.TimeField
-                                WorkingStorage.StoreCharVal(110, TimeResult) 'saving off the chalk time 
+                                WorkingStorage.StoreCharVal(ChalkTimeVal, TimeResult) 'saving off the chalk time 
                                 Exit Do
                             End If
                         End If

@@ -39,7 +39,7 @@ Public Class FChalkTime
         Button1.Visible = False
         Me.Refresh()
 
-        WorkingStorage.StoreLongVal(6, 0)
+        WorkingStorage.StoreLongVal(CurrentChaOrderVal, 0)
 
         ProgramFlow.GetNextChalkingForm()
 
@@ -50,7 +50,7 @@ Public Class FChalkTime
 
     Private Sub FChalkTime_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "MARCAR"
             Label1.Text = "ACTUAL"
         End If
@@ -66,43 +66,43 @@ Public Class FChalkTime
         Dim FileName As String
         Dim ChalkLine As String = ""
 
-        RealTime = WorkingStorage.GetCharVal(45)
-        ChalkSave = WorkingStorage.GetCharVal(46)
+        RealTime = WorkingStorage.GetCharVal(PrintTimeVal)
+        ChalkSave = WorkingStorage.GetCharVal(SaveTimeVal)
 
-        ChalkLine = WorkingStorage.GetCharVal(320)
+        ChalkLine = WorkingStorage.GetCharVal(SaveChalkPlateVal)
         ' Each PadRight fixes where the next value starts, matching the offsets in
         ' ChalkTimeRecord: plate 0, street 8, direction 11, meter 12, state 20, time 22, id 26,
         ' date 31, stem 37, number 39, end 45. PadRight never truncates, so a value longer than
         ' its slot shifts every later field.
         ChalkLine = ChalkLine.PadRight(8, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(323)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveChalkStreetVal)
         ChalkLine = ChalkLine.PadRight(11, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(324)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveChalkDirectionVal)
         ChalkLine = ChalkLine.PadRight(12, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(325)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveChalkMeterVal)
         ChalkLine = ChalkLine.PadRight(20, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(321)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveChalkStateVal)
         ChalkLine = ChalkLine.PadRight(22, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(46)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveTimeVal)
         ChalkLine = ChalkLine.PadRight(26, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(48)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(PrintBadgeVal)
         ChalkLine = ChalkLine.PadRight(31, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(44)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveDateVal)
         ChalkLine = ChalkLine.PadRight(37, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(322)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveChalkStemVal)
         ChalkLine = ChalkLine.PadRight(39, " "c)
-        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(326)
+        ChalkLine = ChalkLine + WorkingStorage.GetCharVal(SaveChalkNumberVal)
         ' Padding to 45 keeps the line long enough for the Substring(39, 6) in NumberField.
         ChalkLine = ChalkLine.PadRight(45, " "c)
 
 
-        FileName = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
+        FileName = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
         If System.IO.File.Exists("\dordalia\" + FileName) = True Then
-            SeekChalkPlate(WorkingStorage.GetCharVal(320), WorkingStorage.GetCharVal(323), WorkingStorage.GetCharVal(324), WorkingStorage.GetCharVal(325), WorkingStorage.GetCharVal(321), WorkingStorage.GetCharVal(322), WorkingStorage.GetCharVal(326))
+            SeekChalkPlate(WorkingStorage.GetCharVal(SaveChalkPlateVal), WorkingStorage.GetCharVal(SaveChalkStreetVal), WorkingStorage.GetCharVal(SaveChalkDirectionVal), WorkingStorage.GetCharVal(SaveChalkMeterVal), WorkingStorage.GetCharVal(SaveChalkStateVal), WorkingStorage.GetCharVal(SaveChalkStemVal), WorkingStorage.GetCharVal(SaveChalkNumberVal))
             ' No match, including an empty plate, means a new chalk: show the current time and
             ' append the line.
-            If WorkingStorage.GetCharVal(110) = "NONE" Then
+            If WorkingStorage.GetCharVal(ChalkTimeVal) = "NONE" Then
                 ChalkTime = RealTime
                 CurrentTime = "NEW"
                 Label2.Text = ChalkTime
@@ -114,12 +114,12 @@ Public Class FChalkTime
                 ' Close the stream.
                 sw.Close()
             Else
-                ChalkTime = WorkingStorage.GetCharVal(110)
+                ChalkTime = WorkingStorage.GetCharVal(ChalkTimeVal)
                 ' Turns the stored four-digit time into display form, so "0915" becomes "09:15".
                 ' The stored value needs at least four characters.
                 ChalkTime = ChalkTime.Substring(0, 2) + ":" + ChalkTime.Substring(2, 2)
                 Label2.Text = ChalkTime
-                Label4.Text = WorkingStorage.GetCharVal(45)
+                Label4.Text = WorkingStorage.GetCharVal(PrintTimeVal)
             End If
         Else
             ' Without this file the vehicle cannot have been recorded, so no search is made.
@@ -156,13 +156,13 @@ Public Class FChalkTime
         Dim FileName As String
 
         ' Slot 110 is reset to "NONE" first, so an empty plate or a missing file reports no match.
-        WorkingStorage.StoreCharVal(110, ChalkTimeMatched)
+        WorkingStorage.StoreCharVal(ChalkTimeVal, ChalkTimeMatched)
 
         If PlatePassed = Nothing Or PlatePassed = "" Then
             Exit Sub
         End If
 
-        FileName = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
+        FileName = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
         If System.IO.File.Exists("\DORDALIA\" + FileName) Then
             Using sr1 As StreamReader = New StreamReader("\DORDALIA\" + FileName)
@@ -174,9 +174,9 @@ Public Class FChalkTime
                         ' A line matches only if its date equals value 44, so only entries with
                         ' that date count. And evaluates every field, not stopping at the first
                         ' mismatch.
-                        If PlatePassed = Record.PlateField And StatePassed = Record.StateField And DirectionPassed = Record.DirectionField And MeterPassed = Record.MeterField And NumberPassed = Record.NumberField And StreetPassed = Record.StreetField And Record.DateField = WorkingStorage.GetCharVal(44) And StemPassed = Record.StemField Then
+                        If PlatePassed = Record.PlateField And StatePassed = Record.StateField And DirectionPassed = Record.DirectionField And MeterPassed = Record.MeterField And NumberPassed = Record.NumberField And StreetPassed = Record.StreetField And Record.DateField = WorkingStorage.GetCharVal(SaveDateVal) And StemPassed = Record.StemField Then
                             ChalkTimeMatched = Record.TimeField()
-                            WorkingStorage.StoreCharVal(110, ChalkTimeMatched)
+                            WorkingStorage.StoreCharVal(ChalkTimeVal, ChalkTimeMatched)
                             Exit Do
                         End If
                     End If

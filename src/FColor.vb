@@ -80,14 +80,14 @@ Public Class FColor
             ' so "BLUE    B" shows "BLUE    " and stores "B". A shorter result has no code and
             ' stores "X" instead.
             If ColorDesc.Length >= 9 Then
-                WorkingStorage.StoreCharVal(29, ColorDesc.Substring(8, 1))
+                WorkingStorage.StoreCharVal(SaveColorVal, ColorDesc.Substring(8, 1))
             Else
-                WorkingStorage.StoreCharVal(29, "X")
+                WorkingStorage.StoreCharVal(SaveColorVal, "X")
             End If
 
             ' Slot 28 is read back on load when there is no bar code, so reopening the form starts
             ' from this color.
-            WorkingStorage.StoreCharVal(28, Label1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(PrintColorVal, Label1.Text.ToUpper)
 
             '   Get the next form to call
             GetNextForm("")
@@ -101,7 +101,7 @@ Public Class FColor
 
     Private Sub FColor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Using the WS get the color for the scanned bar code
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "ENTRE COLOR:"
         End If
 
@@ -111,10 +111,10 @@ Public Class FColor
         Dim BarCodeValue As String = ""
         ' A scanned bar code takes precedence over a typed color. With neither, paging starts from
         ' the first record.
-        BarCodeValue = WorkingStorage.GetCharVal(352)
+        BarCodeValue = WorkingStorage.GetCharVal(AutoColorVal)
         If BarCodeValue = "" Then
             '   If not from Bar Code get what they typed
-            BarCodeValue = WorkingStorage.GetCharVal(28)
+            BarCodeValue = WorkingStorage.GetCharVal(PrintColorVal)
         End If
 
         If BarCodeValue = "" Then

@@ -36,7 +36,7 @@ Public Class FComment
     End Sub
 
     Private Sub FComment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "¿COMENTARIO?"
         End If
         TextBox1.Focus()
@@ -67,9 +67,9 @@ Public Class FComment
         BtnNo.Visible = False
         BTNYes.Visible = False
         Refresh()
-        StoreCharVal(23, "NO COMMENT")
-        StoreCharVal(24, "")
-        StoreCharVal(25, "")
+        StoreCharVal(PrintComment1Val, "NO COMMENT")
+        StoreCharVal(PrintComment2Val, "")
+        StoreCharVal(PrintComment3Val, "")
         NextAfterComments()
         Dispose()
     End Sub
@@ -79,21 +79,21 @@ Public Class FComment
     ''' chain goes on as FViolate's Enter does: meter, else chalk, else sticker, else the order.
     ''' </summary>
     Public Shared Sub NextAfterComments()
-        If GetCharVal(342) = "YES" Then
+        If GetCharVal(CommentLastPrompt) = "YES" Then
             GetNextForm("")
-        ElseIf GetCharVal(54) = "1" And GetCharVal(235) <> "XMETER" And GetCharVal(253) <> "YES" And GetCharVal(255) <> "YES" Then
+        ElseIf GetCharVal(MeterFlagVal) = "1" And GetCharVal(ExpandXMeter) <> "XMETER" And GetCharVal(SpecialMeterFlag) <> "YES" And GetCharVal(MeterLastPrompt) <> "YES" Then
             starter.MeterForm = Nothing
             If starter.MeterForm Is Nothing Then
                 starter.MeterForm = New FMeter()
                 starter.MeterForm.Show()
             End If
-        ElseIf GetCharVal(55) = "1" And GetCharVal(238) <> "CHALKDATA" Then
+        ElseIf GetCharVal(ChalkFlagVal) = "1" And GetCharVal(ChalkData) <> "CHALKDATA" Then
             starter.ChalkForm = Nothing
             If starter.ChalkForm Is Nothing Then
                 starter.ChalkForm = New FChalk()
                 starter.ChalkForm.Show()
             End If
-        ElseIf GetCharVal(57) = "1" Then
+        ElseIf GetCharVal(StickerFlagVal) = "1" Then
             starter.StickerForm = Nothing
             If starter.StickerForm Is Nothing Then
                 starter.StickerForm = New FSticker()

@@ -25,7 +25,7 @@ Public Class FComment1
     End Sub
 
     Private Sub FComment1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "COMENTARIO 1:"
         End If
         TextBox2.Focus()
@@ -42,7 +42,7 @@ Public Class FComment1
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Button1.Visible = False
         Refresh()
-        StoreCharVal(23, TextBox2.Text.ToUpper)
+        StoreCharVal(PrintComment1Val, TextBox2.Text.ToUpper)
         Comment2Form = Nothing
         If Comment2Form Is Nothing Then
             Comment2Form = New FComment2

@@ -25,7 +25,7 @@ Public Class FComment2
     End Sub
 
     Private Sub FComment2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "COMENTARIO 2:"
         End If
         TextBox2.Focus()
@@ -42,7 +42,7 @@ Public Class FComment2
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Button1.Visible = False
         Refresh()
-        StoreCharVal(24, TextBox2.Text.ToUpper)
+        StoreCharVal(PrintComment2Val, TextBox2.Text.ToUpper)
         Comment3Form = Nothing
         If Comment3Form Is Nothing Then
             Comment3Form = New FComment3

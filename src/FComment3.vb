@@ -25,7 +25,7 @@ Public Class FComment3
     End Sub
 
     Private Sub FComment3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "COMENTARIO 3:"
         End If
         TextBox2.Focus()
@@ -42,7 +42,7 @@ Public Class FComment3
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Button1.Visible = False
         Refresh()
-        StoreCharVal(25, TextBox2.Text.ToUpper)
+        StoreCharVal(PrintComment3Val, TextBox2.Text.ToUpper)
         FComment.NextAfterComments()
         Me.Dispose()
     End Sub

@@ -31,7 +31,7 @@ Public Class FCorrectCanadaDate
     End Sub
 
     Private Sub FCorrectCanadaDate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "CORREGIR FECHA:"
             Label1.Text = "AÑO:"
             Label2.Text = "MES:"

@@ -31,7 +31,7 @@ Public Class FCorrectDate
     End Sub
 
     Private Sub FCorrectDate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "CORREGIR FECHA:"
             Label1.Text = "MES:"
             Label2.Text = "DÍA:"

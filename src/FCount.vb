@@ -25,7 +25,7 @@ Public Class FCount
         Dim count As Integer = 0
         Dim strMessage As String
 
-        If GetCharVal(81) = CountDOfTicketsMenu Then
+        If GetCharVal(MenuProgramVal) = CountDOfTicketsMenu Then
             ' COUNTD: citations issued from this book, next number less starting number.
             Dim DordaliaData As Torretor.sDordaliaJ
             DordaliaData.WholeLine = SearchData.GetRecordNumber("\dordalia\DORDALIA.J", 1, 247)
@@ -35,7 +35,7 @@ Public Class FCount
             Else
                 count = Val(DordaliaData.NextCiteNum) - Val(DordaliaData.StartingCiteNum)
             End If
-            If GetCharVal(252) = "SPANISH" Then
+            If GetCharVal(LanguageType) = "SPANISH" Then
                 Label3.Text = "Boletos emitidos:"
             Else
                 Label3.Text = "Tickets Issued:"
@@ -53,7 +53,7 @@ Public Class FCount
                     fs.Close()
                 End Using
             End If
-            If GetCharVal(252) = "SPANISH" Then
+            If GetCharVal(LanguageType) = "SPANISH" Then
                 Label3.Text = "Boletos pendientes:"
             End If
         End If

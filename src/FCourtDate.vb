@@ -28,12 +28,12 @@ Public Class FCourtDate
 
     Private Sub FCourtDate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' A non-empty court message (CUSTOM.A CM) overrides the Spanish caption.
-        If GetCharVal(252) = "SPANISH" Then : Label3.Text = "FECHA DE CORTE:" : End If
+        If GetCharVal(LanguageType) = "SPANISH" Then : Label3.Text = "FECHA DE CORTE:" : End If
         ' The default is today plus the CUSTOM.A DD days; an empty slot 336 gives today.
-        TextBox2.Text = Date.Today.AddDays(Val(GetCharVal(336))).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        TextBox2.Text = Date.Today.AddDays(Val(GetCharVal(CourtDueDays))).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         TextBox2.SelectAll()
         TextBox2.Focus()
-        If GetCharVal(335) <> "" Then : Label3.Text = GetCharVal(335) : End If
+        If GetCharVal(CourtFormMessage) <> "" Then : Label3.Text = GetCharVal(CourtFormMessage) : End If
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -53,8 +53,8 @@ Public Class FCourtDate
             Button1.Visible = False
             Refresh()
             ' 15 is printed (*Court), 16 goes into ticket.r.
-            StoreCharVal(15, CourtDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
-            StoreCharVal(16, CourtDate.ToString("yyMMdd", System.Globalization.CultureInfo.InvariantCulture))
+            StoreCharVal(PrintCourtVal, CourtDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
+            StoreCharVal(SaveCourtVal, CourtDate.ToString("yyMMdd", System.Globalization.CultureInfo.InvariantCulture))
             GetNextSetupForm()
             Me.Dispose()
         Else

@@ -71,13 +71,13 @@ Public Class FCrossStreet
             Button1.Visible = False
             Me.Refresh()
             If StreetDesc.Length >= 34 Then
-                StoreCharVal(132, StreetDesc.Substring(16, 3))
+                StoreCharVal(SaveCrossStreetVal, StreetDesc.Substring(16, 3))
             Else
                 ' A custom cross street gets the same placeholder code as a custom street.
-                StoreCharVal(132, "XXX")
+                StoreCharVal(SaveCrossStreetVal, "XXX")
             End If
 
-            StoreCharVal(131, Label1.Text.ToUpper)
+            StoreCharVal(PrintCrossStreetVal, Label1.Text.ToUpper)
             GetNextForm("")
             Me.Dispose()
         Else
@@ -88,13 +88,13 @@ Public Class FCrossStreet
     End Sub
 
     Private Sub FCrossStreet_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "CRUCE DE CALLE:"
         End If
         TextBox2.SelectAll()
         TextBox2.Focus()
         Dim FoundStreet As String = ""
-        FoundStreet = GetCharVal(131)
+        FoundStreet = GetCharVal(PrintCrossStreetVal)
         If FoundStreet = "" Then
             ' Restarts the shared scroll position before showing a first street.
             RecordPointer = 0

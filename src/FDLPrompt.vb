@@ -53,7 +53,7 @@ Public Class FDLPrompt
         BtnNo.Visible = False
         BTNYes.Visible = False
         Refresh()
-        WorkingStorage.StoreCharVal(358, "YES")
+        WorkingStorage.StoreCharVal(IOUSwipeDLPromptVal, "YES")
         GetNextIOUForm()
         Dispose()
     End Sub
@@ -71,7 +71,7 @@ Public Class FDLPrompt
         BtnNo.Visible = False
         BTNYes.Visible = False
         Refresh()
-        WorkingStorage.StoreCharVal(358, "NO")
+        WorkingStorage.StoreCharVal(IOUSwipeDLPromptVal, "NO")
         GetNextIOUForm()
         Dispose()
     End Sub

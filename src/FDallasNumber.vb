@@ -36,7 +36,7 @@ Public Class FDallasNumber
 
     Private Sub FDallasNumber_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If GetCharVal(252) = "SPANISH" Then Label3.Text = "PARQUÍMETRO:"
+        If GetCharVal(LanguageType) = "SPANISH" Then Label3.Text = "PARQUÍMETRO:"
 
         TextBox2.Focus()
 
@@ -47,8 +47,8 @@ Public Class FDallasNumber
         Button1.Visible = False
         Me.Refresh()
 
-        StoreCharVal(85, TextBox2.Text.ToUpper())
-        StoreCharVal(86, TextBox2.Text.ToUpper())
+        StoreCharVal(PrintDallasMeterVal, TextBox2.Text.ToUpper())
+        StoreCharVal(SaveDallasMeterVal, TextBox2.Text.ToUpper())
 
         GetNextForm("")
         Dispose()

@@ -148,8 +148,8 @@ Partial Public Class FDept
 
             ' Slot 175 gets the single character at index 18 of the record, and slot 174 gets the
             ' two-character code at its start.
-            WorkingStorage.StoreCharVal(175, DeptDesc.Substring(18, 1))
-            WorkingStorage.StoreCharVal(174, DeptDesc.Substring(0, 2))
+            WorkingStorage.StoreCharVal(SaveDeptVal, DeptDesc.Substring(18, 1))
+            WorkingStorage.StoreCharVal(PrintDeptVal, DeptDesc.Substring(0, 2))
             ProgramFlow.GetNextSetupForm()
             Me.Dispose()
         Else

@@ -46,31 +46,31 @@ Public Class FDetails
     End Sub
     Private Sub FDetails_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             SecondLabel.Text = "RAZÓN:"
         End If
         ' The count is reset so each load gets the full five beeps.
         Beeps = 0
-        PlateTwoEnd = WorkingStorage.GetCharVal(72)
-        If WorkingStorage.GetCharVal(81) = "PERMPLAT" Then
+        PlateTwoEnd = WorkingStorage.GetCharVal(PrintBootListPlateVal)
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "PERMPLAT" Then
             PlateLabel.Text = "Permit:"
-            ReasonLabel.Text = WorkingStorage.GetCharVal(62)
+            ReasonLabel.Text = WorkingStorage.GetCharVal(PrintPermitVal)
         End If
-        If WorkingStorage.GetCharVal(81) = "PLATPERM" Then
-            If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "PLATPERM" Then
+            If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
                 PlateLabel.Text = "TABILLA:"
             Else
                 PlateLabel.Text = "Plate:"
             End If
-            ReasonLabel.Text = WorkingStorage.GetCharVal(62)
+            ReasonLabel.Text = WorkingStorage.GetCharVal(PrintPermitVal)
         End If
-        If WorkingStorage.GetCharVal(81) = "VIRTPERM" Then
-            If WorkingStorage.GetCharVal(73) = "ISSUE TICKET NOW" Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "VIRTPERM" Then
+            If WorkingStorage.GetCharVal(PrintBootListReasonVal) = "ISSUE TICKET NOW" Then
                 PlateLabel.Text = "NOT ON FILE:"
             Else
                 PlateLabel.Text = "PERMIT:"
                 ReasonLabel.Text = "IN LOT:"
-                ThirdLabel.Text = WorkingStorage.GetCharVal(188)
+                ThirdLabel.Text = WorkingStorage.GetCharVal(VirtPermDOWVal)
                 PlateTwoEnd = Mid(PlateTwoEnd, 2)
             End If
         ElseIf Mid(PlateTwoEnd, 2, 1) = "X" Then
@@ -83,17 +83,17 @@ Public Class FDetails
 
         PlateLabel.Text = PlateLabel.Text & " " & PlateTwoEnd
         ' This replaces any reason text set above, and Timer1_Tick compares against this value.
-        ReasonLabel.Text = WorkingStorage.GetCharVal(73)
+        ReasonLabel.Text = WorkingStorage.GetCharVal(PrintBootListReasonVal)
         ' There is no Exit Sub here, so a clear permit also writes the hit file and runs the
         ' five-beep sequence, and Timer1 then does nothing for it.
-        If (WorkingStorage.GetCharVal(73) = ">PERMIT CLEAR<") Then
+        If (WorkingStorage.GetCharVal(PrintBootListReasonVal) = ">PERMIT CLEAR<") Then
             Dim shortBeep As New PlaySounds.Sound("windows\alarm2.wav")
             shortBeep.Play()
             Timer1.Enabled = True
         End If
         ' A clear plate writes the check file instead of the hit file, skips the beeps, and
         ' returns to the state screen after Timer1's 2000 ms.
-        If (WorkingStorage.GetCharVal(73) = ">PLATE CLEAR<") Then
+        If (WorkingStorage.GetCharVal(PrintBootListReasonVal) = ">PLATE CLEAR<") Then
             SaveTicket.SaveChecFile()
             Dim shortBeep As New PlaySounds.Sound("windows\alarm2.wav")
             shortBeep.Play()
@@ -106,11 +106,11 @@ Public Class FDetails
         Timer2.Enabled = True
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If WorkingStorage.GetCharVal(269) = "YES" Then
-            If WorkingStorage.GetCharVal(81) = "TICKET" Then
-                PrintBoot = "|" + WorkingStorage.GetCharVal(6) + WorkingStorage.GetCharVal(3)
+        If WorkingStorage.GetCharVal(MultipleBootOccurance) = "YES" Then
+            If WorkingStorage.GetCharVal(MenuProgramVal) = "TICKET" Then
+                PrintBoot = "|" + WorkingStorage.GetCharVal(SaveStateVal) + WorkingStorage.GetCharVal(SavePlateVal)
             Else
-                PrintBoot = WorkingStorage.GetCharVal(72)
+                PrintBoot = WorkingStorage.GetCharVal(PrintBootListPlateVal)
             End If
             ' While GetBootList reports a hit and z is at most 10, each Enter moves z on and the
             ' form stays, so z runs from 2 to 11. Any other result resets z to 2 and leaves the
@@ -119,24 +119,24 @@ Public Class FDetails
                 z = z + 1
             Else
                 z = 2
-                If WorkingStorage.GetCharVal(81) = "TICKET" Then
+                If WorkingStorage.GetCharVal(MenuProgramVal) = "TICKET" Then
                     ' Enter is hidden first, so TrapKey ignores a second Enter while the next form
                     ' loads.
                     Button1.Visible = False
                     Me.Refresh()
                     ProgramFlow.GetNextForm("")
                     Me.Dispose()
-                ElseIf WorkingStorage.GetCharVal(81) = Trim("CHALK") Then
+                ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
                     Button1.Visible = False
                     Me.Refresh()
                     ProgramFlow.GetNextChalkingForm()
                     Me.Dispose()
-                ElseIf WorkingStorage.GetCharVal(81) = "PERMIT" Then
+                ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "PERMIT" Then
 
-                ElseIf WorkingStorage.GetCharVal(81) = "VIRTPERM" Then
+                ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "VIRTPERM" Then
 
-                ElseIf WorkingStorage.GetCharVal(81) = "PERMPLAT" _
-                Or WorkingStorage.GetCharVal(81) = "PLATPERM" Then
+                ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "PERMPLAT" _
+                Or WorkingStorage.GetCharVal(MenuProgramVal) = "PLATPERM" Then
 
                 Else
                     ' Any other mode returns to the state screen.
@@ -150,22 +150,22 @@ Public Class FDetails
                     End If
                 End If
             End If
-        ElseIf WorkingStorage.GetCharVal(81) = "TICKET" Then
+        ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "TICKET" Then
             Button1.Visible = False
             Me.Refresh()
             ProgramFlow.GetNextForm("")
             Me.Dispose()
-        ElseIf WorkingStorage.GetCharVal(81) = "CHALK" Then
+        ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "CHALK" Then
             Button1.Visible = False
             Me.Refresh()
             ProgramFlow.GetNextChalkingForm()
             Me.Dispose()
-        ElseIf WorkingStorage.GetCharVal(81) = "PERMIT" Then
+        ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "PERMIT" Then
 
-        ElseIf WorkingStorage.GetCharVal(81) = "VIRTPERM" Then
+        ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "VIRTPERM" Then
 
-        ElseIf WorkingStorage.GetCharVal(81) = "PERMPLAT" _
-        Or WorkingStorage.GetCharVal(81) = "PLATPERM" Then
+        ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "PERMPLAT" _
+        Or WorkingStorage.GetCharVal(MenuProgramVal) = "PLATPERM" Then
 
         Else
             Button1.Visible = False

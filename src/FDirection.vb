@@ -70,19 +70,19 @@ Public Class FDirection
             Button1.Visible = False
             Me.Refresh()
             '                      * save the direction field
-            StoreCharVal(40, DirectionDesc.Substring(0, 1))
+            StoreCharVal(SaveDirectionVal, DirectionDesc.Substring(0, 1))
             '                      * save the description
-            StoreCharVal(344, DirectionDesc.Substring(0, 1))
+            StoreCharVal(PreviousDirectCodeVal, DirectionDesc.Substring(0, 1))
             ' Everything after the code character is stored as the description.
-            StoreCharVal(39, DirectionDesc.Substring(1))
-            If GetCharVal(81) = Trim("CHALK") Then
+            StoreCharVal(PrintDirectionVal, DirectionDesc.Substring(1))
+            If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
                 '                          * if from chalking then go to next chalking screen
                 '                          * save the direction
                 '                          * and the description for the ID field
-                StoreCharVal(324, DirectionDesc.Substring(0, 1))
+                StoreCharVal(SaveChalkDirectionVal, DirectionDesc.Substring(0, 1))
                 GetNextChalkingForm()
                 Dispose()
-            ElseIf GetCharVal(225) = "CCCALBANY" Then
+            ElseIf GetCharVal(ClientName) = "CCCALBANY" Then
                 NumberForm = Nothing
                 If NumberForm Is Nothing Then
                     NumberForm = New FNumber
@@ -101,18 +101,18 @@ Public Class FDirection
 
 
     Private Sub FDirection_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "ENTRE DIRECCIÓN:"
         End If
         TextBox2.SelectAll()
         TextBox2.Focus()
-        If GetCharVal(237) = "STRICTDIRECTION" Then
-            If GetCharVal(344) = "" Then
+        If GetCharVal(StrictDirectionFlag) = "STRICTDIRECTION" Then
+            If GetCharVal(PreviousDirectCodeVal) = "" Then
                 ' Resets the scroll position so the first ScrollUp starts at the top of Direct.t.
                 RecordPointer = 0
                 DirectionDesc = ScrollUpThroughFile("\dordalia\Direct.t")
             Else
-                DirectionDesc = FindRecordLine(GetCharVal(344), 1, "Direct.t")
+                DirectionDesc = FindRecordLine(GetCharVal(PreviousDirectCodeVal), 1, "Direct.t")
             End If
             '        *  only use direction codes that are valid
             If VerifyDirectionCode(DirectionDesc.Substring(0, 1)) = False Then
@@ -123,12 +123,12 @@ Public Class FDirection
             ShowData()
         Else
             '       	* display down front streets if strict not turned on 
-            If GetCharVal(40) = "" Then
+            If GetCharVal(SaveDirectionVal) = "" Then
                 RecordPointer = 0
                 DirectionDesc = ScrollUpThroughFile("\dordalia\Direct.t")
                 ShowData()
             Else
-                DirectionDesc = FindRecordLine(GetCharVal(40), 1, "Direct.t")
+                DirectionDesc = FindRecordLine(GetCharVal(SaveDirectionVal), 1, "Direct.t")
                 ShowData()
             End If
         End If
@@ -136,7 +136,7 @@ Public Class FDirection
     End Sub
 
     Private Sub BtnRight_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnRight.Click
-        If GetCharVal(237) = "STRICTDIRECTION" Then
+        If GetCharVal(StrictDirectionFlag) = "STRICTDIRECTION" Then
             Do
                 DirectionDesc = ScrollUpThroughFile("\dordalia\Direct.t")
             Loop Until VerifyDirectionCode(DirectionDesc.Substring(0, 1)) = True
@@ -147,7 +147,7 @@ Public Class FDirection
     End Sub
 
     Private Sub BtnLeft_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnLeft.Click
-        If GetCharVal(237) = "STRICTDIRECTION" Then
+        If GetCharVal(StrictDirectionFlag) = "STRICTDIRECTION" Then
             Do
                 DirectionDesc = ScrollDownThroughFile("\dordalia\Direct.t")
             Loop Until VerifyDirectionCode(DirectionDesc.Substring(0, 1)) = True
@@ -163,7 +163,7 @@ Public Class FDirection
             ' The typed text is uppercased and matched on its full length. MaxLength is 1, so this
             ' is a one-character code lookup.
             DirectionDesc = FindRecordLine(TextBox2.Text.ToUpper, TextBox2.Text.Length, "Direct.t")
-            If GetCharVal(237) = "STRICTDIRECTION" Then
+            If GetCharVal(StrictDirectionFlag) = "STRICTDIRECTION" Then
                 If VerifyDirectionCode(DirectionDesc.Substring(0, 1)) = False Then
                     '            * check code ok if not then search down
                     '            * display
@@ -212,14 +212,14 @@ Public Class FDirection
         CodeSE = ""
         CodeNW = ""
         CodeNE = ""
-        CodeN = GetCharVal(90)      ' = pi^.e_quadrant_flag(1) = "N"
-        CodeS = GetCharVal(91)      ' = pi^.e_quadrant_flag(2) = "N"
-        CodeE = GetCharVal(92)      ' = pi^.e_quadrant_flag(3) = "N"
-        CodeW = GetCharVal(93)      ' = pi^.e_quadrant_flag(4) = "N"
-        CodeSW = GetCharVal(94)      ' = pi^.e_quadrant_flag(5) = "N"
-        CodeSE = GetCharVal(95)      ' = pi^.e_quadrant_flag(6) = "N"
-        CodeNW = GetCharVal(96)      ' = pi^.e_quadrant_flag(7) = "N"
-        CodeNE = GetCharVal(97)      ' = pi^.e_quadrant_flag(8) = "N"
+        CodeN = GetCharVal(SaveStreetNVal)      ' = pi^.e_quadrant_flag(1) = "N"
+        CodeS = GetCharVal(SaveStreetSVal)      ' = pi^.e_quadrant_flag(2) = "N"
+        CodeE = GetCharVal(SaveStreetEVal)      ' = pi^.e_quadrant_flag(3) = "N"
+        CodeW = GetCharVal(SaveStreetWVal)      ' = pi^.e_quadrant_flag(4) = "N"
+        CodeSW = GetCharVal(SaveStreetNWVal)      ' = pi^.e_quadrant_flag(5) = "N"
+        CodeSE = GetCharVal(SaveStreetNEVal)      ' = pi^.e_quadrant_flag(6) = "N"
+        CodeNW = GetCharVal(SaveStreetSWVal)      ' = pi^.e_quadrant_flag(7) = "N"
+        CodeNE = GetCharVal(SaveStreetSEVal)      ' = pi^.e_quadrant_flag(8) = "N"
         If (CodeToCheck = "8" Or CodeToCheck = "N") AndAlso CodeN = "N" Then
             Return False
         ElseIf (CodeToCheck = "2" Or CodeToCheck = "S") AndAlso CodeS = "N" Then

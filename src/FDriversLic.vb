@@ -38,7 +38,7 @@ Public Class FDriversLic
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Stored upper-cased; the box holds at most 8 characters, and an empty box is stored as
         ' is.
-        WorkingStorage.StoreCharVal(284, TextBox1.Text.ToUpper)
+        WorkingStorage.StoreCharVal(SaveDriversLicVal, TextBox1.Text.ToUpper)
         TextBox1.Visible = False
         Refresh()
         GetNextForm("")
@@ -47,7 +47,7 @@ Public Class FDriversLic
 
     Private Sub FPlate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Slot 252 holding "SPANISH" switches the caption.
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Licencia:"
         End If
         TextBox1.Focus()

@@ -74,7 +74,7 @@ Public Class FExtdType
 
         Dim X As String = ""
         ' Slot 348 holds the last chosen description; empty means start from record 0.
-        X = GetCharVal(348)
+        X = GetCharVal(PreviousExtdTypeCodeVal)
         If X = "" Then
             RecordPointer = 0
             ExtdTypeDesc = ScrollUpThroughFile("\dordalia\EXTDTYPE.A")
@@ -118,10 +118,10 @@ Public Class FExtdType
         If Label1.Text <> "NOT FOUND" Then
             Button1.Visible = False
             Me.Refresh()
-            StoreCharVal(191, ExtdTypeDesc.Substring(20, 3))
-            StoreCharVal(190, ExtdTypeDesc.Substring(0, 20))
+            StoreCharVal(SaveExtdTypeVal, ExtdTypeDesc.Substring(20, 3))
+            StoreCharVal(PrintExtdTypeVal, ExtdTypeDesc.Substring(0, 20))
             ' Saving the description in 348 makes the next visit reopen at this record.
-            StoreCharVal(348, ExtdTypeDesc.Substring(0, 20))
+            StoreCharVal(PreviousExtdTypeCodeVal, ExtdTypeDesc.Substring(0, 20))
             GetNextForm("")
             Me.Dispose()
             Exit Sub

@@ -44,7 +44,7 @@ Public Class FFirstName
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Stored uppercased in slot 285; an empty name is accepted.
-        StoreCharVal(285, TextBox1.Text.ToUpper)
+        StoreCharVal(SaveFirstNameVal, TextBox1.Text.ToUpper)
         TextBox1.Visible = False
         Me.Refresh()
         GetNextForm("")
@@ -56,7 +56,7 @@ Public Class FFirstName
 
         ' Slot 252 holds the language; only "SPANISH" changes the label, otherwise the designer's
         ' English text stays.
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
 
             Me.Label3.Text = "NOMBRE:"
 

@@ -18,13 +18,13 @@ Public Class FGetBoot
         Dim lngFileSize As Long = 0
         ' The server at value 281 is tried first and 292 is the fallback. If neither answers,
         ' CurrentIpAddress keeps whatever it held before.
-        lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(281) + "/unload.asp")
+        lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(UploadIPAddress) + "/unload.asp")
         If lngFileSize > 0 Then
-            starter.CurrentIpAddress = WorkingStorage.GetCharVal(281)
+            starter.CurrentIpAddress = WorkingStorage.GetCharVal(UploadIPAddress)
         Else
-            lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(292) + "/unload.asp")
+            lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(AlternateIPAddress) + "/unload.asp")
             If lngFileSize > 0 Then
-                starter.CurrentIpAddress = WorkingStorage.GetCharVal(292)
+                starter.CurrentIpAddress = WorkingStorage.GetCharVal(AlternateIPAddress)
             End If
         End If
 
@@ -41,10 +41,10 @@ Public Class FGetBoot
             System.IO.File.Delete("\dordalia\ALL.A")
         End If
         HTTPFileTransfer.RefreshFile("ALL.A")
-        If (System.IO.File.Exists("\dordalia\" & Trim(WorkingStorage.GetCharVal(48)) & ".A")) Then
-            System.IO.File.Delete("\dordalia\" & Trim(WorkingStorage.GetCharVal(48)) & ".A")
+        If (System.IO.File.Exists("\dordalia\" & Trim(WorkingStorage.GetCharVal(PrintBadgeVal)) & ".A")) Then
+            System.IO.File.Delete("\dordalia\" & Trim(WorkingStorage.GetCharVal(PrintBadgeVal)) & ".A")
         End If
-        HTTPFileTransfer.RefreshFile(Trim(WorkingStorage.GetCharVal(48)) & ".A")
+        HTTPFileTransfer.RefreshFile(Trim(WorkingStorage.GetCharVal(PrintBadgeVal)) & ".A")
 
         ' Uploads happen only when ticket.r exists. The other record files and photos stay on the
         ' device until a ticket file is also waiting.
@@ -65,13 +65,13 @@ Public Class FGetBoot
         Dim strFileFound As String
         Dim strFileName As String
         strWork = ""
-        lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(281) + "/connected.asp")
+        lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(UploadIPAddress) + "/connected.asp")
         If lngFileSize > 0 Then
-            starter.CurrentIpAddress = WorkingStorage.GetCharVal(281)
+            starter.CurrentIpAddress = WorkingStorage.GetCharVal(UploadIPAddress)
         Else
-            lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(292) + "/connected.asp")
+            lngFileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(AlternateIPAddress) + "/connected.asp")
             If lngFileSize > 0 Then
-                starter.CurrentIpAddress = WorkingStorage.GetCharVal(292)
+                starter.CurrentIpAddress = WorkingStorage.GetCharVal(AlternateIPAddress)
             End If
         End If
         ' When neither server answers connected.asp, nothing is uploaded and no local file is
@@ -80,7 +80,7 @@ Public Class FGetBoot
             GetDate.GetDateTime()
             ' The three values are joined with underscores, so "X", "Y" and "Z" give TICKX_Y_Z.R.
             ' Every record type uses the same suffix.
-            strWork = WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + "_" + WorkingStorage.GetCharVal(78)
+            strWork = WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + "_" + WorkingStorage.GetCharVal(CheckTimeVal)
 
             'now upload file
             blnReturn = HTTPFileTransfer.UploadFile("\dordalia\ticket.r", "http://" & starter.CurrentIpAddress.Trim & "/DemoTickets/TICK" & strWork.ToUpper & ".R")
@@ -142,7 +142,7 @@ Public Class FGetBoot
 
             ' The chalk file named after values 282 and 218 alone is skipped and kept. Every other
             ' CHAL* file is sent under its own name.
-            strRsqHeader = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
+            strRsqHeader = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
             For Each fname As String In System.IO.Directory.GetFiles("\dordalia", "CHAL*")
                 strFileFound = System.IO.Path.GetFileName(fname)

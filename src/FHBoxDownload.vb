@@ -6,7 +6,7 @@ Public Class FHBoxDownload
         Me.Refresh()
         ' The lot's day file as FHBoxUpload last sent it, named as slot 257 names it. When the
         ' server has none, any local file stays as it is.
-        Dim HonorFile As String = Trim(GetCharVal(147)) + "_" + GetCharVal(218) + ".HON"
+        Dim HonorFile As String = Trim(GetCharVal(SaveHBoxCodeVal)) + "_" + GetCharVal(StampDateVal) + ".HON"
         HTTPFileTransfer.DownloadFile("\dordalia\WHBox\" + HonorFile, "http://" + starter.CurrentIpAddress.Trim + "/DemoTickets/WHBox/" + HonorFile)
         GetNextRatesForm()
         Me.Dispose()

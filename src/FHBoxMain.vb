@@ -83,46 +83,46 @@ Public Class FHBoxMain
             ' Padding to 96 keeps every Substring below in range when a record line is short; the
             ' last slice (90, 5) ends at index 95.
             HBoxMainDesc = HBoxMainDesc.PadRight(96, CChar(" "))
-            StoreCharVal(147, HBoxMainDesc.Substring(0, 5))
-            StoreCharVal(148, HBoxMainDesc.Substring(5, 20))
-            StoreCharVal(201, HBoxMainDesc.Substring(25, 1))
-            StoreCharVal(202, HBoxMainDesc.Substring(26, 1))
-            StoreCharVal(203, HBoxMainDesc.Substring(27, 1))
-            StoreCharVal(204, HBoxMainDesc.Substring(28, 1))
-            StoreCharVal(205, HBoxMainDesc.Substring(29, 1))
-            StoreCharVal(206, HBoxMainDesc.Substring(30, 1))
-            StoreCharVal(207, HBoxMainDesc.Substring(31, 1))
-            StoreCharVal(208, HBoxMainDesc.Substring(32, 1))
-            StoreCharVal(209, HBoxMainDesc.Substring(33, 1))
-            StoreCharVal(210, HBoxMainDesc.Substring(34, 1))
-            StoreCharVal(211, HBoxMainDesc.Substring(35, 1))
-            StoreCharVal(212, HBoxMainDesc.Substring(36, 1))
-            StoreCharVal(213, HBoxMainDesc.Substring(37, 1))
-            StoreCharVal(214, HBoxMainDesc.Substring(38, 1))
-            StoreCharVal(215, HBoxMainDesc.Substring(39, 1))
-            StoreCharVal(216, HBoxMainDesc.Substring(40, 1))
-            StoreCharVal(149, HBoxMainDesc.Substring(41, 4))
+            StoreCharVal(SaveHBoxCodeVal, HBoxMainDesc.Substring(0, 5))
+            StoreCharVal(SaveHBoxLotVal, HBoxMainDesc.Substring(5, 20))
+            StoreCharVal(SaveHBox20MinVal, HBoxMainDesc.Substring(25, 1))
+            StoreCharVal(SaveHBox30MinVal, HBoxMainDesc.Substring(26, 1))
+            StoreCharVal(SaveHBox40MinVal, HBoxMainDesc.Substring(27, 1))
+            StoreCharVal(SaveHBox60MinVal, HBoxMainDesc.Substring(28, 1))
+            StoreCharVal(SaveHBox80MinVal, HBoxMainDesc.Substring(29, 1))
+            StoreCharVal(SaveHBox90MinVal, HBoxMainDesc.Substring(30, 1))
+            StoreCharVal(SaveHBox100MinVal, HBoxMainDesc.Substring(31, 1))
+            StoreCharVal(SaveHBox2HoursVal, HBoxMainDesc.Substring(32, 1))
+            StoreCharVal(SaveHBox3HoursVal, HBoxMainDesc.Substring(33, 1))
+            StoreCharVal(SaveHBox4HoursVal, HBoxMainDesc.Substring(34, 1))
+            StoreCharVal(SaveHBox5HoursVal, HBoxMainDesc.Substring(35, 1))
+            StoreCharVal(SaveHBox6HoursVal, HBoxMainDesc.Substring(36, 1))
+            StoreCharVal(SaveHBox7HoursVal, HBoxMainDesc.Substring(37, 1))
+            StoreCharVal(SaveHBox8HoursVal, HBoxMainDesc.Substring(38, 1))
+            StoreCharVal(SaveHBox9HoursVal, HBoxMainDesc.Substring(39, 1))
+            StoreCharVal(SaveHBoxDailyVal, HBoxMainDesc.Substring(40, 1))
+            StoreCharVal(SaveHBoxSpacesVal, HBoxMainDesc.Substring(41, 4))
             ' When slot 272 is YES, slots 150 to 152 get "0.00" instead of the record's fields at
             ' 45, 54 and 63.
-            If GetCharVal(272) = "YES" Then
-                StoreCharVal(150, "0.00")
-                StoreCharVal(151, "0.00")
-                StoreCharVal(152, "0.00")
+            If GetCharVal(HBoxEnterRate) = "YES" Then
+                StoreCharVal(SaveHBoxDayAmtVal, "0.00")
+                StoreCharVal(SaveHBoxHourAmtVal, "0.00")
+                StoreCharVal(SaveHBoxHalfAmtVal, "0.00")
             Else
-                StoreCharVal(150, HBoxMainDesc.Substring(45, 9))
-                StoreCharVal(151, HBoxMainDesc.Substring(54, 9))
-                StoreCharVal(152, HBoxMainDesc.Substring(63, 9))
+                StoreCharVal(SaveHBoxDayAmtVal, HBoxMainDesc.Substring(45, 9))
+                StoreCharVal(SaveHBoxHourAmtVal, HBoxMainDesc.Substring(54, 9))
+                StoreCharVal(SaveHBoxHalfAmtVal, HBoxMainDesc.Substring(63, 9))
             End If
-            StoreCharVal(153, HBoxMainDesc.Substring(72, 9))
-            StoreCharVal(154, HBoxMainDesc.Substring(81, 9))
-            StoreCharVal(155, HBoxMainDesc.Substring(90, 5))
+            StoreCharVal(SaveHBoxResrvAmtVal, HBoxMainDesc.Substring(72, 9))
+            StoreCharVal(SaveHBoxEBirdAmtVal, HBoxMainDesc.Substring(81, 9))
+            StoreCharVal(SaveHBoxEBirdTimeVal, HBoxMainDesc.Substring(90, 5))
 
-            If GetCharVal(330) = "YES" Then
+            If GetCharVal(WirelessHonorboxVal) = "YES" Then
                 Button1.Visible = False
                 ' Enter is hidden and repainted before the next form opens; this form then
                 ' disposes itself.
                 Me.Refresh()
-                StoreLongVal(194, CInt(Val(TextBox1.Text)))
+                StoreLongVal(EditHonorBoxVal, CInt(Val(TextBox1.Text)))
                 HBoxDownloadForm = Nothing
                 If HBoxDownloadForm Is Nothing Then
                     HBoxDownloadForm = New FHBoxDownload()
@@ -138,7 +138,7 @@ Public Class FHBoxMain
                     Else
                         Button1.Visible = False
                         Me.Refresh()
-                        StoreLongVal(194, CInt(Val(TextBox1.Text)))
+                        StoreLongVal(EditHonorBoxVal, CInt(Val(TextBox1.Text)))
                         GetNextRatesForm()
                         Dispose()
                     End If
@@ -159,46 +159,46 @@ Public Class FHBoxMain
     End Sub
 
     Private Sub FHBoxMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(330) = "YES" Then
+        If GetCharVal(WirelessHonorboxVal) = "YES" Then
             Label2.Visible = False
         End If
 
         GetDateTime()
-        StoreLongVal(13, 17) ' default starts at beginning of ticket list
-        StoreCharVal(301, "")
-        StoreCharVal(302, "")
-        StoreCharVal(303, "")
-        StoreCharVal(304, "")
-        StoreCharVal(305, "")
-        StoreCharVal(306, "")
-        StoreCharVal(307, "")
-        StoreCharVal(308, "")
-        StoreCharVal(309, "")
-        StoreCharVal(310, "")
-        StoreCharVal(311, "")
-        StoreCharVal(312, "")
-        StoreCharVal(313, "")
-        StoreCharVal(150, "")
-        StoreCharVal(152, "")
-        StoreCharVal(151, "")
-        StoreCharVal(316, "")
-        StoreCharVal(317, "")
-        StoreCharVal(318, "")
-        StoreCharVal(319, "")
-        StoreCharVal(156, "DONE")
+        StoreLongVal(CurrentRatesOrderVal, 17) ' default starts at beginning of ticket list
+        StoreCharVal(SaveHBox20MinAmtVal, "")
+        StoreCharVal(SaveHBox40MinAmtVal, "")
+        StoreCharVal(SaveHBox80MinAmtVal, "")
+        StoreCharVal(SaveHBox90MinAmtVal, "")
+        StoreCharVal(SaveHBox100MinAmtVal, "")
+        StoreCharVal(SaveHBox2HoursAmtVal, "")
+        StoreCharVal(SaveHBox3HoursAmtVal, "")
+        StoreCharVal(SaveHBox4HoursAmtVal, "")
+        StoreCharVal(SaveHBox5HoursAmtVal, "")
+        StoreCharVal(SaveHBox6HoursAmtVal, "")
+        StoreCharVal(SaveHBox7HoursAmtVal, "")
+        StoreCharVal(SaveHBox8HoursAmtVal, "")
+        StoreCharVal(SaveHBox9HoursAmtVal, "")
+        StoreCharVal(SaveHBoxDayAmtVal, "")
+        StoreCharVal(SaveHBoxHalfAmtVal, "")
+        StoreCharVal(SaveHBoxHourAmtVal, "")
+        StoreCharVal(SaveHBoxShortCut1Val, "")
+        StoreCharVal(SaveHBoxShortCut2Val, "")
+        StoreCharVal(SaveHBoxShortCut3Val, "")
+        StoreCharVal(SaveHBoxShortCut4Val, "")
+        StoreCharVal(HBoxFlowVal, "DONE")
         ' Slot 194 holds the pass number chosen for editing; it stays 0 until one is chosen.
-        StoreLongVal(194, 0)
+        StoreLongVal(EditHonorBoxVal, 0)
 
         TextBox2.SelectAll()
         TextBox2.Focus()
         ' check to see if theres card data in there
 
-        If GetCharVal(147) = "" Then
+        If GetCharVal(SaveHBoxCodeVal) = "" Then
             RecordPointer = 0 'this sets the start point back to the beginning
             HBoxMainDesc = ScrollUpThroughFile("\dordalia\honorlot.a")
             ShowData()
         Else
-            HBoxMainDesc = FindRecordLine(GetCharVal(147), 5, "honorlot.a")
+            HBoxMainDesc = FindRecordLine(GetCharVal(SaveHBoxCodeVal), 5, "honorlot.a")
             ShowData()
         End If
     End Sub
@@ -218,13 +218,13 @@ Public Class FHBoxMain
             ' A record shorter than 16 characters counts as NOT FOUND.
             If HBoxMainDesc.Length >= 16 Then
                 Label1.Text = Mid(HBoxMainDesc, 6, 20)
-                NumberOfPasses = HowManyPasses("\dordalia\WHBox\" + Mid(HBoxMainDesc, 1, 5).Trim + "_" + GetCharVal(218) + ".HON")
+                NumberOfPasses = HowManyPasses("\dordalia\WHBox\" + Mid(HBoxMainDesc, 1, 5).Trim + "_" + GetCharVal(StampDateVal) + ".HON")
                 Label2.Text = "Checks: " & NumberOfPasses.ToString
 
                 If NumberOfPasses >= 20 Then
                     Label2.Text = "Different Day"
                 End If
-                If NumberOfPasses > 0 And GetCharVal(330) <> "YES" Then
+                If NumberOfPasses > 0 And GetCharVal(WirelessHonorboxVal) <> "YES" Then
                     Button3.Visible = True
                 Else
                     Button3.Visible = False
@@ -246,13 +246,13 @@ Public Class FHBoxMain
             TextBox2.Focus()
             ' The pass file path is the trimmed lot code, an underscore, slot 218 and ".HON",
             ' stored in slot 257 before HowManyPasses is called with an empty name.
-            StoreCharVal(257, "\dordalia\WHBox\" + TextBox2.Text.Trim + "_" + GetCharVal(218) + ".HON")
+            StoreCharVal(HonorFileNameVal, "\dordalia\WHBox\" + TextBox2.Text.Trim + "_" + GetCharVal(StampDateVal) + ".HON")
             NumberOfPasses = HowManyPasses("")
             Label2.Text = "Checks: " & NumberOfPasses.ToString
             If NumberOfPasses >= 20 Then
                 Label2.Text = "Different Day"
             End If
-            If NumberOfPasses > 0 And GetCharVal(330) <> "YES" Then
+            If NumberOfPasses > 0 And GetCharVal(WirelessHonorboxVal) <> "YES" Then
                 Button3.Visible = True
             Else
                 Button3.Visible = False

@@ -34,8 +34,8 @@ Public Class FHBoxPhotos
         Dim dlg As Microsoft.WindowsMobile.Forms.CameraCaptureDialog
         ' Names must end in .JPG because the upload form only collects *.JPG files. The counter
         ' suffix keeps this visit's files apart, so the third picture ends "-3.JPG".
-        Dim Picturefile = "HBOX" + WorkingStorage.GetCharVal(147) + "_" + WorkingStorage.GetCharVal(218) _
-                                            + "_" + WorkingStorage.GetCharVal(78) + "-" + PictureCount.ToString + ".JPG"
+        Dim Picturefile = "HBOX" + WorkingStorage.GetCharVal(SaveHBoxCodeVal) + "_" + WorkingStorage.GetCharVal(StampDateVal) _
+                                            + "_" + WorkingStorage.GetCharVal(CheckTimeVal) + "-" + PictureCount.ToString + ".JPG"
 
         dlg = New Microsoft.WindowsMobile.Forms.CameraCaptureDialog()
         dlg.DefaultFileName = Picturefile
@@ -77,7 +77,7 @@ Public Class FHBoxPhotos
     ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
         ' Hides the keyboard on every repaint, but only on the two device models listed.
-        If (WorkingStorage.GetCharVal(343) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(343) = "T-Mobile_Rhodium") Then
+        If (WorkingStorage.GetCharVal(PhoneModelVal) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(PhoneModelVal) = "T-Mobile_Rhodium") Then
             SIPToggle.HideKeyboard()
         End If
 

@@ -2,7 +2,7 @@ Imports System.IO
 Public Class FHBoxUpload
 
     Private Sub FHBoxUpload_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Label1.Text = "Lot # " + WorkingStorage.GetCharVal(147)
+        Label1.Text = "Lot # " + WorkingStorage.GetCharVal(SaveHBoxCodeVal)
     End Sub
     ''' <summary>
     ''' Sends .HON files, then .RTE files, then photos. Each file is deleted locally only after it

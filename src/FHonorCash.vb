@@ -22,14 +22,14 @@ Public Class FHonorCash
     Private Sub FHonorCash_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Settings must be loaded before the first GetLotNumber, since it uses MaxSpaces,
         ' StartSpaceNumber and CurrentPass.
-        StoreCharVal(157, GetCharVal(46))
+        StoreCharVal(CurrentPassTimeVal, GetCharVal(SaveTimeVal))
         GetDateTime()
-        MaxSpaces = GetLongVal(9)
-        StartSpaceNumber = GetLongVal(12)
+        MaxSpaces = GetLongVal(NumberOfSpacesVal)
+        StartSpaceNumber = GetLongVal(NumStartSpaceVal)
         CurrentSpace = StartSpaceNumber
-        If GetLongVal(194) > 0 Then
+        If GetLongVal(EditHonorBoxVal) > 0 Then
             ' The stored pass is 1-based, but CurrentPass is a 0-based slot index.
-            CurrentPass = GetLongVal(194) - 1
+            CurrentPass = GetLongVal(EditHonorBoxVal) - 1
         ElseIf StampStartTime() = False Then
             SelFuncForm = Nothing
             If SelFuncForm Is Nothing Then 'create instance
@@ -47,68 +47,68 @@ Public Class FHonorCash
                 Me.Dispose()
             End If
         End If
-        Label3.Text = GetCharVal(148)
-        Label1.Text = GetCharVal(45)
+        Label3.Text = GetCharVal(SaveHBoxLotVal)
+        Label1.Text = GetCharVal(PrintTimeVal)
         TextBox1.SelectAll()
         TextBox1.Focus()
 
 
-        If GetCharVal(316) <> "" Then
+        If GetCharVal(SaveHBoxShortCut1Val) <> "" Then
 
 
             ' Val normalizes the setting text. For example, "2" becomes "2.00", "10" becomes
             ' "10.00" and "2.5" becomes "2.50".
-            BTNSC1.Text = Val(GetCharVal(316)).ToString
+            BTNSC1.Text = Val(GetCharVal(SaveHBoxShortCut1Val)).ToString
 
 
             If BTNSC1.Text.Length = 1 Or BTNSC1.Text.Length = 2 Then
-                BTNSC1.Text = Val(GetCharVal(316)).ToString + ".00"
+                BTNSC1.Text = Val(GetCharVal(SaveHBoxShortCut1Val)).ToString + ".00"
             End If
             If BTNSC1.Text.Length = 3 And Mid(BTNSC1.Text, 2, 1) = "." Then
-                BTNSC1.Text = Val(GetCharVal(316)).ToString + "0"
+                BTNSC1.Text = Val(GetCharVal(SaveHBoxShortCut1Val)).ToString + "0"
             End If
             BTNSC1.Visible = True
 
         End If
 
-        If GetCharVal(317) <> "" Then
+        If GetCharVal(SaveHBoxShortCut2Val) <> "" Then
 
-            BTNSC2.Text = Val(GetCharVal(317)).ToString
+            BTNSC2.Text = Val(GetCharVal(SaveHBoxShortCut2Val)).ToString
 
             If BTNSC2.Text.Length = 1 Or BTNSC2.Text.Length = 2 Then
-                BTNSC2.Text = Val(GetCharVal(317)).ToString + ".00"
+                BTNSC2.Text = Val(GetCharVal(SaveHBoxShortCut2Val)).ToString + ".00"
             End If
             If BTNSC2.Text.Length = 3 And Mid(BTNSC2.Text, 2, 1) = "." Then
-                BTNSC2.Text = Val(GetCharVal(317)).ToString + "0"
+                BTNSC2.Text = Val(GetCharVal(SaveHBoxShortCut2Val)).ToString + "0"
             End If
             BTNSC2.Visible = True
 
         End If
 
-        If GetCharVal(318) <> "" Then
+        If GetCharVal(SaveHBoxShortCut3Val) <> "" Then
 
-            BTNSC3.Text = Val(GetCharVal(318)).ToString
+            BTNSC3.Text = Val(GetCharVal(SaveHBoxShortCut3Val)).ToString
 
             If BTNSC3.Text.Length = 1 Or BTNSC3.Text.Length = 2 Then
-                BTNSC3.Text = Val(GetCharVal(318)).ToString + ".00"
+                BTNSC3.Text = Val(GetCharVal(SaveHBoxShortCut3Val)).ToString + ".00"
             End If
             If BTNSC3.Text.Length = 3 And Mid(BTNSC3.Text, 2, 1) = "." Then
-                BTNSC3.Text = Val(GetCharVal(318)).ToString + "0"
+                BTNSC3.Text = Val(GetCharVal(SaveHBoxShortCut3Val)).ToString + "0"
             End If
             BTNSC3.Visible = True
 
 
         End If
 
-        If GetCharVal(319) <> "" Then
+        If GetCharVal(SaveHBoxShortCut4Val) <> "" Then
 
-            BTNSC4.Text = Val(GetCharVal(319)).ToString
+            BTNSC4.Text = Val(GetCharVal(SaveHBoxShortCut4Val)).ToString
 
             If BTNSC4.Text.Length = 1 Or BTNSC4.Text.Length = 2 Then
-                BTNSC4.Text = Val(GetCharVal(319)).ToString + ".00"
+                BTNSC4.Text = Val(GetCharVal(SaveHBoxShortCut4Val)).ToString + ".00"
             End If
             If BTNSC4.Text.Length = 3 And Mid(BTNSC4.Text, 2, 1) = "." Then
-                BTNSC4.Text = Val(GetCharVal(319)).ToString + "0"
+                BTNSC4.Text = Val(GetCharVal(SaveHBoxShortCut4Val)).ToString + "0"
             End If
             BTNSC4.Visible = True
 
@@ -161,7 +161,7 @@ Public Class FHonorCash
             ' There is no space term here, so the stamp lands inside the first 177-character
             ' block, ahead of the first space's record.
             SpaceNumberAddress = CurrentPass * 8 + 15
-            WriteVirtualFile(GetCharVal(257), GetCharVal(46), SpaceNumberAddress)
+            WriteVirtualFile(GetCharVal(HonorFileNameVal), GetCharVal(SaveTimeVal), SpaceNumberAddress)
             Return True
         End If
     End Function
@@ -176,7 +176,7 @@ Public Class FHonorCash
         TextBox1.Focus()
         ' The record number is CurrentSpace - StartSpaceNumber + 2. With spaces starting at 101,
         ' space 101 reads record 2.
-        SpaceData = GetRecordNumberNoLength(GetCharVal(257), CurrentSpace + 1 - (StartSpaceNumber - 1))
+        SpaceData = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace + 1 - (StartSpaceNumber - 1))
         If SpaceData = "ERROR" Then
             Return False
         End If
@@ -325,7 +325,7 @@ Public Class FHonorCash
         ' and pass 0, the write goes to 1 * 177 + 19 = 196. The first space is offset by one whole
         ' record.
         HAddress = (CurrentSpace - StartSpaceNumber + 1) * (11 + 6 + 8 * 20) + HAddress
-        WriteVirtualFile(GetCharVal(257), HowMuchMoney, HAddress)
+        WriteVirtualFile(GetCharVal(HonorFileNameVal), HowMuchMoney, HAddress)
     End Sub
 
     Private Sub BTNSC1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNSC1.Click

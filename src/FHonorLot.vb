@@ -23,33 +23,33 @@ Public Class FHonorLot
     Private Sub FHonorLot_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         GetDateTime()
-        MaxSpaces = GetLongVal(9)
+        MaxSpaces = GetLongVal(NumberOfSpacesVal)
 
-        StartSpaceNumber = GetLongVal(12)
+        StartSpaceNumber = GetLongVal(NumStartSpaceVal)
 
         'Pick the lot space. Lot spaces run from 01 to 99 or max spaces of this lot.
-        If GetCharVal(156) = "DONE" Then
+        If GetCharVal(HBoxFlowVal) = "DONE" Then
             CurrentSpace = StartSpaceNumber
         Else
-            CurrentSpace = GetLongVal(14)
+            CurrentSpace = GetLongVal(HBoxCurrentSpaceVal)
         End If
 
         ' CurrentPass is zero-based: a stored pass of 3 becomes index 2.
-        If GetLongVal(194) > 0 Then
-            CurrentPass = GetLongVal(194) - 1
+        If GetLongVal(EditHonorBoxVal) > 0 Then
+            CurrentPass = GetLongVal(EditHonorBoxVal) - 1
         Else
             CurrentPass = HowManyPasses("") - 1
         End If
 
         ' The reason set by another screen is applied once to the last saved space, then cleared
         ' so a reload does not apply it again.
-        If GetCharVal(161) = "M" Or
-        GetCharVal(161) = "O" Or
-        GetCharVal(161) = "B" Or
-        GetCharVal(161) = "Z" Or
-        GetCharVal(161) = "1" Then
-            StoreNoTicketReason(GetCharVal(161))
-            StoreCharVal(161, "")
+        If GetCharVal(HBoxReasonVal) = "M" Or
+        GetCharVal(HBoxReasonVal) = "O" Or
+        GetCharVal(HBoxReasonVal) = "B" Or
+        GetCharVal(HBoxReasonVal) = "Z" Or
+        GetCharVal(HBoxReasonVal) = "1" Then
+            StoreNoTicketReason(GetCharVal(HBoxReasonVal))
+            StoreCharVal(HBoxReasonVal, "")
         End If
 
         ' An "ERROR" record read returns to the function menu and closes this form.
@@ -62,8 +62,8 @@ Public Class FHonorLot
             End If
         End If
 
-        Label3.Text = GetCharVal(148)
-        Label1.Text = GetCharVal(45)
+        Label3.Text = GetCharVal(SaveHBoxLotVal)
+        Label1.Text = GetCharVal(PrintTimeVal)
 
         TextBox1.SelectAll()
         TextBox1.Focus()
@@ -80,9 +80,9 @@ Public Class FHonorLot
         MemoryLocation = (CurrentPass + 1) * 8 + 10
         ' Uses space 15, the space last saved by SaveSpaceInformation, not CurrentSpace. Example:
         ' start 1, last space 5, pass 2: 5 * 177 + 26 = 911.
-        MemoryLocation = (GetLongVal(15) - StartSpaceNumber + 1) * 177 + MemoryLocation
+        MemoryLocation = (GetLongVal(NoTicketReasonSpaceVal) - StartSpaceNumber + 1) * 177 + MemoryLocation
 
-        WriteVirtualFile(GetCharVal(257), NoTicketReason, MemoryLocation)
+        WriteVirtualFile(GetCharVal(HonorFileNameVal), NoTicketReason, MemoryLocation)
 
     End Sub
 
@@ -108,7 +108,7 @@ Public Class FHonorLot
             If TicketPromptForm Is Nothing Then
                 TicketPromptForm = New FTicketPrompt
                 TicketPromptForm.Show()
-                StoreLongVal(14, CurrentSpace)
+                StoreLongVal(HBoxCurrentSpaceVal, CurrentSpace)
 
                 Dispose()
             End If
@@ -129,11 +129,11 @@ Public Class FHonorLot
 
             ' The "DONE" mark is cleared; FHBoxMain sets it again when the next check begins, so
             ' that check starts at the first space.
-            StoreCharVal(156, "NO")
+            StoreCharVal(HBoxFlowVal, "NO")
 
             StampEndTime()
 
-            If GetCharVal(330) = "YES" Then
+            If GetCharVal(WirelessHonorboxVal) = "YES" Then
 
                 'transmit now
                 HBoxUploadForm = Nothing
@@ -169,7 +169,7 @@ Public Class FHonorLot
 
         MemoryLocation = (CurrentPass - 1) * 8 + 19
 
-        WriteVirtualFile(GetCharVal(257), GetCharVal(46), MemoryLocation)
+        WriteVirtualFile(GetCharVal(HonorFileNameVal), GetCharVal(SaveTimeVal), MemoryLocation)
 
         Return True
 
@@ -182,7 +182,7 @@ Public Class FHonorLot
 
         ' Record 1 holds lot-wide data (read in CheckDollarAmount), so the first space of the lot
         ' is record 2. Example: start 101, space 101 reads record 2.
-        ReadLine = GetRecordNumberNoLength(GetCharVal(257), CurrentSpace + 1 - (StartSpaceNumber - 1))
+        ReadLine = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace + 1 - (StartSpaceNumber - 1))
         If ReadLine = "ERROR" Then Return False
 
         Dim tempstring As String = ""
@@ -338,9 +338,9 @@ Public Class FHonorLot
         ' 4 is left as it is.
         DataToStore = NewPlateNumber.PadRight(3, " ") & TicketType
         'write new plate number to file
-        StoreLongVal(15, CurrentSpace)
-        StoreCharVal(279, CurrentSpace.ToString)
-        WriteVirtualFile(GetCharVal(257), DataToStore.ToUpper, MemoryLocation)
+        StoreLongVal(NoTicketReasonSpaceVal, CurrentSpace)
+        StoreCharVal(HBoxMeterVal, CurrentSpace.ToString)
+        WriteVirtualFile(GetCharVal(HonorFileNameVal), DataToStore.ToUpper, MemoryLocation)
 
         ' Only "T" opens the ticket prompt after saving.
         If TicketType = "T" Then
@@ -378,7 +378,7 @@ Public Class FHonorLot
 
         InsertString = ""
 
-        InsertString = GetRecordNumberNoLength(GetCharVal(257), CurrentSpace + 1 - (StartSpaceNumber - 1))
+        InsertString = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace + 1 - (StartSpaceNumber - 1))
 
         ' Amount paid this pass, stored in cents: "0250" gives 2.50.
         ThisPassAmount = Mid(InsertString, CurrentPass * 8 + 20, 4)
@@ -394,23 +394,23 @@ Public Class FHonorLot
             End If
         End If
 
-        FreeHonorRateAmount = Val(GetCharVal(301))
-        OneDayNightlyRateAmount = Val(GetCharVal(152))
-        OneDayHonorRateAmount = Val(GetCharVal(302))
-        TwoHourNightlyRateAmount = Val(GetCharVal(151))
-        TwoHourHonorRateAmount = Val(GetCharVal(303))
-        LostNightlyRateAmount = Val(GetCharVal(304))
-        LostHonorRateAmount = Val(GetCharVal(305))
-        OnHourNightlyRateAmount = Val(GetCharVal(306))
-        OnHourHonorRateAmount = Val(GetCharVal(307))
-        ThirtyNightlyRateAmount = Val(GetCharVal(308))
-        ThirtyHonorRateAmount = Val(GetCharVal(309))
-        FifteenNightlyRateAmount = Val(GetCharVal(310))
-        FifteenHonorRateAmount = Val(GetCharVal(311))
-        TenNightlyRateAmount = Val(GetCharVal(312))
-        TenHonorRateAmount = Val(GetCharVal(313))
-        FiveNightlyRateAmount = Val(GetCharVal(150))
-        FiveHonorRateAmount = Val(GetCharVal(154))
+        FreeHonorRateAmount = Val(GetCharVal(SaveHBox20MinAmtVal))
+        OneDayNightlyRateAmount = Val(GetCharVal(SaveHBoxHalfAmtVal))
+        OneDayHonorRateAmount = Val(GetCharVal(SaveHBox40MinAmtVal))
+        TwoHourNightlyRateAmount = Val(GetCharVal(SaveHBoxHourAmtVal))
+        TwoHourHonorRateAmount = Val(GetCharVal(SaveHBox80MinAmtVal))
+        LostNightlyRateAmount = Val(GetCharVal(SaveHBox90MinAmtVal))
+        LostHonorRateAmount = Val(GetCharVal(SaveHBox100MinAmtVal))
+        OnHourNightlyRateAmount = Val(GetCharVal(SaveHBox2HoursAmtVal))
+        OnHourHonorRateAmount = Val(GetCharVal(SaveHBox3HoursAmtVal))
+        ThirtyNightlyRateAmount = Val(GetCharVal(SaveHBox4HoursAmtVal))
+        ThirtyHonorRateAmount = Val(GetCharVal(SaveHBox5HoursAmtVal))
+        FifteenNightlyRateAmount = Val(GetCharVal(SaveHBox6HoursAmtVal))
+        FifteenHonorRateAmount = Val(GetCharVal(SaveHBox7HoursAmtVal))
+        TenNightlyRateAmount = Val(GetCharVal(SaveHBox8HoursAmtVal))
+        TenHonorRateAmount = Val(GetCharVal(SaveHBox9HoursAmtVal))
+        FiveNightlyRateAmount = Val(GetCharVal(SaveHBoxDayAmtVal))
+        FiveHonorRateAmount = Val(GetCharVal(SaveHBoxEBirdAmtVal))
 
         ' Order matters: the first rate that is above zero and not above the amount paid decides
         ' the code. A rate of zero is switched off, and if none match the car gets "T".
@@ -458,10 +458,10 @@ Public Class FHonorLot
             Dim AmountPaidFromFile As String
             Dim LotCardData As String = ""
 
-            LotCardData = GetRecordNumberNoLength(GetCharVal(257), 1)
+            LotCardData = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), 1)
 
             ThisSpaceCardData = ""
-            ThisSpaceCardData = GetRecordNumberNoLength(GetCharVal(257), CurrentSpace - StartSpaceNumber + 1)
+            ThisSpaceCardData = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace - StartSpaceNumber + 1)
 
             Lot = 0
             LotData = ""
@@ -664,7 +664,7 @@ Public Class FHonorLot
             ' Remaining balance against the rate at 150, kept at 158. Example: 5.00 - 3.50 = 1.50.
             ThisPassAmount = (FiveNightlyRateAmount - DollarsFromFile).ToString    'subtotal amount
 
-            StoreCharVal(158, (FiveNightlyRateAmount - DollarsFromFile).ToString)
+            StoreCharVal(PrintFeeVal, (FiveNightlyRateAmount - DollarsFromFile).ToString)
         End If
 
         ' First pass has no history, so an unpaid car goes straight to the balance at 158.
@@ -672,7 +672,7 @@ Public Class FHonorLot
             ThisPassAmount = ""
             ThisPassAmount = ((FiveNightlyRateAmount - DollarsFromFile) * 100).ToString    'subtotal amount
 
-            StoreCharVal(158, (FiveNightlyRateAmount - DollarsFromFile).ToString)
+            StoreCharVal(PrintFeeVal, (FiveNightlyRateAmount - DollarsFromFile).ToString)
         End If
 
 
@@ -697,7 +697,7 @@ Public Class FHonorLot
 
         'get time now which is end time
 
-        TimeNow = GetCharVal(157)   'get time HHMM
+        TimeNow = GetCharVal(CurrentPassTimeVal)   'get time HHMM
 
         EndHour = Val(Mid(StampTime, 1, 2))
         EndMinute = Val(Mid(StampTime, 3, 2))
@@ -746,7 +746,7 @@ Public Class FHonorLot
             If TicketPromptForm Is Nothing Then
                 TicketPromptForm = New FTicketPrompt
                 TicketPromptForm.Show()
-                StoreLongVal(14, CurrentSpace)
+                StoreLongVal(HBoxCurrentSpaceVal, CurrentSpace)
 
                 Dispose()
             End If

@@ -12,14 +12,14 @@ Public Class FIOUPrint
 
         ' A reading file is written only when slot 355 holds more than 10 characters. Any file
         ' with the same name is deleted first, so it keeps only this one line.
-        If Len(GetCharVal(355)) > 10 Then
-            Dim HistFileName As String = ("\dordalia\DL-" + GetCharVal(1) + "-" + Trim(GetCharVal(2)) + "-" + Trim(GetCharVal(6)) + ".r")
+        If Len(GetCharVal(IOUReadStringVal)) > 10 Then
+            Dim HistFileName As String = ("\dordalia\DL-" + GetCharVal(PrintCitationVal) + "-" + Trim(GetCharVal(PrintPlateVal)) + "-" + Trim(GetCharVal(SaveStateVal)) + ".r")
             Dim FilePath As String = HistFileName.ToString
             If System.IO.File.Exists(FilePath) = True Then
                 System.IO.File.Delete(FilePath)
             End If
             Using objWriter As New System.IO.StreamWriter(HistFileName)
-                objWriter.WriteLine(GetCharVal(355))
+                objWriter.WriteLine(GetCharVal(IOUReadStringVal))
                 objWriter.Flush()
                 objWriter.Close()
             End Using
@@ -40,11 +40,11 @@ Public Class FIOUPrint
         sRet = SetSerial.OpenPortNew("\DORDALIA\PRINTIOU.TXT")
         ' Val of an empty or non-numeric value gives 0. In that case no copies print, but the port
         ' is still opened and closed.
-        j = Val(GetCharVal(357))
+        j = Val(GetCharVal(IOUReprintCopiesVal))
         For g = 1 To j
             Thread.Sleep(35)
-            StoreCharVal(102, "*START")
-            StoreCharVal(103, "*END")
+            StoreCharVal(PreviousPrintVal, "*START")
+            StoreCharVal(NextPrintVal, "*END")
             PrintALittleBit("\dordalia\IOUlayout.a")
             Thread.Sleep(95)
         Next g

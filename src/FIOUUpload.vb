@@ -22,16 +22,16 @@ Public Class FIOUUpload
         Me.Refresh()
 
         'check IP 1
-        FileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + GetCharVal(281) + "/connected.asp")
+        FileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + GetCharVal(UploadIPAddress) + "/connected.asp")
         ' The second address is tried only when the first returns zero or less. If both fail,
         ' nothing is uploaded.
         If FileSize > 0 Then
-            CurrentIpAddress = GetCharVal(281)
+            CurrentIpAddress = GetCharVal(UploadIPAddress)
         Else
             'check IP 2
-            FileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + GetCharVal(292) + "/connected.asp")
+            FileSize = HTTPFileTransfer.HTTPGetFileSize("http://" + GetCharVal(AlternateIPAddress) + "/connected.asp")
             If FileSize > 0 Then
-                CurrentIpAddress = GetCharVal(292)
+                CurrentIpAddress = GetCharVal(AlternateIPAddress)
             End If
         End If
 
@@ -40,7 +40,7 @@ Public Class FIOUUpload
             GetDateTime()
             ' With slot values "a", "b" and "c" this gives "a_b_c", and the ticket goes to
             ' "/DemoTickets/TICKA_B_C.R" after upper-casing.
-            ReportFielName = GetCharVal(282) + "_" + GetCharVal(218) + "_" + GetCharVal(78)
+            ReportFielName = GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + "_" + GetCharVal(CheckTimeVal)
             Label3.Text = "Uploading Ticket"
             Me.Refresh()
             Dim UploadSourceFile As String = "\dordalia\ticket.r"
@@ -126,7 +126,7 @@ Public Class FIOUUpload
 
             ' The CHAL file named from the current slots 282 and 218 is skipped. Every other CHAL
             ' file is uploaded under its own name.
-            FileName = "CHAL" + GetCharVal(282) + "_" + GetCharVal(218) + ".R"
+            FileName = "CHAL" + GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + ".R"
             Dim arrayFiles As String() = Directory.GetFiles("\dordalia", "CHAL*")
             For Each MyFile In arrayFiles
                 MyFilePat = System.IO.Path.GetFileName(MyFile)

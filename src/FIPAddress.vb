@@ -27,8 +27,8 @@ Public Class FIPAddress
     End Sub
 
     Private Sub FIPAddress_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then : Label3.Text = "SERVIDOR:" : End If
-        TextBox2.Text = GetCharVal(281)
+        If GetCharVal(LanguageType) = "SPANISH" Then : Label3.Text = "SERVIDOR:" : End If
+        TextBox2.Text = GetCharVal(UploadIPAddress)
         TextBox2.SelectAll()
         TextBox2.Focus()
     End Sub
@@ -47,8 +47,8 @@ Public Class FIPAddress
         Refresh()
         ' The upload server (CUSTOM.A UI) and the address the uploads use until FGetBoot picks
         ' the one that answers.
-        StoreCharVal(281, TextBox2.Text.Trim.ToUpper)
-        starter.CurrentIpAddress = GetCharVal(281)
+        StoreCharVal(UploadIPAddress, TextBox2.Text.Trim.ToUpper)
+        starter.CurrentIpAddress = GetCharVal(UploadIPAddress)
         GetNextSetupForm()
         Me.Dispose()
     End Sub

@@ -35,16 +35,16 @@ Public Class FJallerioNumber
 
     Private Sub FJallerioNumber_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If GetCharVal(252) = "SPANISH" Then Label3.Text = "ENTRE NÚMERO:"
+        If GetCharVal(LanguageType) = "SPANISH" Then Label3.Text = "ENTRE NÚMERO:"
 
         ' Shows the value last stored in slot 35, selected so that typing replaces it.
-        TextBox2.Text = CStr(GetCharVal(35))
+        TextBox2.Text = CStr(GetCharVal(PrintNumberVal))
         TextBox2.SelectAll()
         TextBox2.Focus()
 
         ' This runs after the Spanish label, so a value in slot 400 overrides both label texts.
-        If GetCharVal(400) <> "" Then
-            Label3.Text = CStr(GetCharVal(400))
+        If GetCharVal(StreetNumberMessage) <> "" Then
+            Label3.Text = CStr(GetCharVal(StreetNumberMessage))
         End If
 
     End Sub
@@ -54,8 +54,8 @@ Public Class FJallerioNumber
         Button1.Visible = False
         Me.Refresh()
 
-        StoreCharVal(35, TextBox2.Text.ToUpper())
-        StoreCharVal(36, TextBox2.Text.ToUpper())
+        StoreCharVal(PrintNumberVal, TextBox2.Text.ToUpper())
+        StoreCharVal(SaveNumberVal, TextBox2.Text.ToUpper())
 
         GetNextForm("")
         Dispose()

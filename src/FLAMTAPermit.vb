@@ -43,9 +43,9 @@ Public Class FLAMTAPermit
         Me.Refresh()
 
         ' Slot 81 = "PERMIT" before the search, so a miss reads PERMIT CLEAR on the details screen.
-        WorkingStorage.StoreCharVal(81, "PERMIT")
-        WorkingStorage.StoreCharVal(63, Me.TextBox2.Text.ToUpper)
-        BootRoutines.GetBootList("|X" + WorkingStorage.GetCharVal(63), 1, 1)
+        WorkingStorage.StoreCharVal(MenuProgramVal, "PERMIT")
+        WorkingStorage.StoreCharVal(SavePermitVal, Me.TextBox2.Text.ToUpper)
+        BootRoutines.GetBootList("|X" + WorkingStorage.GetCharVal(SavePermitVal), 1, 1)
 
         ' The next form is opened before this one is disposed.
         starter.DetailsForm = Nothing
@@ -70,7 +70,7 @@ Public Class FLAMTAPermit
     End Sub
 
     Private Sub FLAMTAPermit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
 
             Me.Label3.Text = "NÚMERO DE PERMISO:"
         End If

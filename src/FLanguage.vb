@@ -18,7 +18,7 @@ Public Class FLanguage
 
     Private Sub FLanguage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any value in slot 252 other than "SPANISH", including empty, preselects English.
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             TextBox1.Text = "S"
         Else
             TextBox1.Text = "E"
@@ -31,7 +31,7 @@ Public Class FLanguage
         ' Case is ignored. Any other entry keeps the form open with the text selected, so the next
         ' key replaces it.
         If TextBox1.Text.ToUpper = "S" Then
-            WorkingStorage.StoreCharVal(252, "SPANISH")
+            WorkingStorage.StoreCharVal(LanguageType, "SPANISH")
             ' Hiding Enter and repainting first stops a second press while the next setup form
             ' loads.
             Button1.Visible = False
@@ -39,7 +39,7 @@ Public Class FLanguage
             ProgramFlow.GetNextSetupForm()
             Me.Dispose()
         ElseIf TextBox1.Text.ToUpper = "E" Then
-            WorkingStorage.StoreCharVal(252, "ENGLISH")
+            WorkingStorage.StoreCharVal(LanguageType, "ENGLISH")
             Button1.Visible = False
             Refresh()
             ProgramFlow.GetNextSetupForm()

@@ -43,7 +43,7 @@ Public Class FLastFour
     End Sub
 
     Private Sub FLastFour_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "ÚLTIMOS CUATRO DÍGITOS DEL VIN"
         End If
         TextBox2.SelectAll()
@@ -52,12 +52,12 @@ Public Class FLastFour
         ' A "NOPLATE" record skips entry: the last four characters of slot 4 go into slots 60 and
         ' 61 and printing starts, so "ABC12345" gives "2345". Four or fewer characters leave the
         ' form up for manual entry.
-        If WorkingStorage.GetCharVal(3) = "NOPLATE" Then
-            Dim tStr As String = WorkingStorage.GetCharVal(4)
+        If WorkingStorage.GetCharVal(SavePlateVal) = "NOPLATE" Then
+            Dim tStr As String = WorkingStorage.GetCharVal(SaveVinVal)
             If tStr.Length > 4 Then
                 tStr = tStr.Substring((tStr.Length - 4), 4)
-                WorkingStorage.StoreCharVal(60, tStr)
-                WorkingStorage.StoreCharVal(61, tStr)
+                WorkingStorage.StoreCharVal(PrintLastFourVal, tStr)
+                WorkingStorage.StoreCharVal(SaveLastFourVal, tStr)
 
                 starter.PrintForm = Nothing
                 If starter.PrintForm Is Nothing Then
@@ -90,26 +90,26 @@ Public Class FLastFour
             Dim spCase As Boolean = False
             ' Letter codes store their full word and skip the four-character minimum.
             If TextBox2.Text.ToUpper = "I" Then
-                WorkingStorage.StoreCharVal(60, "ILLEGIBLE")
-                WorkingStorage.StoreCharVal(61, "ILLEGIBLE")
+                WorkingStorage.StoreCharVal(PrintLastFourVal, "ILLEGIBLE")
+                WorkingStorage.StoreCharVal(SaveLastFourVal, "ILLEGIBLE")
                 spCase = True
             ElseIf TextBox2.Text.ToUpper = "C" Then
-                WorkingStorage.StoreCharVal(60, "COVERED")
-                WorkingStorage.StoreCharVal(61, "COVERED")
+                WorkingStorage.StoreCharVal(PrintLastFourVal, "COVERED")
+                WorkingStorage.StoreCharVal(SaveLastFourVal, "COVERED")
                 spCase = True
             ElseIf TextBox2.Text.ToUpper = "D" Then
-                WorkingStorage.StoreCharVal(60, "DRIVE AWAY")
-                WorkingStorage.StoreCharVal(61, "DRIVE AWAY")
+                WorkingStorage.StoreCharVal(PrintLastFourVal, "DRIVE AWAY")
+                WorkingStorage.StoreCharVal(SaveLastFourVal, "DRIVE AWAY")
                 spCase = True
             ElseIf TextBox2.Text.ToUpper = "N" Then
-                WorkingStorage.StoreCharVal(60, "VIN NOT FOUND")
-                WorkingStorage.StoreCharVal(61, "VIN NOT FOUND")
+                WorkingStorage.StoreCharVal(PrintLastFourVal, "VIN NOT FOUND")
+                WorkingStorage.StoreCharVal(SaveLastFourVal, "VIN NOT FOUND")
                 spCase = True
             Else
                 ' Other entries are stored uppercased before the length check, so a short entry
                 ' still overwrites slots 60 and 61.
-                WorkingStorage.StoreCharVal(60, TextBox2.Text.ToUpper)
-                WorkingStorage.StoreCharVal(61, TextBox2.Text.ToUpper)
+                WorkingStorage.StoreCharVal(PrintLastFourVal, TextBox2.Text.ToUpper)
+                WorkingStorage.StoreCharVal(SaveLastFourVal, TextBox2.Text.ToUpper)
             End If
             If TextBox2.Text.Length < 4 And spCase = False Then
                 Label1.Text = "Not Enough Digits"
@@ -119,7 +119,7 @@ Public Class FLastFour
                 Button1.Visible = False
                 Refresh()
                 ' "SANTACRUZ" in slot 225 hands off to the next form instead of printing.
-                If WorkingStorage.GetCharVal(225) = "SANTACRUZ" Then
+                If WorkingStorage.GetCharVal(ClientName) = "SANTACRUZ" Then
                     Call ProgramFlow.GetNextForm("")
                 Else
                     starter.PrintForm = Nothing

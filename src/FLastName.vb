@@ -11,7 +11,7 @@ Public Class FLastName
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Upper-cased before storing in slot 286. The box is hidden and the form repainted before
         ' the next form is built.
-        StoreCharVal(286, TextBox1.Text.ToUpper)
+        StoreCharVal(SaveLastNameVal, TextBox1.Text.ToUpper)
         TextBox1.Visible = False
         Me.Refresh()
         GetNextForm("")
@@ -20,7 +20,7 @@ Public Class FLastName
 
     Private Sub FPlate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Only the caption changes for Spanish; the stored value is the same.
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "APELLIDO:"
         End If
         TextBox1.Focus()

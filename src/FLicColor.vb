@@ -65,7 +65,7 @@ Public Class FLicColor
         Dim LookupLicColor As String = ""
         ' Slot 349 holds the last chosen description. If it is empty, browsing starts at the first
         ' record; otherwise that record is looked up again.
-        LookupLicColor = GetCharVal(349)
+        LookupLicColor = GetCharVal(PreviousLicColorCodeVal)
         If LookupLicColor = "" Then
             RecordPointer = 0
             LicColorDesc = ScrollUpThroughFile("\dordalia\LICCOLOR.A")
@@ -102,9 +102,9 @@ Public Class FLicColor
             Button1.Visible = False
             Me.Refresh()
             ' Slot 193 gets the code; slots 192 and 349 get the description.
-            StoreCharVal(193, LicColorDesc.Substring(20, 3))
-            StoreCharVal(192, LicColorDesc.Substring(0, 20))
-            StoreCharVal(349, LicColorDesc.Substring(0, 20))
+            StoreCharVal(SaveLicColorVal, LicColorDesc.Substring(20, 3))
+            StoreCharVal(PrintLicColorVal, LicColorDesc.Substring(0, 20))
+            StoreCharVal(PreviousLicColorCodeVal, LicColorDesc.Substring(0, 20))
             GetNextForm("")
             Me.Dispose()
         Else

@@ -18,7 +18,7 @@ Public Class FLineCount
     Private Sub FLineCount_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Only the exact value "SPANISH" switches to Spanish text; any other value keeps the
         ' English labels.
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "BOLETO CANCELADO"
             Label1.Text = "FAVOR DE ALINEAR EL PAPEL"
             Label2.Text = "ENTONCES OPRIMA <ENTER>"

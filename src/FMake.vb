@@ -80,11 +80,11 @@ ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyUp
             ' A line shorter than 18 characters carries no code, for example typed text that
             ' matched no record, so "XX" is stored.
             If MakeDesc.Length >= 18 Then
-                StoreCharVal(27, MakeDesc.Substring(16, 2))
+                StoreCharVal(SaveMakeVal, MakeDesc.Substring(16, 2))
             Else
-                StoreCharVal(27, "XX")
+                StoreCharVal(SaveMakeVal, "XX")
             End If
-            StoreCharVal(26, Label1.Text.ToUpper)
+            StoreCharVal(PrintMakeVal, Label1.Text.ToUpper)
             GetNextForm("")
             Me.Dispose()	  			   'Kill this form.
         Else
@@ -95,7 +95,7 @@ ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyUp
     End Sub
 
     Private Sub FMake_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "ENTRE MARCA:"
         End If
         TextBox2.SelectAll()
@@ -103,9 +103,9 @@ ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyUp
 
         Dim MakeStr As String = ""
         ' Value 350 is used before 26. With neither set, paging starts from the first record.
-        MakeStr = GetCharVal(350)
+        MakeStr = GetCharVal(AutoMakeVal)
         If MakeStr = "" Then
-            MakeStr = GetCharVal(26)
+            MakeStr = GetCharVal(PrintMakeVal)
         End If
         If MakeStr = "" Then
             RecordPointer = 0

@@ -47,7 +47,7 @@ Public Class FMessages
 
     Private Sub FMessages_Load(ByVal sender As Object, _
     ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Mensajes"
         End If
         ReadAllFile()

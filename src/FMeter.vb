@@ -38,23 +38,23 @@ Public Class FMeter
     Private Sub FMeter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim a As String
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "PARQUÍMETRO:"
         End If
 
         TextBox2.Focus()
         ' Applied after the Spanish text, so this header setting takes precedence.
-        If WorkingStorage.GetCharVal(401) <> "" Then
-            Label3.Text = WorkingStorage.GetCharVal(401)
+        If WorkingStorage.GetCharVal(MeterNumberMessage) <> "" Then
+            Label3.Text = WorkingStorage.GetCharVal(MeterNumberMessage)
         End If
-        If WorkingStorage.GetCharVal(156) = "YES" Then
-            a = WorkingStorage.GetCharVal(279)
+        If WorkingStorage.GetCharVal(HBoxFlowVal) = "YES" Then
+            a = WorkingStorage.GetCharVal(HBoxMeterVal)
             TextBox2.Text = a
         End If
 
         ' When these settings all match, the screen moves on during Load, without waiting for
         ' input, and disposes itself.
-        If WorkingStorage.GetCharVal(255) = "YES" And WorkingStorage.GetCharVal(253) = "YES" And WorkingStorage.GetCharVal(54) <> "1" And WorkingStorage.GetCharVal(81) <> "METER" Then
+        If WorkingStorage.GetCharVal(MeterLastPrompt) = "YES" And WorkingStorage.GetCharVal(SpecialMeterFlag) = "YES" And WorkingStorage.GetCharVal(MeterFlagVal) <> "1" And WorkingStorage.GetCharVal(MenuProgramVal) <> "METER" Then
             ProgramFlow.GetNextForm("")
             Dispose()
         End If
@@ -71,14 +71,14 @@ Public Class FMeter
         Me.Refresh()
 
         ' Stored before branching so every route sees the upper-cased meter number.
-        WorkingStorage.StoreCharVal(37, TextBox2.Text.ToUpper)
-        If WorkingStorage.GetCharVal(81) = Trim("CHALK") Then
+        WorkingStorage.StoreCharVal(PrintMeterVal, TextBox2.Text.ToUpper)
+        If WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
             'Request to implement chalking for "metered" vehicle
             If TextBox2.Text.ToUpper = "" Then
                 ' Chalking gets "NA" rather than a blank meter number.
-                WorkingStorage.StoreCharVal(325, "NA")
+                WorkingStorage.StoreCharVal(SaveChalkMeterVal, "NA")
             Else
-                WorkingStorage.StoreCharVal(325, TextBox2.Text.ToUpper)
+                WorkingStorage.StoreCharVal(SaveChalkMeterVal, TextBox2.Text.ToUpper)
             End If
             ProgramFlow.GetNextChalkingForm()
             Dispose()
@@ -88,13 +88,13 @@ Public Class FMeter
             barcode = 0
             'If customer has restricted bar code scanning after enter prompt, 
             'do not go to bar code screens
-            If WorkingStorage.GetCharVal(255) = "YES" And WorkingStorage.GetCharVal(104) <> "YES" Then
+            If WorkingStorage.GetCharVal(MeterLastPrompt) = "YES" And WorkingStorage.GetCharVal(SecondTicketVal) <> "YES" Then
                 barcode = 1
                 ProgramFlow.GetNextForm("")
                 Dispose()
             End If
 
-            If WorkingStorage.GetCharVal(55) = "1" And barcode = 0 And WorkingStorage.GetCharVal(238) <> "CHALKDATA" Then
+            If WorkingStorage.GetCharVal(ChalkFlagVal) = "1" And barcode = 0 And WorkingStorage.GetCharVal(ChalkData) <> "CHALKDATA" Then
                 barcode = 1
 
                 ' Cleared first, so a new chalk form is always created and shown.
@@ -105,7 +105,7 @@ Public Class FMeter
                 End If
                 Dispose()
             End If
-            If WorkingStorage.GetCharVal(57) = "1" And barcode = 0 Then
+            If WorkingStorage.GetCharVal(StickerFlagVal) = "1" And barcode = 0 Then
                 barcode = 1
                 starter.StickerForm = Nothing
                 If starter.StickerForm Is Nothing Then

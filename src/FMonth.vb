@@ -43,7 +43,7 @@ Public Class FMonth
     Private Sub FMonth_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim MeterFlag As Integer
 
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Me.Label1.Text = "EL MES DE LA TABLILLA:"
         End If
 
@@ -52,7 +52,7 @@ Public Class FMonth
         TextBox1.Focus()
 
         'Bypass further datainput for Plate?
-        If WorkingStorage.GetCharVal(254) = "YES" And WorkingStorage.GetCharVal(53) = "0" Then
+        If WorkingStorage.GetCharVal(MonthFlagRequired) = "YES" And WorkingStorage.GetCharVal(PlateMonthFlagVal) = "0" Then
             ' When the bypass is on and field 53 is "0", the form hands over to the next workflow
             ' step during Load.
             ProgramFlow.GetNextForm("")
@@ -63,16 +63,16 @@ Public Class FMonth
         ' Both spellings, with and without the trailing space, count as a missing plate. No month
         ' is entered, so field 9 is cleared and field 10 is set to "00" before the same branching
         ' as Enter.
-        If WorkingStorage.GetCharVal(3) = "NOPLATE " Or WorkingStorage.GetCharVal(3) = "NOPLATE" Then
-            WorkingStorage.StoreCharVal(9, "") 'plate month
-            WorkingStorage.StoreCharVal(10, "00")
+        If WorkingStorage.GetCharVal(SavePlateVal) = "NOPLATE " Or WorkingStorage.GetCharVal(SavePlateVal) = "NOPLATE" Then
+            WorkingStorage.StoreCharVal(PrintMonthVal, "") 'plate month
+            WorkingStorage.StoreCharVal(SaveMonthVal, "00")
             'invoke PlateMonthMeter-Handler
             MeterFlag = 0
             'allow meter entry if screen is turned off AND 
             'the meter has been activated
-            If WorkingStorage.GetCharVal(104) = "YES" And _
-               WorkingStorage.GetCharVal(255) = "YES" And _
-               WorkingStorage.GetCharVal(54) = "1" And MeterFlag = 0 Then
+            If WorkingStorage.GetCharVal(SecondTicketVal) = "YES" And _
+               WorkingStorage.GetCharVal(MeterLastPrompt) = "YES" And _
+               WorkingStorage.GetCharVal(MeterFlagVal) = "1" And MeterFlag = 0 Then
                 MeterFlag = 1
                 MeterForm = Nothing
                 If MeterForm Is Nothing Then
@@ -82,7 +82,7 @@ Public Class FMonth
                 End If
             End If
             'branch to meter screen?
-            If WorkingStorage.GetCharVal(54) = "1" And MeterFlag = 0 And Not WorkingStorage.GetCharVal(255) = "YES" Then
+            If WorkingStorage.GetCharVal(MeterFlagVal) = "1" And MeterFlag = 0 And Not WorkingStorage.GetCharVal(MeterLastPrompt) = "YES" Then
                 MeterFlag = 1
                 MeterForm = Nothing
                 If MeterForm Is Nothing Then
@@ -92,7 +92,7 @@ Public Class FMonth
                 End If
             End If
             'branch to chalk screen?
-            If WorkingStorage.GetCharVal(55) = "1" And MeterFlag = 0 And Not WorkingStorage.GetCharVal(238) = "CHALKDATA" Then
+            If WorkingStorage.GetCharVal(ChalkFlagVal) = "1" And MeterFlag = 0 And Not WorkingStorage.GetCharVal(ChalkData) = "CHALKDATA" Then
                 MeterFlag = 1
                 ChalkForm = Nothing
                 If ChalkForm Is Nothing Then
@@ -102,7 +102,7 @@ Public Class FMonth
                 End If
             End If
             'branch to sticker screen?
-            If WorkingStorage.GetCharVal(57) = "1" And MeterFlag = 0 Then
+            If WorkingStorage.GetCharVal(StickerFlagVal) = "1" And MeterFlag = 0 Then
                 MeterFlag = 1
                 StickerForm = Nothing
                 If StickerForm Is Nothing Then
@@ -128,7 +128,7 @@ Public Class FMonth
         ' the leading number, so "1x" counts as 1; with MaxLength 2, "-1" gives -1 and is rejected.
         If (Val(Me.TextBox1.Text) >= 1 And Val(Me.TextBox1.Text) <= 12) And Me.TextBox1.Text <> "" Then
             ' Field 9 keeps the month exactly as typed, without padding.
-            WorkingStorage.StoreCharVal(9, Me.TextBox1.Text)
+            WorkingStorage.StoreCharVal(PrintMonthVal, Me.TextBox1.Text)
 
             'refresh
             Button1.Visible = False
@@ -139,16 +139,16 @@ Public Class FMonth
             If Me.TextBox1.Text.Length = 1 Then
                 ' Field 10 always holds two digits: "7" is stored as "07", while "12" and "07" are
                 ' stored as typed.
-                WorkingStorage.StoreCharVal(10, "0" + Me.TextBox1.Text)
+                WorkingStorage.StoreCharVal(SaveMonthVal, "0" + Me.TextBox1.Text)
             Else
-                WorkingStorage.StoreCharVal(10, Me.TextBox1.Text)
+                WorkingStorage.StoreCharVal(SaveMonthVal, Me.TextBox1.Text)
             End If
 
             'invoke PlateMonthMeter-Handler
             MeterFlag = 0
 
             'branch to the year screen?
-            If WorkingStorage.GetCharVal(225) = "ARTECH" Then
+            If WorkingStorage.GetCharVal(ClientName) = "ARTECH" Then
                 ' Setting MeterFlag to 1 makes every later branch that tests it skip. The order of
                 ' these checks therefore decides which single screen opens.
                 MeterFlag = 1
@@ -160,7 +160,7 @@ Public Class FMonth
                 End If
             End If
 
-            If WorkingStorage.GetCharVal(231) = "YES" And MeterFlag = 0 Then
+            If WorkingStorage.GetCharVal(YearMonthTogether) = "YES" And MeterFlag = 0 Then
                 MeterFlag = 1
                 ProgramFlow.GetNextForm("")
                 Me.Dispose()
@@ -168,9 +168,9 @@ Public Class FMonth
 
             'allow meter entry if screen is turned off AND 
             'the meter has been activated
-            If WorkingStorage.GetCharVal(104) = "YES" And _
-               WorkingStorage.GetCharVal(255) = "YES" And _
-               WorkingStorage.GetCharVal(54) = "1" And MeterFlag = 0 Then
+            If WorkingStorage.GetCharVal(SecondTicketVal) = "YES" And _
+               WorkingStorage.GetCharVal(MeterLastPrompt) = "YES" And _
+               WorkingStorage.GetCharVal(MeterFlagVal) = "1" And MeterFlag = 0 Then
                 MeterFlag = 1
                 MeterForm = Nothing
                 If MeterForm Is Nothing Then
@@ -180,8 +180,8 @@ Public Class FMonth
                 End If
             End If
             'branch to meter screen?
-            If WorkingStorage.GetCharVal(54) = "1" And MeterFlag = 0 And Not _
-               WorkingStorage.GetCharVal(235) = "XMETER" And Not WorkingStorage.GetCharVal(253) = "YES" And Not WorkingStorage.GetCharVal(255) = "YES" Then 'Version 4.66
+            If WorkingStorage.GetCharVal(MeterFlagVal) = "1" And MeterFlag = 0 And Not _
+               WorkingStorage.GetCharVal(ExpandXMeter) = "XMETER" And Not WorkingStorage.GetCharVal(SpecialMeterFlag) = "YES" And Not WorkingStorage.GetCharVal(MeterLastPrompt) = "YES" Then 'Version 4.66
                 ' The meter screen is skipped here when field 235 is "XMETER" or field 253 or 255
                 ' is "YES". Those cases go to the chalk, sticker or next-form checks instead.
                 MeterFlag = 1
@@ -193,7 +193,7 @@ Public Class FMonth
                 End If
             End If
             'branch to chalk screen?
-            If WorkingStorage.GetCharVal(55) = "1" And MeterFlag = 0 And Not WorkingStorage.GetCharVal(238) = "CHALKDATA" Then
+            If WorkingStorage.GetCharVal(ChalkFlagVal) = "1" And MeterFlag = 0 And Not WorkingStorage.GetCharVal(ChalkData) = "CHALKDATA" Then
                 MeterFlag = 1
                 ChalkForm = Nothing
                 If ChalkForm Is Nothing Then
@@ -203,7 +203,7 @@ Public Class FMonth
                 End If
             End If
             'branch to sticker screen?
-            If WorkingStorage.GetCharVal(57) = "1" And MeterFlag = 0 Then
+            If WorkingStorage.GetCharVal(StickerFlagVal) = "1" And MeterFlag = 0 Then
                 MeterFlag = 1
                 StickerForm = Nothing
                 If StickerForm Is Nothing Then

@@ -54,7 +54,7 @@ Public Class FMultipleChalksForm
         Button1.Visible = False
         Me.Refresh()
 
-        WorkingStorage.StoreLongVal(6, 0)
+        WorkingStorage.StoreLongVal(CurrentChaOrderVal, 0)
 
         ProgramFlow.GetNextChalkingForm()
 
@@ -68,12 +68,12 @@ Public Class FMultipleChalksForm
         GetDate.GetDateTime()
 
 
-        Label3.Text = "Current Time:   " + WorkingStorage.GetCharVal(45)
+        Label3.Text = "Current Time:   " + WorkingStorage.GetCharVal(PrintTimeVal)
 
 
         ' Saving before reading means the list includes the chalk just written.
         SaveTheChalkTime()
-        GetChalkTimes(WorkingStorage.GetCharVal(320))
+        GetChalkTimes(WorkingStorage.GetCharVal(SaveChalkPlateVal))
 
     End Sub
 
@@ -85,30 +85,30 @@ Public Class FMultipleChalksForm
         ' Fixed-width 45-character record; the comments give 1-based columns. PadRight only pads,
         ' so each value must fit its width or later columns shift and ChalkLineRecord reads the
         ' wrong fields.
-        Dordalia = WorkingStorage.GetCharVal(320)         '1-8
+        Dordalia = WorkingStorage.GetCharVal(SaveChalkPlateVal)         '1-8
         Dordalia = Dordalia.PadRight(8, " ")
-        Dordalia += WorkingStorage.GetCharVal(323)        '9-11
+        Dordalia += WorkingStorage.GetCharVal(SaveChalkStreetVal)        '9-11
         Dordalia = Dordalia.PadRight(11, " ")
-        Dordalia += WorkingStorage.GetCharVal(324)        '12
+        Dordalia += WorkingStorage.GetCharVal(SaveChalkDirectionVal)        '12
         Dordalia = Dordalia.PadRight(12, " ")
-        Dordalia += WorkingStorage.GetCharVal(325)        '13-20
+        Dordalia += WorkingStorage.GetCharVal(SaveChalkMeterVal)        '13-20
         Dordalia = Dordalia.PadRight(20, " ")
-        Dordalia += WorkingStorage.GetCharVal(321)        '21-22
+        Dordalia += WorkingStorage.GetCharVal(SaveChalkStateVal)        '21-22
         Dordalia = Dordalia.PadRight(22, " ")
-        Dordalia += WorkingStorage.GetCharVal(46)         '23-26
+        Dordalia += WorkingStorage.GetCharVal(SaveTimeVal)         '23-26
         Dordalia = Dordalia.PadRight(26, " ")
-        Dordalia += WorkingStorage.GetCharVal(48)         '27-31
+        Dordalia += WorkingStorage.GetCharVal(PrintBadgeVal)         '27-31
         Dordalia = Dordalia.PadRight(31, " ")
-        Dordalia += WorkingStorage.GetCharVal(44)         '32-37
+        Dordalia += WorkingStorage.GetCharVal(SaveDateVal)         '32-37
         Dordalia = Dordalia.PadRight(37, " ")
-        Dordalia += WorkingStorage.GetCharVal(322)        '38-39
+        Dordalia += WorkingStorage.GetCharVal(SaveChalkStemVal)        '38-39
         Dordalia = Dordalia.PadRight(39, " ")
-        Dordalia += WorkingStorage.GetCharVal(326)        '40-45
+        Dordalia += WorkingStorage.GetCharVal(SaveChalkNumberVal)        '40-45
         Dordalia = Dordalia.PadRight(45, " ")
 
 
         ' GetChalkTimes builds the same file name; keep both in step.
-        AProgram = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
+        AProgram = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
         If System.IO.File.Exists("\dordalia\" & AProgram) Then
 
@@ -139,7 +139,7 @@ Public Class FMultipleChalksForm
 
         Dim Scanline As String = ""
         Dim Line As ChalkLineRecord = New ChalkLineRecord
-        Dim aControlNo As String = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
+        Dim aControlNo As String = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
 
         If System.IO.File.Exists("\DORDALIA\" & aControlNo) Then

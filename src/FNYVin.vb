@@ -63,12 +63,12 @@ Public Class FNYVin
     Private Sub FNYVin_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Cleared before the NOPLATE skip, so a skipped or escaped VIN leaves both slots empty.
-        StoreCharVal(128, "")
-        StoreCharVal(129, "")
+        StoreCharVal(PrintNYVinVal, "")
+        StoreCharVal(SaveNYVinVal, "")
 
-        If GetCharVal(252) = "SPANISH" Then Label3.Text = "ENTRE NÚMERO DE VIN:"
+        If GetCharVal(LanguageType) = "SPANISH" Then Label3.Text = "ENTRE NÚMERO DE VIN:"
 
-        If GetCharVal(3) = "NOPLATE" Then
+        If GetCharVal(SavePlateVal) = "NOPLATE" Then
             GetNextForm("")
             Dispose()
         End If
@@ -83,8 +83,8 @@ Public Class FNYVin
             Me.Refresh()
 
             ' Uppercased because the key filter lets lowercase letters through.
-            StoreCharVal(128, TextBox1.Text.ToUpper())
-            StoreCharVal(129, TextBox1.Text.ToUpper())
+            StoreCharVal(PrintNYVinVal, TextBox1.Text.ToUpper())
+            StoreCharVal(SaveNYVinVal, TextBox1.Text.ToUpper())
             GetNextForm("")
             Dispose()
 
@@ -93,8 +93,8 @@ Public Class FNYVin
         If MsgBox("VIN# OK?", vbYesNo) = vbYes Then
             Button1.Visible = False
             Me.Refresh()
-            StoreCharVal(128, TextBox1.Text.ToUpper())
-            StoreCharVal(129, TextBox1.Text.ToUpper())
+            StoreCharVal(PrintNYVinVal, TextBox1.Text.ToUpper())
+            StoreCharVal(SaveNYVinVal, TextBox1.Text.ToUpper())
             GetNextForm("")
             Dispose()
         Else

@@ -88,7 +88,7 @@ Partial Public Class FNewPlateType
 
     Private Sub FNewPlateType_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "TIPO DE TABLILLA:"
         End If
 
@@ -97,7 +97,7 @@ Partial Public Class FNewPlateType
         Dim OldPlateType As String = ""
         ' Field 345 holds the last chosen type. When it is empty, the list opens at the first
         ' record, so the pointer is reset before scrolling.
-        OldPlateType = WorkingStorage.GetCharVal(345)
+        OldPlateType = WorkingStorage.GetCharVal(PreviousTypeCodeVal)
         If OldPlateType = "" Then
             starter.RecordPointer = 0
             NewPlateTypeDesc = SearchData.ScrollUpThroughFile("\dordalia\type.t")
@@ -144,9 +144,9 @@ Partial Public Class FNewPlateType
             Me.Refresh()
             ' A record is a 14-character description followed by a one-character code at index 14.
             ' Field 345 is read again on the next load to reopen at this type.
-            WorkingStorage.StoreCharVal(33, NewPlateTypeDesc.Substring(14, 1))
-            WorkingStorage.StoreCharVal(32, NewPlateTypeDesc.Substring(0, 14))
-            WorkingStorage.StoreCharVal(345, NewPlateTypeDesc.Substring(0, 14))
+            WorkingStorage.StoreCharVal(SaveTypeVal, NewPlateTypeDesc.Substring(14, 1))
+            WorkingStorage.StoreCharVal(PrintTypeVal, NewPlateTypeDesc.Substring(0, 14))
+            WorkingStorage.StoreCharVal(PreviousTypeCodeVal, NewPlateTypeDesc.Substring(0, 14))
             ProgramFlow.GetNextForm("")
             Me.Dispose()
         Else

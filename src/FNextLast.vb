@@ -37,7 +37,7 @@ Partial Public Class FNextLast
 
     Private Sub FNextLast_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             ' Labels are written through starter.NextLastForm rather than Me, so this form must be
             ' the instance held there.
             starter.NextLastForm.Label3.Text = "Promio:"

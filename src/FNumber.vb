@@ -35,20 +35,20 @@ Public Class FNumber
 
     Private Sub FNumber_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If GetCharVal(252) = "SPANISH" Then Label3.Text = "ENTRE NÚMERO:"
+        If GetCharVal(LanguageType) = "SPANISH" Then Label3.Text = "ENTRE NÚMERO:"
 
-        If GetCharVal(225) = "CCCALBANY" Then
+        If GetCharVal(ClientName) = "CCCALBANY" Then
             Me.Button3.Visible = True
         End If
 
         ' Shows the value last stored in slot 35, selected so that typing replaces it.
-        TextBox2.Text = CStr(GetCharVal(35))
+        TextBox2.Text = CStr(GetCharVal(PrintNumberVal))
         TextBox2.SelectAll()
         TextBox2.Focus()
 
         ' This runs after the Spanish label, so a value in slot 400 overrides both label texts.
-        If GetCharVal(400) <> "" Then
-            Label3.Text = CStr(GetCharVal(400))
+        If GetCharVal(StreetNumberMessage) <> "" Then
+            Label3.Text = CStr(GetCharVal(StreetNumberMessage))
         End If
 
     End Sub
@@ -58,16 +58,16 @@ Public Class FNumber
         Button1.Visible = False
         Me.Refresh()
 
-        StoreCharVal(35, TextBox2.Text.ToUpper())
-        StoreCharVal(36, TextBox2.Text.ToUpper())
+        StoreCharVal(PrintNumberVal, TextBox2.Text.ToUpper())
+        StoreCharVal(SaveNumberVal, TextBox2.Text.ToUpper())
 
         ' A chalk record with an empty number stores "NA" in slot 326, while slots 35 and 36 keep
         ' the empty string.
-        If GetCharVal(81) = Trim("CHALK") Then
+        If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
             If TextBox2.Text.ToUpper() = "" Then
-                StoreCharVal(326, "NA") 'End street number
+                StoreCharVal(SaveChalkNumberVal, "NA") 'End street number
             Else
-                StoreCharVal(326, TextBox2.Text.ToUpper()) 'End street number
+                StoreCharVal(SaveChalkNumberVal, TextBox2.Text.ToUpper()) 'End street number
             End If
 
             GetNextChalkingForm()

@@ -53,7 +53,7 @@ Public Class FParkByPhone
     End Sub
 
     Private Sub FParkByPhone_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "NÚMERO DE TABLILLA:"
         End If
         TextBox1.Focus()

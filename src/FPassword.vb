@@ -27,7 +27,7 @@ Public Class FPassword
     End Sub
 
     Private Sub FPassword_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then : Label3.Text = "CONTRASEÑA:" : End If
+        If GetCharVal(LanguageType) = "SPANISH" Then : Label3.Text = "CONTRASEÑA:" : End If
         TextBox2.Focus()
     End Sub
 
@@ -41,14 +41,14 @@ Public Class FPassword
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' The agency password is CUSTOM.A's SP code (slot 239).
-        If TextBox2.Text.ToUpper = GetCharVal(239) Then
+        If TextBox2.Text.ToUpper = GetCharVal(SecretPassword) Then
             Button1.Visible = False
             Refresh()
             SetTheSetupFlag()
             If MustDoSetupCheck() Then
                 ' Setup was already done today, so the officer goes straight to the menu, through
                 ' the printing notice when tickets print at the end.
-                If GetCharVal(297) = "YES" Then
+                If GetCharVal(PrintTicketAtTheEnd) = "YES" Then
                     MajorChangeForm = Nothing
                     If MajorChangeForm Is Nothing Then
                         MajorChangeForm = New FMajorChange
@@ -62,8 +62,8 @@ Public Class FPassword
                     End If
                 End If
             Else
-                StoreCharVal(81, "TCLANCY")
-                StoreLongVal(4, 0)
+                StoreCharVal(MenuProgramVal, "TCLANCY")
+                StoreLongVal(CurrentOffOrderVal, 0)
                 GetNextSetupForm()
             End If
             Me.Dispose()

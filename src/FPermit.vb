@@ -46,8 +46,8 @@ Public Class FPermit
 
 
 
-        WorkingStorage.StoreCharVal(62, Me.TextBox2.Text.ToUpper)
-        WorkingStorage.StoreCharVal(63, Me.TextBox2.Text.ToUpper)
+        WorkingStorage.StoreCharVal(PrintPermitVal, Me.TextBox2.Text.ToUpper)
+        WorkingStorage.StoreCharVal(SavePermitVal, Me.TextBox2.Text.ToUpper)
 
 
         ' The next form is opened before this one is disposed.
@@ -70,7 +70,7 @@ Public Class FPermit
     End Sub
 
     Private Sub FPermit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
 
             Me.Label3.Text = "NÚMERO DE PERMISO:"
         End If

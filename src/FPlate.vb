@@ -7,11 +7,11 @@ Public Class FPlate
         ' keyboard deployment
 
 
-        If WorkingStorage.GetCharVal(81) = "PARKIOU" Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "PARKIOU" Then
             ' This runs on every repaint, including those forced by Refresh, so in PARKIOU mode
             ' the soft keyboard stays hidden on the two listed device names.
-            If WorkingStorage.GetCharVal(343) = "HTC Touch Pro2" Or _
-            WorkingStorage.GetCharVal(343) = "T-Mobile_Rhodium" Then 'pro2 
+            If WorkingStorage.GetCharVal(PhoneModelVal) = "HTC Touch Pro2" Or _
+            WorkingStorage.GetCharVal(PhoneModelVal) = "T-Mobile_Rhodium" Then 'pro2 
                 'hide the keyboards
                 SIPToggle.HideKeyboard()
             End If
@@ -86,10 +86,10 @@ Public Class FPlate
         ' Required, in any other mode it goes to VIN entry.
         If TextBox1.Text <> "" Then
 
-            WorkingStorage.StoreCharVal(2, TextBox1.Text.ToUpper)
-            WorkingStorage.StoreCharVal(3, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(PrintPlateVal, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(SavePlateVal, TextBox1.Text.ToUpper)
 
-            If WorkingStorage.GetCharVal(81) = Trim("BOOT") Then
+            If WorkingStorage.GetCharVal(MenuProgramVal) = Trim("BOOT") Then
 
                 Me.Button1.Visible = False
                 Me.Refresh()
@@ -103,15 +103,15 @@ Public Class FPlate
                     Me.Dispose()
                 End If
 
-            ElseIf WorkingStorage.GetCharVal(81) = Trim("CHALK") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
                 ' Only chalking also keeps the plate in slot 320.
-                WorkingStorage.StoreCharVal(320, TextBox1.Text.ToUpper)
+                WorkingStorage.StoreCharVal(SaveChalkPlateVal, TextBox1.Text.ToUpper)
                 Me.Button1.Visible = False
 
                 ProgramFlow.GetNextChalkingForm()
                 Me.Dispose()
 
-            ElseIf WorkingStorage.GetCharVal(81) = Trim("PARKIOU") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then
                 Me.Button1.Visible = False
 
 
@@ -140,15 +140,15 @@ Public Class FPlate
             End If
         Else
 
-            If WorkingStorage.GetCharVal(81) = Trim("BOOT") Then
+            If WorkingStorage.GetCharVal(MenuProgramVal) = Trim("BOOT") Then
                 Me.Label1.Text = "Plate Required"
                 Me.TextBox1.Focus()
 
-            ElseIf WorkingStorage.GetCharVal(81) = Trim("CHALK") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
                 Me.Label1.Text = "Plate Required"
                 Me.TextBox1.Focus()
 
-            ElseIf WorkingStorage.GetCharVal(81) = Trim("PARKIOU") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then
                 Me.Label1.Text = "Plate Required"
                 Me.TextBox1.Focus()
             Else
@@ -170,7 +170,7 @@ Public Class FPlate
     End Sub
 
     Private Sub FPlate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Me.Label3.Text = "NÚMERO DE TABLILLA:"
         End If
 

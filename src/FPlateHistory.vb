@@ -56,7 +56,7 @@ Public Class FPlateHistory
     End Sub
 
     Private Sub FPlateHistory_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "NÚMERO DE TABLILLA:"
         End If
         TextBox1.Focus()
@@ -70,7 +70,7 @@ Public Class FPlateHistory
         ' Blank and NOPLATE in any case are refused; slot 2 gets the plate upper-cased before the
         ' history form opens.
         If (TextBox1.Text <> "") And (TextBox1.Text.ToUpper <> "NOPLATE") Then
-            StoreCharVal(2, TextBox1.Text.ToUpper)
+            StoreCharVal(PrintPlateVal, TextBox1.Text.ToUpper)
             ' Hiding the input and refreshing paints the wait message before the next form loads.
             TextBox1.Visible = False
             Button1.Visible = False

@@ -26,7 +26,7 @@ Public Class FPlateType
     End Sub
 
     Private Sub FPlateType_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "TIPO DE TABLILLA:"
         End If
         TextBox2.SelectAll()
@@ -56,8 +56,8 @@ Public Class FPlateType
             Me.Refresh()
             ' Slot 33 takes the one-letter code and slot 32 the description; from "A  AUTOMOBILE"
             ' they get "A" and "AUTOMOBILE".
-            StoreCharVal(33, PlateTypeDesc.Substring(0, 1))
-            StoreCharVal(32, PlateTypeDesc.Substring(3))
+            StoreCharVal(SaveTypeVal, PlateTypeDesc.Substring(0, 1))
+            StoreCharVal(PrintTypeVal, PlateTypeDesc.Substring(3))
             GetNextForm("")
             Me.Dispose()
         Else

@@ -66,14 +66,14 @@ Public Class FPlateYear
             ' Hidden before the work starts so a second tap cannot submit twice.
             Button1.Visible = False
             Me.Refresh()
-            If WorkingStorage.GetCharVal(81) = "TCLANCY".Trim Then
-                WorkingStorage.StoreCharVal(99, starter.YearForm.TextBox1.Text)
+            If WorkingStorage.GetCharVal(MenuProgramVal) = "TCLANCY".Trim Then
+                WorkingStorage.StoreCharVal(DefaultYearVal, starter.YearForm.TextBox1.Text)
                 Call ProgramFlow.GetNextSetupForm()
             Else
                 ' Sets variables for normal tickets.
-                WorkingStorage.StoreCharVal(7, starter.YearForm.TextBox1.Text)
+                WorkingStorage.StoreCharVal(PrintYearVal, starter.YearForm.TextBox1.Text)
                 ' Keeps the last two digits, e.g. "2025" gives "25".
-                WorkingStorage.StoreCharVal(8, starter.YearForm.TextBox1.Text.Substring(2, 2))
+                WorkingStorage.StoreCharVal(SaveYearVal, starter.YearForm.TextBox1.Text.Substring(2, 2))
 
                 Call ProgramFlow.GetNextForm("")
             End If
@@ -91,16 +91,16 @@ Public Class FPlateYear
         TempValue = Date.Today.Year.ToString
         TextBox1.Text = TempValue
 
-        If WorkingStorage.GetCharVal(81) = "TCLANCY".Trim Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "TCLANCY".Trim Then
             starter.YearForm.Label1.Text = "Default Plate Year:"
         End If
 
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             starter.YearForm.Label1.Text = "ENTRE AÑO DE TABLILLA"
         End If
 
-        If WorkingStorage.GetCharVal(99) <> "" Then
-            starter.YearForm.TextBox1.Text = WorkingStorage.GetCharVal(99)
+        If WorkingStorage.GetCharVal(DefaultYearVal) <> "" Then
+            starter.YearForm.TextBox1.Text = WorkingStorage.GetCharVal(DefaultYearVal)
         End If
 
         ' Selects the last two digits so typing overwrites only those, e.g. 2025 then typing 27
@@ -108,24 +108,24 @@ Public Class FPlateYear
         starter.YearForm.TextBox1.Select(2, 2)
         starter.YearForm.TextBox1.Focus()
 
-        If WorkingStorage.GetCharVal(81) <> "TCLANCY".Trim Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) <> "TCLANCY".Trim Then
             starter.YearForm.Button3.Visible = True
         End If
 
         ' A vehicle marked NOPLATE, with or without a trailing space, skips this screen with both
         ' year slots cleared.
-        If WorkingStorage.GetCharVal(3) = "NOPLATE" Or WorkingStorage.GetCharVal(3) = "NOPLATE " Then
-            WorkingStorage.StoreCharVal(7, "")
-            WorkingStorage.StoreCharVal(8, "")
+        If WorkingStorage.GetCharVal(SavePlateVal) = "NOPLATE" Or WorkingStorage.GetCharVal(SavePlateVal) = "NOPLATE " Then
+            WorkingStorage.StoreCharVal(PrintYearVal, "")
+            WorkingStorage.StoreCharVal(SaveYearVal, "")
             Call ProgramFlow.GetNextForm("")
             Me.Dispose()
         End If
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        WorkingStorage.StoreCharVal(7, "NONE")
+        WorkingStorage.StoreCharVal(PrintYearVal, "NONE")
         ' Two spaces keep slot 8 two characters wide, like the two-digit year.
-        WorkingStorage.StoreCharVal(8, "  ")
+        WorkingStorage.StoreCharVal(SaveYearVal, "  ")
 
         Call ProgramFlow.GetNextForm("")
         Me.Dispose()

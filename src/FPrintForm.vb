@@ -14,7 +14,7 @@ Public Class FPrintForm
     End Sub
 
     Private Sub FPrintForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "IMPRIMIENDO BOLETO"
         End If
     End Sub
@@ -27,14 +27,14 @@ Public Class FPrintForm
         SaveTicket.SaveTickFile()
         ' Printing at the end (slot 297 "YES") prints the whole layout; otherwise the section
         ' after the last marker of the order file.
-        StoreCharVal(103, "*END")
-        If GetCharVal(297) = "YES" Then
-            StoreCharVal(102, "*START")
+        StoreCharVal(NextPrintVal, "*END")
+        If GetCharVal(PrintTicketAtTheEnd) = "YES" Then
+            StoreCharVal(PreviousPrintVal, "*START")
         End If
         PrintALittleBit("\dordalia\playout.a")
 
-        If GetCharVal(230) = "YES" Then
-            If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(AllowSecondTicket) = "YES" Then
+            If GetCharVal(LanguageType) = "SPANISH" Then
                 Label3.Text = "¿SEGUNDO BOLETO?"
             Else
                 Label3.Text = "Second Ticket?"
@@ -51,7 +51,7 @@ Public Class FPrintForm
         BTNYes.Visible = False
         BtnNo.Visible = False
         Me.Refresh()
-        StoreCharVal(104, "YES")
+        StoreCharVal(SecondTicketVal, "YES")
         GetNextForm("ViolateForm")
         Me.Dispose()
     End Sub

@@ -90,12 +90,12 @@ Public Class FPrintPics
             Me.Refresh()
             ' SavePicTFile gets the bare file name, while printing uses the full path under
             ' \dordalia\pictures. Photos are handled in the order 1, 2, 3.
-            SaveTicket.SavePicTFile(GetCharVal(1) + "-1.jpg")
-            PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(1) + "-1.jpg")
+            SaveTicket.SavePicTFile(GetCharVal(PrintCitationVal) + "-1.jpg")
+            PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg")
             If RepeatPictures = 9 Then
                 Dim i As Integer = 0
                 For i = 0 To 10000
-                    PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(1) + "-1.jpg")
+                    PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg")
                 Next i
             End If
             ' After exactly seven changes of box 1, photo 1 is printed five more times. Each copy
@@ -104,12 +104,12 @@ Public Class FPrintPics
             If RepeatPictures = 7 Then
                 Dim i As Integer = 0
                 For i = 0 To 4
-                    PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(1) + "-1.jpg")
+                    PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg")
                     System.Threading.Thread.Sleep(35)
                     SearchData.ReadReprintFile()
-                    WorkingStorage.StoreCharVal(81, "REPRINT")
-                    WorkingStorage.StoreCharVal(102, "*START")
-                    WorkingStorage.StoreCharVal(103, "*END")
+                    WorkingStorage.StoreCharVal(MenuProgramVal, "REPRINT")
+                    WorkingStorage.StoreCharVal(PreviousPrintVal, "*START")
+                    WorkingStorage.StoreCharVal(NextPrintVal, "*END")
                     ReadLayout.PrintALittleBit("\dordalia\playout.a")
                     System.Threading.Thread.Sleep(95)
                 Next i
@@ -118,14 +118,14 @@ Public Class FPrintPics
         If CheckBox2.Checked = True Then
             Label1.Text = "Generating Picture 2"
             Me.Refresh()
-            SaveTicket.SavePicTFile(GetCharVal(1) + "-2.jpg")
-            PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(1) + "-2.jpg")
+            SaveTicket.SavePicTFile(GetCharVal(PrintCitationVal) + "-2.jpg")
+            PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-2.jpg")
         End If
         If CheckBox3.Checked = True Then
             Label1.Text = "Generating Picture 3"
             Me.Refresh()
-            SaveTicket.SavePicTFile(GetCharVal(1) + "-3.jpg")
-            PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(1) + "-3.jpg")
+            SaveTicket.SavePicTFile(GetCharVal(PrintCitationVal) + "-3.jpg")
+            PrintPicture.PrintPictures("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-3.jpg")
         End If
         ' The photos are printed: the screen lets go of their pictures, so that the upload can
         ' delete the files.
@@ -135,7 +135,7 @@ Public Class FPrintPics
         Next
         ' Uploading starts only after all printing is done, and only when char value 328 is
         ' "UPLOAD".
-        If GetCharVal(328) = "UPLOAD" Then
+        If GetCharVal(UploadCitationsNowVal) = "UPLOAD" Then
             UploadFilesAfterPrint()
         End If
         SetSerial.ClosePortNew()
@@ -156,30 +156,30 @@ Public Class FPrintPics
     ''' </summary>
     Private Sub FPrintPics_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         RepeatPictures = 0
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "¿Imprimirá la foto?"
             Label1.Text = "Seleccione la foto a imprimir"
             Button1.Text = "Terminado"
         End If
         If Directory.Exists("\dordalia\pictures") Then
-            If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-1.jpg") Then
-                Dim strPath As String = "\dordalia\pictures\" + GetCharVal(1) + "-1.jpg"
+            If File.Exists("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg") Then
+                Dim strPath As String = "\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg"
                 Dim imTest As Bitmap = New Bitmap(strPath.Replace("\", "/"))
                 FirstPicture.Image = imTest
                 IsPicture1 = True
             Else
                 CheckBox1.Visible = False
             End If
-            If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-2.jpg") Then
-                Dim strPath As String = "\dordalia\pictures\" + GetCharVal(1) + "-2.jpg"
+            If File.Exists("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-2.jpg") Then
+                Dim strPath As String = "\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-2.jpg"
                 Dim imTest As Bitmap = New Bitmap(strPath.Replace("\", "/"))
                 SecondPicture.Image = imTest
                 IsPicture2 = True
             Else
                 CheckBox2.Visible = False
             End If
-            If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-3.jpg") Then
-                Dim strPath As String = "\dordalia\pictures\" + GetCharVal(1) + "-3.jpg"
+            If File.Exists("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-3.jpg") Then
+                Dim strPath As String = "\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-3.jpg"
                 Dim imTest As Bitmap = New Bitmap(strPath.Replace("\", "/"))
                 ThirdPicture.Image = imTest
                 IsPicture3 = True
@@ -205,7 +205,7 @@ Public Class FPrintPics
             GetDate.GetDateTime()
             ' One qualifier is built per run from char values 282, 218 and 78, read after
             ' GetDateTime. For example, "a", "b" and "c" give "TICKA_B_C.R".
-            TimeQualier = GetCharVal(282) + "_" + GetCharVal(218) + "_" + GetCharVal(78)
+            TimeQualier = GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + "_" + GetCharVal(CheckTimeVal)
             XferResult = HTTPFileTransfer.UploadFile("\dordalia\ticket.r", "http://" + starter.CurrentIpAddress.Trim + _
                                                        "/DemoTickets/TICK" + TimeQualier.ToUpper + ".R")
             ' A local file is deleted only when its own upload succeeded, so files that fail stay
@@ -280,7 +280,7 @@ Public Class FPrintPics
             End If
             ' The CHAL file named from the current 282 and 218 values stays on the device. Every
             ' other CHAL file is sent under its own name.
-            chalname = "CHAL" + GetCharVal(282) + "_" + GetCharVal(218) + ".R"
+            chalname = "CHAL" + GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + ".R"
             Dim temp() As String = System.IO.Directory.GetFiles("\dordalia", "CHAL*")
             For Each s2 As String In temp
                 Dim fname As String = System.IO.Path.GetFileName(s2)

@@ -35,7 +35,7 @@ Public Class FPrinterOn
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Asegúrese que el boleto sale correctamente"
         Else
             Label3.Text = "Please wait, connecting with the Printer..."
@@ -70,7 +70,7 @@ Public Class FPrinterOn
     End Sub
 
     Private Sub FPrinterOn_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Verifique que la impresora este encendida"
         End If
         ' Closes any open port on entry so Continue always opens a fresh connection.

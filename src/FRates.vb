@@ -16,7 +16,7 @@ Public Class FRates
         ' This mask must match the character positions TrapKey reads; the decimal point stays at
         ' position 4.
         TextBox2.Text = "   .  "
-        CurrentRateCheck = WorkingStorage.GetLongVal(13) ' use the current rates screen to enter a new rates screen
+        CurrentRateCheck = WorkingStorage.GetLongVal(CurrentRatesOrderVal) ' use the current rates screen to enter a new rates screen
         Select Case CurrentRateCheck
             Case 1
                 Label3.Text = "20 MINUTE RATE:"
@@ -55,13 +55,13 @@ Public Class FRates
         End Select
         ' Shows the quick-pick option only if one of the four slots is still empty; this is the
         ' same check the save step uses.
-        If WorkingStorage.GetCharVal(316) = "" Then
+        If WorkingStorage.GetCharVal(SaveHBoxShortCut1Val) = "" Then
             CheckBox1.Visible = True
-        ElseIf WorkingStorage.GetCharVal(317) = "" Then
+        ElseIf WorkingStorage.GetCharVal(SaveHBoxShortCut2Val) = "" Then
             CheckBox1.Visible = True
-        ElseIf WorkingStorage.GetCharVal(318) = "" Then
+        ElseIf WorkingStorage.GetCharVal(SaveHBoxShortCut3Val) = "" Then
             CheckBox1.Visible = True
-        ElseIf WorkingStorage.GetCharVal(319) = "" Then
+        ElseIf WorkingStorage.GetCharVal(SaveHBoxShortCut4Val) = "" Then
             CheckBox1.Visible = True
         End If
         TextBox2.SelectAll()
@@ -85,78 +85,78 @@ Public Class FRates
             ' A value outside 1 to 16 stores nothing and leaves the record without a rate code.
             Select Case CurrentRateCheck
                 Case 1
-                    WorkingStorage.StoreCharVal(301, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox20MinAmtVal, ps)
                     r = "20MN"
                 Case 2
-                    WorkingStorage.StoreCharVal(152, ps)
+                    WorkingStorage.StoreCharVal(SaveHBoxHalfAmtVal, ps)
                     r = "30MN"
                 Case 3
-                    WorkingStorage.StoreCharVal(302, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox40MinAmtVal, ps)
                     r = "40MN"
                 Case 4
-                    WorkingStorage.StoreCharVal(151, ps)
+                    WorkingStorage.StoreCharVal(SaveHBoxHourAmtVal, ps)
                     r = "HOUR"
                 Case 5
-                    WorkingStorage.StoreCharVal(303, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox80MinAmtVal, ps)
                     r = "80MN"
                 Case 6
-                    WorkingStorage.StoreCharVal(304, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox90MinAmtVal, ps)
                     r = "90MN"
                 Case 7
-                    WorkingStorage.StoreCharVal(305, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox100MinAmtVal, ps)
                     r = "100M"
                 Case 8
-                    WorkingStorage.StoreCharVal(306, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox2HoursAmtVal, ps)
                     r = "2 HR"
                 Case 9
-                    WorkingStorage.StoreCharVal(307, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox3HoursAmtVal, ps)
                     r = "3 HR"
                 Case 10
-                    WorkingStorage.StoreCharVal(308, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox4HoursAmtVal, ps)
                     r = "4 HR"
                 Case 11
-                    WorkingStorage.StoreCharVal(309, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox5HoursAmtVal, ps)
                     r = "5 HR"
                 Case 12
-                    WorkingStorage.StoreCharVal(310, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox6HoursAmtVal, ps)
                     r = "6 HR"
                 Case 13
-                    WorkingStorage.StoreCharVal(311, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox7HoursAmtVal, ps)
                     r = "7 HR"
                 Case 14
-                    WorkingStorage.StoreCharVal(312, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox8HoursAmtVal, ps)
                     r = "8 HR"
                 Case 15
-                    WorkingStorage.StoreCharVal(313, ps)
+                    WorkingStorage.StoreCharVal(SaveHBox9HoursAmtVal, ps)
                     r = "9 HR"
                 Case 16
-                    WorkingStorage.StoreCharVal(150, ps)
+                    WorkingStorage.StoreCharVal(SaveHBoxDayAmtVal, ps)
                     r = "DAY "
             End Select
             ' Record layout: the 4-character rate code and value 147, padded to 9 characters, then
             ' value 43, "-", value 45, four spaces, and the padded price. Every rate code is 4
             ' characters, including "DAY ".
-            r += WorkingStorage.GetCharVal(147)
+            r += WorkingStorage.GetCharVal(SaveHBoxCodeVal)
             r = r.PadRight(9, " ")
-            r += WorkingStorage.GetCharVal(43)
+            r += WorkingStorage.GetCharVal(PrintDateVal)
             r += "-"
-            r += WorkingStorage.GetCharVal(45)
+            r += WorkingStorage.GetCharVal(PrintTimeVal)
             r += "    "
             r += ps
             Dim path As String = ""
             path = "\dordalia\WHBox\"
-            IOHonorFile.SaveToFile(path + WorkingStorage.GetCharVal(147) + "_" + WorkingStorage.GetCharVal(218) + ".RTE", r)
+            IOHonorFile.SaveToFile(path + WorkingStorage.GetCharVal(SaveHBoxCodeVal) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".RTE", r)
             ' The box is visible only when Load found a free slot. The price goes into the first
             ' empty slot from 316 to 319. When all four are filled, no quick-pick amount is kept.
             If CheckBox1.Visible And CheckBox1.Checked Then
-                If WorkingStorage.GetCharVal(316) = "" Then
-                    WorkingStorage.StoreCharVal(316, ps)
-                ElseIf WorkingStorage.GetCharVal(317) = "" Then
-                    WorkingStorage.StoreCharVal(317, ps)
-                ElseIf WorkingStorage.GetCharVal(318) = "" Then
-                    WorkingStorage.StoreCharVal(318, ps)
-                ElseIf WorkingStorage.GetCharVal(319) = "" Then
-                    WorkingStorage.StoreCharVal(319, ps)
+                If WorkingStorage.GetCharVal(SaveHBoxShortCut1Val) = "" Then
+                    WorkingStorage.StoreCharVal(SaveHBoxShortCut1Val, ps)
+                ElseIf WorkingStorage.GetCharVal(SaveHBoxShortCut2Val) = "" Then
+                    WorkingStorage.StoreCharVal(SaveHBoxShortCut2Val, ps)
+                ElseIf WorkingStorage.GetCharVal(SaveHBoxShortCut3Val) = "" Then
+                    WorkingStorage.StoreCharVal(SaveHBoxShortCut3Val, ps)
+                ElseIf WorkingStorage.GetCharVal(SaveHBoxShortCut4Val) = "" Then
+                    WorkingStorage.StoreCharVal(SaveHBoxShortCut4Val, ps)
                 End If
             End If
             ' The next screen is opened before this one is disposed.

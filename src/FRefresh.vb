@@ -9,7 +9,7 @@ Public Class FRefresh
     End Sub
 
     Private Sub FRefresh_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "ACTUALIZANDO"
             Label2.Text = "ESPERE..."
         End If
@@ -29,7 +29,7 @@ Public Class FRefresh
         HTTPFileTransfer.RefreshFile("REASON.T")
         HTTPFileTransfer.RefreshFile("PINFO.A")
         HTTPFileTransfer.RefreshFile("ALL.A")
-        HTTPFileTransfer.RefreshFile(Trim(WorkingStorage.GetCharVal(48)) & ".A")
+        HTTPFileTransfer.RefreshFile(Trim(WorkingStorage.GetCharVal(PrintBadgeVal)) & ".A")
         ReadCustomLayout()
 
         ' This exact text keeps UpdateVitals from opening this screen again.
@@ -37,7 +37,7 @@ Public Class FRefresh
 
         ' From the REFRESH menu entry it goes back to the menu; opened by UpdateVitals it only
         ' goes away, and the screen that opened it goes on.
-        If WorkingStorage.GetCharVal(81) = "REFRESH" Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "REFRESH" Then
             SelFuncForm = Nothing
             If SelFuncForm Is Nothing Then
                 SelFuncForm = New FSelFunc

@@ -41,12 +41,12 @@ Public Class FSelFunc
         If TicketVoidFlag = 1 Then
             VoidTheTicket()
             ' A form cannot dispose itself while it loads, so the timer opens FLineCount.
-            If GetCharVal(236) = "LINECOUNT" Then
+            If GetCharVal(LineCountFlag) = "LINECOUNT" Then
                 Timer1.Enabled = True
             End If
         End If
 
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "SELECCIONE FUNCIÓN:"
         End If
 
@@ -99,24 +99,24 @@ Public Class FSelFunc
         Refresh()
 
         Dim MenuCode As String = MenuLines(ListBox1.SelectedIndex).Substring(0, 8).Trim
-        StoreCharVal(79, MenuCode)
-        StoreCharVal(80, MenuLines(ListBox1.SelectedIndex).Substring(8).Trim)
-        StoreCharVal(81, MenuCode)
+        StoreCharVal(MenuCodeVal, MenuCode)
+        StoreCharVal(MenuDescriptionVal, MenuLines(ListBox1.SelectedIndex).Substring(8).Trim)
+        StoreCharVal(MenuProgramVal, MenuCode)
 
         ' Codes are matched whole: COUNT is not COUNTD, TIME is not TIMEN.
         Select Case MenuCode
             Case TicketIssuanceMenu
                 ClearAllVariables()
                 GetDateTime()
-                If GetCharVal(260) = "YES" Then
-                    StoreCharVal(219, GetCharVal(165))
+                If GetCharVal(PrintAmPmFlag) = "YES" Then
+                    StoreCharVal(PrintTimeStartVal, GetCharVal(PrintAmPmTimeVal))
                 Else
-                    StoreCharVal(219, GetCharVal(45))
+                    StoreCharVal(PrintTimeStartVal, GetCharVal(PrintTimeVal))
                 End If
-                StoreCharVal(220, GetCharVal(46))
-                StoreCharVal(104, "")
-                StoreLongVal(3, 0)
-                StoreCharVal(102, "*START")
+                StoreCharVal(SaveTimeStartVal, GetCharVal(SaveTimeVal))
+                StoreCharVal(SecondTicketVal, "")
+                StoreLongVal(CurrentTicOrderVal, 0)
+                StoreCharVal(PreviousPrintVal, "*START")
                 ' True means the book is used up.
                 If GetNextCitationNumber(0) = True Then
                     MsgBox("No Citations Left")
@@ -131,20 +131,20 @@ Public Class FSelFunc
                     End If
                 End If
             Case ChalkMenu
-                StoreLongVal(6, 0)
+                StoreLongVal(CurrentChaOrderVal, 0)
                 GetNextChalkingForm()
                 Me.Dispose()
                 Exit Sub
             Case ParkingIOUMenu
                 ClearIOUVariables()
                 GetDateTime()
-                If GetCharVal(260) = "YES" Then
-                    StoreCharVal(219, GetCharVal(165))
+                If GetCharVal(PrintAmPmFlag) = "YES" Then
+                    StoreCharVal(PrintTimeStartVal, GetCharVal(PrintAmPmTimeVal))
                 Else
-                    StoreCharVal(219, GetCharVal(45))
+                    StoreCharVal(PrintTimeStartVal, GetCharVal(PrintTimeVal))
                 End If
-                StoreCharVal(220, GetCharVal(46))
-                StoreLongVal(16, 0)
+                StoreCharVal(SaveTimeStartVal, GetCharVal(SaveTimeVal))
+                StoreLongVal(CurrentIOUOrderVal, 0)
                 GetNextIOUForm()
                 Me.Dispose()
                 Exit Sub
@@ -157,7 +157,7 @@ Public Class FSelFunc
                     Exit Sub
                 End If
             Case PermitLookupMenu, PlatPermMenu, PermPlatMenu
-                StoreLongVal(3, 0)
+                StoreLongVal(CurrentTicOrderVal, 0)
                 GetNextForm("PermitForm")
                 Me.Dispose()
                 Exit Sub
@@ -234,25 +234,25 @@ Public Class FSelFunc
                     Exit Sub
                 End If
             Case OfficerDataMenu
-                StoreLongVal(4, 0)
+                StoreLongVal(CurrentOffOrderVal, 0)
                 GetNextSetupForm()
                 Me.Dispose()
                 Exit Sub
             Case ReprintMenu
                 ' Reprint.txt holds the last ticket's slots; the whole layout prints again.
                 SearchData.ReadReprintFile()
-                StoreCharVal(81, "REPRINT")
-                StoreCharVal(102, "*START")
-                StoreCharVal(103, "*END")
+                StoreCharVal(MenuProgramVal, "REPRINT")
+                StoreCharVal(PreviousPrintVal, "*START")
+                StoreCharVal(NextPrintVal, "*END")
                 PortRetries = 0
                 SetSerial.OpenPortNew("\DORDALIA\PRINTER.TXT")
                 ReadLayout.PrintALittleBit("\dordalia\playout.a")
                 SetSerial.ClosePortNew()
             Case ParkingIOUReprintMenu
                 SearchData.ReadReprintFile()
-                StoreCharVal(81, "REPRINT")
-                StoreCharVal(102, "*START")
-                StoreCharVal(103, "*END")
+                StoreCharVal(MenuProgramVal, "REPRINT")
+                StoreCharVal(PreviousPrintVal, "*START")
+                StoreCharVal(NextPrintVal, "*END")
                 PortRetries = 0
                 SetSerial.OpenPortNew("\DORDALIA\PRINTIOU.TXT")
                 ReadLayout.PrintALittleBit("\dordalia\IOUlayout.a")

@@ -33,9 +33,9 @@ Public Class FShowDate
     End Sub
 
     Private Sub FShowDate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then : Label3.Text = "¿FECHA CORRECTA?" : End If
+        If GetCharVal(LanguageType) = "SPANISH" Then : Label3.Text = "¿FECHA CORRECTA?" : End If
         GetDateTime()
-        Label1.Text = GetCharVal(43)
+        Label1.Text = GetCharVal(PrintDateVal)
         TextBox1.Focus()
     End Sub
 
@@ -61,7 +61,7 @@ Public Class FShowDate
         Button3.Visible = False
         Refresh()
         ' With the Canada date (CUSTOM.A DC) the date is entered year first, as slot 43 shows it.
-        If GetCharVal(266) = "YES" Then
+        If GetCharVal(CanadaDateFlag) = "YES" Then
             CorrectCanadaDateForm = Nothing
             If CorrectCanadaDateForm Is Nothing Then
                 CorrectCanadaDateForm = New FCorrectCanadaDate

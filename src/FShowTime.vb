@@ -33,13 +33,13 @@ Public Class FShowTime
     End Sub
 
     Private Sub FShowTime_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then : Label3.Text = "¿HORA CORRECTA?" : End If
+        If GetCharVal(LanguageType) = "SPANISH" Then : Label3.Text = "¿HORA CORRECTA?" : End If
         GetDateTime()
         ' The am/pm form when CUSTOM.A AP is YES, as the ticket prints it.
-        If GetCharVal(260) = "YES" Then
-            Label1.Text = GetCharVal(165)
+        If GetCharVal(PrintAmPmFlag) = "YES" Then
+            Label1.Text = GetCharVal(PrintAmPmTimeVal)
         Else
-            Label1.Text = GetCharVal(45)
+            Label1.Text = GetCharVal(PrintTimeVal)
         End If
         TextBox1.Focus()
     End Sub

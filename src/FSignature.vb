@@ -18,7 +18,7 @@ Public Class FSignature
     End Sub
 
     Private Sub FSignature_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Firma:"
         End If
         SignatureBitmap = New Bitmap(PictureBox2.Width, PictureBox2.Height)
@@ -59,7 +59,7 @@ Public Class FSignature
         If Not Directory.Exists("\dordalia\pictures") Then Directory.CreateDirectory("\dordalia\pictures")
         ' Saved through a FileStream, so the file is at the path File.Exists and the upload's
         ' Directory.GetFiles see. IOUReprint.jpg is the copy a reprint prints.
-        Using fs As New FileStream("\dordalia\pictures\" + WorkingStorage.GetCharVal(1) + "-1.jpg", FileMode.Create)
+        Using fs As New FileStream("\dordalia\pictures\" + WorkingStorage.GetCharVal(PrintCitationVal) + "-1.jpg", FileMode.Create)
             SignatureBitmap.Save(fs, System.Drawing.Imaging.ImageFormat.Jpeg)
         End Using
         Using fs As New FileStream("\dordalia\IOUReprint.jpg", FileMode.Create)

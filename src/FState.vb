@@ -121,25 +121,25 @@ Public Class FState
             Me.Refresh()
 
             ' STORE STATE CODE
-            StoreCharVal(6, StateCode)
+            StoreCharVal(SaveStateVal, StateCode)
 
             ' STORE STATE DESCRIPTION
-            StoreCharVal(5, Label1.Text)
+            StoreCharVal(PrintStateVal, Label1.Text)
 
             ' CALL NEXT FORM ACCORDINGLY
-            If GetCharVal(81) = Trim("BOOT") Then
+            If GetCharVal(MenuProgramVal) = Trim("BOOT") Then
                 BootForm = Nothing
                 If BootForm Is Nothing Then
                     BootForm = New FBoot
                     BootForm.Show()
                     Me.Dispose()
                 End If
-            ElseIf GetCharVal(81) = Trim("CHALK") Then ' CHALKING
+            ElseIf GetCharVal(MenuProgramVal) = Trim("CHALK") Then ' CHALKING
                 ' CHALKING ALSO KEEPS ITS OWN COPY OF THE STATE CODE IN SLOT 321.
-                StoreCharVal(321, StateCode)
+                StoreCharVal(SaveChalkStateVal, StateCode)
                 ProgramFlow.GetNextChalkingForm()
                 Me.Dispose()
-            ElseIf GetCharVal(81) = Trim("PARKIOU") Then ' PARKING IOU
+            ElseIf GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then ' PARKING IOU
                 ProgramFlow.GetNextIOUForm()
                 Me.Dispose()
             Else
@@ -158,7 +158,7 @@ Public Class FState
     ''' THE FIRST LOOKUP USES THE STATE ALREADY HELD IN SLOT 226 AND MATCHES ON 2 CHARACTERS.
     ''' </summary>
     Private Sub FState_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             ' CHANGE LANGUAGE
             Label3.Text = "EL ESTADO:"
         End If
@@ -167,7 +167,7 @@ Public Class FState
         TextBox2.Focus()
 
         ' RETRIEVE STATE FILE USING SEARCHDATA CLASS
-        StateDesc = FindRecordLine(CStr(GetCharVal(226)), 2, "state.t")
+        StateDesc = FindRecordLine(CStr(GetCharVal(DefaultState)), 2, "state.t")
 
         ' PARSE RETRIEVED STRING
         StateCode = StateDesc.Substring(0, 2)
@@ -181,11 +181,11 @@ Public Class FState
         End If
 
         ' PUSH PUERTO RICO THROUGH STATE VALIDATION IF APPLICABLE
-        If GetCharVal(226) = "PR" Then
+        If GetCharVal(DefaultState) = "PR" Then
             ' PUERTO RICO IS STORED WITH FIXED VALUES AND THIS SCREEN IS SKIPPED, WHATEVER THE
             ' LOOKUP RETURNED.
-            StoreCharVal(6, "PR")
-            StoreCharVal(5, "PUERTO RICO")
+            StoreCharVal(SaveStateVal, "PR")
+            StoreCharVal(PrintStateVal, "PUERTO RICO")
             ProgramFlow.GetNextForm("")
             Me.Dispose()
         End If

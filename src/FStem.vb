@@ -94,11 +94,11 @@ Public Class FStem
             Me.Refresh()
 
             ' STORE STEM POSITION IN VARIABLE
-            StoreCharVal(162, CStr(TextBox1.Text.Trim))
+            StoreCharVal(SaveStemVal, CStr(TextBox1.Text.Trim))
 
             ' CALL NEXT FORM ACCORDINGLY
-            If GetCharVal(81) = Trim("CHALK") Then '1ST CHALKING
-                StoreCharVal(322, CStr(TextBox1.Text.Trim))
+            If GetCharVal(MenuProgramVal) = Trim("CHALK") Then '1ST CHALKING
+                StoreCharVal(SaveChalkStemVal, CStr(TextBox1.Text.Trim))
                 ProgramFlow.GetNextChalkingForm()
             Else
                 ProgramFlow.GetNextForm("")

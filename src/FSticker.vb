@@ -36,7 +36,7 @@ Public Class FSticker
 
     Private Sub FSticker_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        If GetCharVal(252) = "SPANISH" Then Label3.Text = "CALCOMANÍA:"
+        If GetCharVal(LanguageType) = "SPANISH" Then Label3.Text = "CALCOMANÍA:"
 
         TextBox2.Focus()
 
@@ -47,8 +47,8 @@ Public Class FSticker
         Button1.Visible = False
         Me.Refresh()
 
-        StoreCharVal(13, TextBox2.Text.ToUpper())
-        StoreCharVal(14, TextBox2.Text.ToUpper())
+        StoreCharVal(PrintStickerVal, TextBox2.Text.ToUpper())
+        StoreCharVal(SaveStickerVal, TextBox2.Text.ToUpper())
 
         GetNextForm("")
         Dispose()

@@ -72,18 +72,18 @@ Public Class FStreet
             Button1.Visible = False
             Me.Refresh()
             If StreetDesc.Length >= 34 Then
-                StoreCharVal(42, StreetDesc.Substring(16, 3))
-                StoreCharVal(90, StreetDesc.Substring(26, 1))
-                StoreCharVal(91, StreetDesc.Substring(27, 1))
-                StoreCharVal(92, StreetDesc.Substring(28, 1))
-                StoreCharVal(93, StreetDesc.Substring(29, 1))
-                StoreCharVal(94, StreetDesc.Substring(30, 1))
-                StoreCharVal(95, StreetDesc.Substring(31, 1))
-                StoreCharVal(96, StreetDesc.Substring(32, 1))
-                StoreCharVal(97, StreetDesc.Substring(33, 1))
+                StoreCharVal(SaveStreetVal, StreetDesc.Substring(16, 3))
+                StoreCharVal(SaveStreetNVal, StreetDesc.Substring(26, 1))
+                StoreCharVal(SaveStreetSVal, StreetDesc.Substring(27, 1))
+                StoreCharVal(SaveStreetEVal, StreetDesc.Substring(28, 1))
+                StoreCharVal(SaveStreetWVal, StreetDesc.Substring(29, 1))
+                StoreCharVal(SaveStreetNWVal, StreetDesc.Substring(30, 1))
+                StoreCharVal(SaveStreetNEVal, StreetDesc.Substring(31, 1))
+                StoreCharVal(SaveStreetSWVal, StreetDesc.Substring(32, 1))
+                StoreCharVal(SaveStreetSEVal, StreetDesc.Substring(33, 1))
             Else
                 ' Chalking needs the street code, which a custom street lacks.
-                If GetCharVal(81) = Trim("CHALK") Then
+                If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
                     MsgBox("Cannot custom enter a street during the chalking program.")
                     TextBox2.SelectAll()
                     TextBox2.Focus()
@@ -93,22 +93,22 @@ Public Class FStreet
                 End If
                 ' A custom street gets a placeholder code and blank values, so nothing from an
                 ' earlier street stays stored.
-                StoreCharVal(42, "XXX")
-                StoreCharVal(90, " ")
-                StoreCharVal(91, " ")
-                StoreCharVal(92, " ")
-                StoreCharVal(93, " ")
-                StoreCharVal(94, " ")
-                StoreCharVal(95, " ")
-                StoreCharVal(96, " ")
-                StoreCharVal(97, " ")
+                StoreCharVal(SaveStreetVal, "XXX")
+                StoreCharVal(SaveStreetNVal, " ")
+                StoreCharVal(SaveStreetSVal, " ")
+                StoreCharVal(SaveStreetEVal, " ")
+                StoreCharVal(SaveStreetWVal, " ")
+                StoreCharVal(SaveStreetNWVal, " ")
+                StoreCharVal(SaveStreetNEVal, " ")
+                StoreCharVal(SaveStreetSWVal, " ")
+                StoreCharVal(SaveStreetSEVal, " ")
             End If
 
-            StoreCharVal(41, Label1.Text.ToUpper)
-            If GetCharVal(81) = Trim("CHALK") Then
+            StoreCharVal(PrintStreetVal, Label1.Text.ToUpper)
+            If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
                 ' In chalking StreetDesc is always a full line here, since a custom street exits
                 ' above.
-                StoreCharVal(323, StreetDesc.Substring(16, 3))
+                StoreCharVal(SaveChalkStreetVal, StreetDesc.Substring(16, 3))
                 GetNextChalkingForm()
                 Me.Dispose()
             Else
@@ -123,13 +123,13 @@ Public Class FStreet
     End Sub
 
     Private Sub FStreet_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "ENTRE CALLE:"
         End If
         TextBox2.SelectAll()
         TextBox2.Focus()
         Dim FoundStreet As String = ""
-        FoundStreet = GetCharVal(41)
+        FoundStreet = GetCharVal(PrintStreetVal)
         If FoundStreet = "" Then
             ' Restarts the shared scroll position before showing a first street.
             RecordPointer = 0

@@ -37,7 +37,7 @@ Public Class FStubNumber
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Stored upper-cased with no check, so an empty number is accepted.
-        StoreCharVal(23, TextBox2.Text.ToUpper)
+        StoreCharVal(PrintComment1Val, TextBox2.Text.ToUpper)
 
         ' Hidden so a repeated Enter cannot submit twice before the form closes.
         Button1.Visible = False

@@ -32,7 +32,7 @@ Public Class FSwipeDL
     End Sub
 
     Private Sub FSwipeDL_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Deslice la licencia"
         End If
         TextBox2.Focus()
@@ -44,8 +44,8 @@ Public Class FSwipeDL
         Timer1.Enabled = False
         If ReaderPort = "" Then
             ' Slot 358 is the answer to the scan prompt; without a YES nothing is read.
-            If WorkingStorage.GetCharVal(358) <> "YES" Then
-                WorkingStorage.StoreCharVal(355, "")
+            If WorkingStorage.GetCharVal(IOUSwipeDLPromptVal) <> "YES" Then
+                WorkingStorage.StoreCharVal(IOUReadStringVal, "")
                 GetNextIOUForm()
                 Me.Dispose()
                 Exit Sub
@@ -82,7 +82,7 @@ Public Class FSwipeDL
         Timer1.Enabled = False
         Button1.Visible = False
         Refresh()
-        WorkingStorage.StoreCharVal(355, TextBox2.Text)
+        WorkingStorage.StoreCharVal(IOUReadStringVal, TextBox2.Text)
         If ReaderPort <> "" Then ClosePortDynamic(ReaderPort)
         GetNextIOUForm()
         Me.Dispose()

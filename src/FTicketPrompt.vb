@@ -26,7 +26,7 @@ Public Class FTicketPrompt
     End Sub
 
     Private Sub FTicketPrompt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "¿Emitir boleto?"
         End If
         TextBox2.Focus()
@@ -40,9 +40,9 @@ Public Class FTicketPrompt
         BtnNo.Visible = False
         BTNYes.Visible = False
         Refresh()
-        StoreCharVal(156, "YES")
-        StoreCharVal(81, "TICKET")
-        StoreLongVal(3, 0)
+        StoreCharVal(HBoxFlowVal, "YES")
+        StoreCharVal(MenuProgramVal, "TICKET")
+        StoreLongVal(CurrentTicOrderVal, 0)
         GetNextForm("")
         Dispose()
     End Sub
@@ -57,8 +57,8 @@ Public Class FTicketPrompt
             BtnNo.Visible = False
             BTNYes.Visible = False
             Refresh()
-            StoreCharVal(161, Reason)
-            StoreCharVal(156, "")
+            StoreCharVal(HBoxReasonVal, Reason)
+            StoreCharVal(HBoxFlowVal, "")
             HonorLotForm = Nothing
             If HonorLotForm Is Nothing Then
                 HonorLotForm = New FHonorLot

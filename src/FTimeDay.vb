@@ -22,20 +22,20 @@ Public Class FTimeDay
     End Sub
 
     Private Sub FTimeDay_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Fecha:"
             Label4.Text = "Hora:"
             Label5.Text = "Día:"
         End If
         GetDate.GetDateTime()
-        Label1.Text = GetCharVal(43)
+        Label1.Text = GetCharVal(PrintDateVal)
         ' Slot 260 = "YES" shows the am/pm form of the time.
-        If GetCharVal(260) = "YES" Then
-            Label2.Text = GetCharVal(165)
+        If GetCharVal(PrintAmPmFlag) = "YES" Then
+            Label2.Text = GetCharVal(PrintAmPmTimeVal)
         Else
-            Label2.Text = GetCharVal(45)
+            Label2.Text = GetCharVal(PrintTimeVal)
         End If
-        Label6.Text = GetCharVal(125)
+        Label6.Text = GetCharVal(DOWVal)
         TextBox1.Focus()
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click

@@ -83,14 +83,14 @@ Public Class FUnitNumber
         Else
             Label3.Text = "Failed. Try Again?"
             Button1.Visible = True
-            Button3.Visible = WorkingStorage.GetCharVal(354) <> ""
+            Button3.Visible = WorkingStorage.GetCharVal(IOUViolationCodeVal) <> ""
             Button4.Visible = Button3.Visible
             Me.Refresh()
         End If
     End Sub
     Private Sub FUnitNumber_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The Reader and IOU buttons appear only when this stored value is non-empty.
-        If WorkingStorage.GetCharVal(354) <> "" Then
+        If WorkingStorage.GetCharVal(IOUViolationCodeVal) <> "" Then
             Button3.Visible = True
             Button4.Visible = True
             Me.Refresh()

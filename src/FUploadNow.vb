@@ -60,21 +60,21 @@ Public Class FUploadNow
         Me.Refresh()
 
         'Determine if wifi is turned off
-        len = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(281) + "/connected.asp")
+        len = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(UploadIPAddress) + "/connected.asp")
 
         ' The primary address from 281 is tried first, and 292 only if that probe returns no size.
         ' If both fail, len stays 0, CurrentIpAddress keeps its old value and no file is sent or
         ' deleted.
         If len > 0 Then
             'connecting to the primary Wi-Fi adapter
-            CurrentIpAddress = WorkingStorage.GetCharVal(281)
+            CurrentIpAddress = WorkingStorage.GetCharVal(UploadIPAddress)
         Else
             'connecting to the secondary Wi-Fi adapter
-            len = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(292) + "/connected.asp")
+            len = HTTPFileTransfer.HTTPGetFileSize("http://" + WorkingStorage.GetCharVal(AlternateIPAddress) + "/connected.asp")
 
             If len > 0 Then
                 'connecting to the secondary Wi-Fi adapter
-                CurrentIpAddress = WorkingStorage.GetCharVal(292)
+                CurrentIpAddress = WorkingStorage.GetCharVal(AlternateIPAddress)
             End If
         End If
 
@@ -83,7 +83,7 @@ Public Class FUploadNow
             GetDate.GetDateTime()
             ' For example, values "d7", "12" and "0930" give ConName "d7_12_0930", and the upload
             ' goes to TICKD7_12_0930.R after ToUpper.
-            ConName = WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + "_" + WorkingStorage.GetCharVal(78)
+            ConName = WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + "_" + WorkingStorage.GetCharVal(CheckTimeVal)
             Label3.Text = "Uploading Ticket"
             Me.Refresh()
             uploaded = HTTPFileTransfer.UploadFile("\dordalia\ticket.r", "http://" + CurrentIpAddress.Trim + "/DemoTickets/TICK" + ConName.ToUpper + ".R") 'upload files
@@ -144,7 +144,7 @@ Public Class FUploadNow
 
             ' The CHAL file named with values 282 and 218 and no ConName suffix is kept and not
             ' sent. The name test is case-sensitive.
-            Dim strcurrentChallange As String = "CHAL" + WorkingStorage.GetCharVal(282) + "_" + WorkingStorage.GetCharVal(218) + ".R"
+            Dim strcurrentChallange As String = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
             Dim filePath As String
             For Each filePath In Directory.GetFiles("\dordalia", "CHAL*")
                 fileName = Path.GetFileName(filePath)
@@ -168,7 +168,7 @@ Public Class FUploadNow
         Dim count As Integer = 0
         ' When value 280 is not "YES", the prompt is skipped and the form goes straight back to
         ' the menu.
-        If WorkingStorage.GetCharVal(280) = "YES" Then
+        If WorkingStorage.GetCharVal(UploadPrompt) = "YES" Then
             ' If Ticket.r is missing, Label1 stays empty and Label3 keeps its designer text, but
             ' the buttons are still shown.
             If (System.IO.File.Exists("\dordalia\Ticket.r") = True) Then
@@ -183,7 +183,7 @@ Public Class FUploadNow
                     Loop Until strMessage Is Nothing
                     fs.Close()
                 End Using
-                If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+                If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
                     Label3.Text = "¿Transmitirá el boleto ahora?"
                     Label1.Text = "Boletos pendientes: " + count.ToString
                 Else
@@ -213,10 +213,10 @@ Public Class FUploadNow
         If Directory.Exists("\dordalia\pictures") Then
             Label3.Text = "Printing Picture"
             Me.Refresh()
-            If File.Exists("\dordalia\pictures\" + WorkingStorage.GetCharVal(1) + "-1.jpg") = True Then
+            If File.Exists("\dordalia\pictures\" + WorkingStorage.GetCharVal(PrintCitationVal) + "-1.jpg") = True Then
                 ' The choice is stored in 328 before control passes to FPrintPics. No upload runs
                 ' on this path.
-                WorkingStorage.StoreCharVal(328, "UPLOAD")
+                WorkingStorage.StoreCharVal(UploadCitationsNowVal, "UPLOAD")
                 PrintPicsForm = Nothing
                 If (PrintPicsForm Is Nothing) Then
                     PrintPicsForm = New FPrintPics()
@@ -254,8 +254,8 @@ Public Class FUploadNow
         Button1.Visible = False
         Me.Refresh()
         If Directory.Exists("\dordalia\pictures") Then
-            If File.Exists("\dordalia\pictures\" + WorkingStorage.GetCharVal(1) + "-1.jpg") = True Then
-                WorkingStorage.StoreCharVal(328, "LEAVEHERE")
+            If File.Exists("\dordalia\pictures\" + WorkingStorage.GetCharVal(PrintCitationVal) + "-1.jpg") = True Then
+                WorkingStorage.StoreCharVal(UploadCitationsNowVal, "LEAVEHERE")
                 PrintPicsForm = Nothing
                 If (PrintPicsForm Is Nothing) Then
                     PrintPicsForm = New FPrintPics()

@@ -27,12 +27,12 @@ Public Class FUserName
     End Sub
 
     Private Sub FUserName_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "USUARIO:"
             Label1.Text = "CONTRASEÑA:"
         End If
-        TextBox2.Text = GetCharVal(331)
-        TextBox1.Text = GetCharVal(332)
+        TextBox2.Text = GetCharVal(RemoteUsernameVal)
+        TextBox1.Text = GetCharVal(RemotePasswordVal)
         TextBox2.SelectAll()
         TextBox2.Focus()
     End Sub
@@ -51,8 +51,8 @@ Public Class FUserName
         Refresh()
         ' The upload server's credentials (CUSTOM.A RU and RP), used by HTTPFileTransfer. They are
         ' kept as typed, not upper-cased, because the server compares them as they are.
-        StoreCharVal(331, TextBox2.Text)
-        StoreCharVal(332, TextBox1.Text)
+        StoreCharVal(RemoteUsernameVal, TextBox2.Text)
+        StoreCharVal(RemotePasswordVal, TextBox1.Text)
         GetNextSetupForm()
         Me.Dispose()
     End Sub

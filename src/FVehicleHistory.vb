@@ -24,10 +24,10 @@ Public Class FVehicleHistory
         Dim ChalkFile As String
         Dim BootState As String
 
-        If GetCharVal(252) = "SPANISH" Then
-            Label3.Text = "TABLILLA: " + GetCharVal(2)
+        If GetCharVal(LanguageType) = "SPANISH" Then
+            Label3.Text = "TABLILLA: " + GetCharVal(PrintPlateVal)
         Else
-            Label3.Text = "Plate: " + GetCharVal(2)
+            Label3.Text = "Plate: " + GetCharVal(PrintPlateVal)
         End If
 
         ' Slot 218 must be today's date for the chalk file name.
@@ -39,7 +39,7 @@ Public Class FVehicleHistory
                 Do
                     ALine = sr.ReadLine()
                     If ALine <> Nothing Then
-                        If Trim(Mid(ALine, 40, 8)) = GetCharVal(2) Then
+                        If Trim(Mid(ALine, 40, 8)) = GetCharVal(PrintPlateVal) Then
                             TextBox1.Text = TextBox1.Text + ALine + vbCrLf
                         End If
                     End If
@@ -49,13 +49,13 @@ Public Class FVehicleHistory
         End If
 
         ' Today's chalks, from the file FChalkTime and FMultipleChalksForm write.
-        ChalkFile = "\dordalia\CHAL" + GetCharVal(282) + "_" + GetCharVal(218) + ".R"
+        ChalkFile = "\dordalia\CHAL" + GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + ".R"
         If System.IO.File.Exists(ChalkFile) = True Then
             Using sr1 As New StreamReader(ChalkFile)
                 Do
                     Line.WholeLine = sr1.ReadLine()
                     If Line.WholeLine <> Nothing Then
-                        If Line.PlateField = GetCharVal(2) Then
+                        If Line.PlateField = GetCharVal(PrintPlateVal) Then
                             TextBox1.Text = TextBox1.Text + Line.WholeLine + vbCrLf
                         End If
                     End If
@@ -66,12 +66,12 @@ Public Class FVehicleHistory
 
         ' The boot list is keyed by state and plate; no state is asked here, so the last state
         ' entered is used, or the home state when there is none. Slot 73 holds the answer.
-        BootState = GetCharVal(6)
-        If BootState = "" Then BootState = GetCharVal(226)
-        BootRoutines.GetBootList("|" + BootState + GetCharVal(2), 1, 1)
-        TextBox1.Text = TextBox1.Text + GetCharVal(73)
+        BootState = GetCharVal(SaveStateVal)
+        If BootState = "" Then BootState = GetCharVal(DefaultState)
+        BootRoutines.GetBootList("|" + BootState + GetCharVal(PrintPlateVal), 1, 1)
+        TextBox1.Text = TextBox1.Text + GetCharVal(PrintBootListReasonVal)
 
-        If GetCharVal(81) = VehiclePrintoutMenu Then
+        If GetCharVal(MenuProgramVal) = VehiclePrintoutMenu Then
             PortRetries = 0
             SetSerial.OpenPortNew("\DORDALIA\PRINTER.TXT")
             ReadLayout.PrintThis(Label3.Text + vbCrLf + TextBox1.Text + vbCrLf)

@@ -45,7 +45,7 @@ Public Class FVin
     End Function
 
     Private Sub FVin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "VIN:"
         End If
     End Sub
@@ -72,18 +72,18 @@ Public Class FVin
         End If
         ' Lengths 1 to 8 are not 17, so this branch is reached only after the user answers Yes to
         ' the warning above.
-        If TextBox1.Text.Length <= 8 And TextBox1.Text.Length > 0 And WorkingStorage.GetCharVal(226) = "PR" Then
+        If TextBox1.Text.Length <= 8 And TextBox1.Text.Length > 0 And WorkingStorage.GetCharVal(DefaultState) = "PR" Then
             Button1.Visible = False
             Me.Refresh()
 
-            WorkingStorage.StoreCharVal(6, "PR")
-            WorkingStorage.StoreCharVal(5, "PUERTO RICO")
+            WorkingStorage.StoreCharVal(SaveStateVal, "PR")
+            WorkingStorage.StoreCharVal(PrintStateVal, "PUERTO RICO")
 
-            WorkingStorage.StoreCharVal(3, TextBox1.Text.ToUpper)
-            WorkingStorage.StoreCharVal(2, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(SavePlateVal, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(PrintPlateVal, TextBox1.Text.ToUpper)
             ProgramFlow.GetNextForm("")
             Me.Dispose()
-        ElseIf TextBox1.Text = "" And WorkingStorage.GetCharVal(284) = "" Then
+        ElseIf TextBox1.Text = "" And WorkingStorage.GetCharVal(SaveDriversLicVal) = "" Then
             Button1.Visible = False
             Me.Refresh()
 
@@ -93,17 +93,17 @@ Public Class FVin
                 starter.PlateForm.Show()
                 Me.Dispose()
             End If
-        ElseIf TextBox1.Text = "" And WorkingStorage.GetCharVal(284) <> "" Then
+        ElseIf TextBox1.Text = "" And WorkingStorage.GetCharVal(SaveDriversLicVal) <> "" Then
             Button1.Visible = False
             Me.Refresh()
 
             'if TextBox1.Text is empty and ChkStickreq contains info, then store "NOPLATE"
-            WorkingStorage.StoreCharVal(3, "NOPLATE")
+            WorkingStorage.StoreCharVal(SavePlateVal, "NOPLATE")
             ' The text is empty here, so slots 2 and 4 receive an empty string while slot 3
             ' records NOPLATE.
-            WorkingStorage.StoreCharVal(2, TextBox1.Text.ToUpper)
-            WorkingStorage.StoreCharVal(4, TextBox1.Text.ToUpper)
-            WorkingStorage.StoreCharVal(10, "")
+            WorkingStorage.StoreCharVal(PrintPlateVal, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(SaveVinVal, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(SaveMonthVal, "")
 
             ProgramFlow.GetNextForm("")
             Me.Dispose()
@@ -111,10 +111,10 @@ Public Class FVin
             Button1.Visible = False
             Me.Refresh()
 
-            WorkingStorage.StoreCharVal(3, "NOPLATE")
-            WorkingStorage.StoreCharVal(2, TextBox1.Text.ToUpper)
-            WorkingStorage.StoreCharVal(4, TextBox1.Text.ToUpper)
-            WorkingStorage.StoreCharVal(10, "")
+            WorkingStorage.StoreCharVal(SavePlateVal, "NOPLATE")
+            WorkingStorage.StoreCharVal(PrintPlateVal, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(SaveVinVal, TextBox1.Text.ToUpper)
+            WorkingStorage.StoreCharVal(SaveMonthVal, "")
 
             ProgramFlow.GetNextForm("")
 

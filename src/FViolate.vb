@@ -91,13 +91,13 @@ Public Class FViolate
         ' The vehicle code is changed before the time-window check and the store below run. Those
         ' then act on the record that PerformChangeViolation reloaded into ViolateDesc. The store
         ' below is guarded by Label1 again because the reload may have failed.
-        If GetCharVal(244) = "VBOOT" And Not Label1.Text = "NOT FOUND" Then
+        If GetCharVal(UseVBoot) = "VBOOT" And Not Label1.Text = "NOT FOUND" Then
             Button1.Visible = False
             Me.Refresh()
-            StoreCharVal(18, ViolateDesc.Substring(0, 3))
+            StoreCharVal(SaveViolateVal, ViolateDesc.Substring(0, 3))
             ' For this plate and municipality pair the code is left unchanged. The comparison
             ' includes the trailing space, so the stored value must match all 8 characters.
-            If GetCharVal(3) = "NOPLATE " And GetCharVal(225) = "FTLEWIS" Then
+            If GetCharVal(SavePlateVal) = "NOPLATE " And GetCharVal(ClientName) = "FTLEWIS" Then
             Else
                 PerformChangeViolation(vboot.GetVBootList())
             End If
@@ -115,7 +115,7 @@ Public Class FViolate
             NewTime = ""
             FrTime = ViolateDesc.Substring(100, 2)
             ToTime = ViolateDesc.Substring(102, 2)
-            CurTime = GetCharVal(46)
+            CurTime = GetCharVal(SaveTimeVal)
             ' Hours at offsets 100 and 102 become HHMM by appending "00". "00" or blank means no
             ' limit on that side. The test is an ordinal string comparison, so it orders correctly
             ' only when both sides are zero-padded to four digits. For example, "0745" < "0800" is
@@ -139,53 +139,53 @@ Public Class FViolate
             ' Every slice below needs the record line to be at least 156 characters, or Substring
             ' throws ArgumentOutOfRangeException. The Length >= 16 test elsewhere does not ensure
             ' this. Offsets 28-43, 104-109, 111-113 and 137 are not stored.
-            StoreCharVal(18, ViolateDesc.Substring(0, 3))
-            StoreCharVal(49, ViolateDesc.Substring(3, 25)) 'This should be the desc here
-            StoreCharVal(51, ViolateDesc.Substring(44, 25)) 'This should be the desc here
-            StoreCharVal(52, ViolateDesc.Substring(69, 25)) 'This should be the desc here
-            StoreCharVal(53, ViolateDesc.Substring(94, 1)) 'Should be "1" or "0"
-            StoreCharVal(54, ViolateDesc.Substring(95, 1)) 'Should be "1" or "0"
-            StoreCharVal(55, ViolateDesc.Substring(96, 1)) 'Should be "1" or "0"
-            StoreCharVal(56, ViolateDesc.Substring(97, 1)) 'Should be "1" or "0"
-            StoreCharVal(57, ViolateDesc.Substring(98, 1)) 'Should be "1" or "0"
-            StoreCharVal(58, ViolateDesc.Substring(99, 1)) 'Should be "1" or "0"
-            StoreCharVal(100, ViolateDesc.Substring(100, 2))
-            StoreCharVal(101, ViolateDesc.Substring(102, 2))
-            StoreCharVal(59, ViolateDesc.Substring(110, 1))
-            StoreCharVal(123, ViolateDesc.Substring(114, 13))
-            StoreCharVal(124, ViolateDesc.Substring(127, 10))
-            StoreCharVal(19, ViolateDesc.Substring(138, 6))
-            StoreCharVal(20, ViolateDesc.Substring(144, 6))
-            StoreCharVal(21, ViolateDesc.Substring(150, 6))
+            StoreCharVal(SaveViolateVal, ViolateDesc.Substring(0, 3))
+            StoreCharVal(PrintOrdinanceVal, ViolateDesc.Substring(3, 25)) 'This should be the desc here
+            StoreCharVal(PrintViolDesc1Val, ViolateDesc.Substring(44, 25)) 'This should be the desc here
+            StoreCharVal(PrintViolDesc2Val, ViolateDesc.Substring(69, 25)) 'This should be the desc here
+            StoreCharVal(PlateMonthFlagVal, ViolateDesc.Substring(94, 1)) 'Should be "1" or "0"
+            StoreCharVal(MeterFlagVal, ViolateDesc.Substring(95, 1)) 'Should be "1" or "0"
+            StoreCharVal(ChalkFlagVal, ViolateDesc.Substring(96, 1)) 'Should be "1" or "0"
+            StoreCharVal(CommentFlagVal, ViolateDesc.Substring(97, 1)) 'Should be "1" or "0"
+            StoreCharVal(StickerFlagVal, ViolateDesc.Substring(98, 1)) 'Should be "1" or "0"
+            StoreCharVal(OverTimeFlagVal, ViolateDesc.Substring(99, 1)) 'Should be "1" or "0"
+            StoreCharVal(BeginTimeFlagVal, ViolateDesc.Substring(100, 2))
+            StoreCharVal(EndTimeFlagVal, ViolateDesc.Substring(102, 2))
+            StoreCharVal(FootBallFlagVal, ViolateDesc.Substring(110, 1))
+            StoreCharVal(PrintDaysEffectVal, ViolateDesc.Substring(114, 13))
+            StoreCharVal(PrintComputilVal, ViolateDesc.Substring(127, 10))
+            StoreCharVal(PrintFine1Val, ViolateDesc.Substring(138, 6))
+            StoreCharVal(PrintFine2Val, ViolateDesc.Substring(144, 6))
+            StoreCharVal(PrintFine3Val, ViolateDesc.Substring(150, 6))
             ' When the flag at offset 97 is "0", slots 23 to 25 are cleared. Values left from an
             ' earlier ticket do not carry over to one that needs no comment.
-            If GetCharVal(56) = "0" Then
-                StoreCharVal(23, "")
-                StoreCharVal(24, "")
-                StoreCharVal(25, "")
+            If GetCharVal(CommentFlagVal) = "0" Then
+                StoreCharVal(PrintComment1Val, "")
+                StoreCharVal(PrintComment2Val, "")
+                StoreCharVal(PrintComment3Val, "")
             End If
             ' Only the first matching follow-up screen opens, in this order: comment, meter,
             ' chalk, sticker. Reordering the tests changes which screen an officer sees when
             ' several flags are "1".
-            If GetCharVal(56) = "1" And GetCharVal(342) <> "YES" Then
+            If GetCharVal(CommentFlagVal) = "1" And GetCharVal(CommentLastPrompt) <> "YES" Then
                 starter.CommentForm = Nothing
                 If starter.CommentForm Is Nothing Then
                     starter.CommentForm = New FComment()
                     starter.CommentForm.Show()
                 End If
-            ElseIf GetCharVal(54) = "1" And GetCharVal(235) <> "XMETER" And GetCharVal(253) <> "YES" And GetCharVal(255) <> "YES" Then
+            ElseIf GetCharVal(MeterFlagVal) = "1" And GetCharVal(ExpandXMeter) <> "XMETER" And GetCharVal(SpecialMeterFlag) <> "YES" And GetCharVal(MeterLastPrompt) <> "YES" Then
                 starter.MeterForm = Nothing
                 If starter.MeterForm Is Nothing Then
                     starter.MeterForm = New FMeter()
                     starter.MeterForm.Show()
                 End If
-            ElseIf GetCharVal(55) = "1" And GetCharVal(238) <> "CHALKDATA" Then
+            ElseIf GetCharVal(ChalkFlagVal) = "1" And GetCharVal(ChalkData) <> "CHALKDATA" Then
                 starter.ChalkForm = Nothing
                 If starter.ChalkForm Is Nothing Then
                     starter.ChalkForm = New FChalk()
                     starter.ChalkForm.Show()
                 End If
-            ElseIf GetCharVal(57) = "1" Then
+            ElseIf GetCharVal(StickerFlagVal) = "1" Then
                 starter.StickerForm = Nothing
                 If starter.StickerForm Is Nothing Then
                     starter.StickerForm = New FSticker()
@@ -207,8 +207,8 @@ Public Class FViolate
 
         ' In the PARKIOU mode the code comes from slot 354 and is stored without the time-window
         ' check or any screen input. The form then disposes itself during Load.
-        If GetCharVal(81) = Trim("PARKIOU") Then
-            ViolateDesc = FindRecordLine(GetCharVal(354), 3, "violate.a")
+        If GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then
+            ViolateDesc = FindRecordLine(GetCharVal(IOUViolationCodeVal), 3, "violate.a")
             Dim NewTime As String
             Dim FrTime As String = ""
             Dim ToTime As String = ""
@@ -217,48 +217,48 @@ Public Class FViolate
             NewTime = ""
             ' A code not in the violation file (or a short line) leaves the slots as they are.
             If ViolateDesc.Length >= 156 Then
-                StoreCharVal(18, ViolateDesc.Substring(0, 3))
-                StoreCharVal(49, ViolateDesc.Substring(3, 25)) 'This should be the desc here
-                StoreCharVal(51, ViolateDesc.Substring(44, 25)) 'This should be the desc here
-                StoreCharVal(52, ViolateDesc.Substring(69, 25)) 'This should be the desc here
-                StoreCharVal(53, ViolateDesc.Substring(94, 1)) 'Should be "1" or "0"
-                StoreCharVal(54, ViolateDesc.Substring(95, 1)) 'Should be "1" or "0"
-                StoreCharVal(55, ViolateDesc.Substring(96, 1)) 'Should be "1" or "0"
-                StoreCharVal(56, ViolateDesc.Substring(97, 1)) 'Should be "1" or "0"
-                StoreCharVal(57, ViolateDesc.Substring(98, 1)) 'Should be "1" or "0"
-                StoreCharVal(58, ViolateDesc.Substring(99, 1)) 'Should be "1" or "0"
-                StoreCharVal(100, ViolateDesc.Substring(100, 2))
-                StoreCharVal(101, ViolateDesc.Substring(102, 2))
-                StoreCharVal(59, ViolateDesc.Substring(110, 1))
-                StoreCharVal(123, ViolateDesc.Substring(114, 13))
-                StoreCharVal(124, ViolateDesc.Substring(127, 10))
-                StoreCharVal(19, ViolateDesc.Substring(138, 6))
-                StoreCharVal(20, ViolateDesc.Substring(144, 6))
-                StoreCharVal(21, ViolateDesc.Substring(150, 6))
-                If GetCharVal(56) = "0" Then
-                    StoreCharVal(23, "")
-                    StoreCharVal(24, "")
-                    StoreCharVal(25, "")
+                StoreCharVal(SaveViolateVal, ViolateDesc.Substring(0, 3))
+                StoreCharVal(PrintOrdinanceVal, ViolateDesc.Substring(3, 25)) 'This should be the desc here
+                StoreCharVal(PrintViolDesc1Val, ViolateDesc.Substring(44, 25)) 'This should be the desc here
+                StoreCharVal(PrintViolDesc2Val, ViolateDesc.Substring(69, 25)) 'This should be the desc here
+                StoreCharVal(PlateMonthFlagVal, ViolateDesc.Substring(94, 1)) 'Should be "1" or "0"
+                StoreCharVal(MeterFlagVal, ViolateDesc.Substring(95, 1)) 'Should be "1" or "0"
+                StoreCharVal(ChalkFlagVal, ViolateDesc.Substring(96, 1)) 'Should be "1" or "0"
+                StoreCharVal(CommentFlagVal, ViolateDesc.Substring(97, 1)) 'Should be "1" or "0"
+                StoreCharVal(StickerFlagVal, ViolateDesc.Substring(98, 1)) 'Should be "1" or "0"
+                StoreCharVal(OverTimeFlagVal, ViolateDesc.Substring(99, 1)) 'Should be "1" or "0"
+                StoreCharVal(BeginTimeFlagVal, ViolateDesc.Substring(100, 2))
+                StoreCharVal(EndTimeFlagVal, ViolateDesc.Substring(102, 2))
+                StoreCharVal(FootBallFlagVal, ViolateDesc.Substring(110, 1))
+                StoreCharVal(PrintDaysEffectVal, ViolateDesc.Substring(114, 13))
+                StoreCharVal(PrintComputilVal, ViolateDesc.Substring(127, 10))
+                StoreCharVal(PrintFine1Val, ViolateDesc.Substring(138, 6))
+                StoreCharVal(PrintFine2Val, ViolateDesc.Substring(144, 6))
+                StoreCharVal(PrintFine3Val, ViolateDesc.Substring(150, 6))
+                If GetCharVal(CommentFlagVal) = "0" Then
+                    StoreCharVal(PrintComment1Val, "")
+                    StoreCharVal(PrintComment2Val, "")
+                    StoreCharVal(PrintComment3Val, "")
                 End If
             End If
             GetNextIOUForm()
             Me.Dispose()
         Else
 
-            If GetCharVal(252) = "SPANISH" Then
+            If GetCharVal(LanguageType) = "SPANISH" Then
                 Label3.Text = "VIOLACIÓN:"
             End If
             TextBox2.SelectAll()
             TextBox2.Focus()
             ' An empty slot 18 means no code was chosen yet, so browsing starts at record 0.
             ' Otherwise the previously chosen code is shown again.
-            If GetCharVal(18) = "" Then
+            If GetCharVal(SaveViolateVal) = "" Then
                 RecordPointer = 0
                 ViolateDesc = ScrollUpThroughFile("\dordalia\violate.a")
                 ShowData()
                 Exit Sub
             Else
-                ViolateDesc = FindRecordLine(GetCharVal(18), 3, "violate.a")
+                ViolateDesc = FindRecordLine(GetCharVal(SaveViolateVal), 3, "violate.a")
                 ShowData()
                 Exit Sub
             End If
@@ -325,24 +325,24 @@ Public Class FViolate
         Dim HardCodeFF As String
         Dim HardCodeOV As String
         Dim HardCodeCC As String
-        Dim HardCodeVo As String = GetCharVal(245)
-        Dim VioToUse As String = GetCharVal(18)
+        Dim HardCodeVo As String = GetCharVal(NotOnVBoot)
+        Dim VioToUse As String = GetCharVal(SaveViolateVal)
 
-        HardCodeTL = GetCharVal(246)
-        HardCodeCP = GetCharVal(247)
-        HardCodeLC = GetCharVal(248)
-        HardCodeCU = GetCharVal(249)
-        HardCodeDB = GetCharVal(273)
-        HardCodeMD = GetCharVal(274)
-        HardCodeFF = GetCharVal(275)
-        HardCodeOV = GetCharVal(276)
-        HardCodeCC = GetCharVal(277)
+        HardCodeTL = GetCharVal(OnVBootLevel1)
+        HardCodeCP = GetCharVal(OnVBootLevel2)
+        HardCodeLC = GetCharVal(OnVBootLevel3)
+        HardCodeCU = GetCharVal(OnVBootLevel4)
+        HardCodeDB = GetCharVal(OnVBootLevel5)
+        HardCodeMD = GetCharVal(OnVBootLevel6)
+        HardCodeFF = GetCharVal(OnVBootLevel7)
+        HardCodeOV = GetCharVal(OnVBootLevel8)
+        HardCodeCC = GetCharVal(OnVBootLevel9)
         GoodBarc = False 'False indicates misread or error in initial data collection
         ' Reasons 1 to 9 start from "1". Each non-empty configured digit from TL through CC then
         ' overrides it, so the last non-empty one wins. After that, the reason's own digit wins if
         ' it is set. With TL="2", CP="3" and the rest empty, reason 1 gives "2" and reason 5 gives
         ' "3". Negative reasons also take this path.
-        If GetCharVal(250) = "NORMAL" Then
+        If GetCharVal(NormalVBoot) = "NORMAL" Then
             If VBootReason = 0 Then 'This is the flag from calling form when not sure why its being VBooted it could be several reasons
                 VioToUse = HardCodeVo & VioToUse.Substring(1) 'Use the first digit of the new code from the hardcoded value
             Else
@@ -405,21 +405,21 @@ Public Class FViolate
                 VioToUse = DigitToUse & VioToUse.Substring(1) 'Use the first digit of the new code from the hardcoded value
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "NAPERVILLE" Then
+        ElseIf GetCharVal(ClientName) = "NAPERVILLE" Then
             If VBootReason = 0 Then
                 VioToUse = HardCodeVo & VioToUse.Substring(1)
-                StoreCharVal(185, "NO")
+                StoreCharVal(EvnorenVBootVal, "NO")
             End If
             If VBootReason >= 1 And VBootReason <= 9 Then
                 VioToUse = HardCodeTL & VioToUse.Substring(1)
-                StoreCharVal(185, "YES")
+                StoreCharVal(EvnorenVBootVal, "YES")
             End If
             If VBootReason = 17 Then
                 VioToUse = HardCodeCP & VioToUse.Substring(1)
-                StoreCharVal(185, "YES")
+                StoreCharVal(EvnorenVBootVal, "YES")
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "ELLENSBURG" And VioToUse.Substring(1, 1) = "2" And VioToUse.Substring(2, 1) = "8" Then
+        ElseIf GetCharVal(ClientName) = "ELLENSBURG" And VioToUse.Substring(1, 1) = "2" And VioToUse.Substring(2, 1) = "8" Then
             If VBootReason = 0 Then
                 VioToUse = HardCodeVo & VioToUse.Substring(1)
             End If
@@ -433,7 +433,7 @@ Public Class FViolate
                 VioToUse = HardCodeCP & VioToUse.Substring(1)
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "JONESBORO" And VioToUse.Substring(1, 1) = "0" And VioToUse.Substring(2, 1) = "2" Then
+        ElseIf GetCharVal(ClientName) = "JONESBORO" And VioToUse.Substring(1, 1) = "0" And VioToUse.Substring(2, 1) = "2" Then
             If VBootReason = 0 Then 'This is the flag from calling form when not sure why its being VBooted it could be several reasons
                 VioToUse = HardCodeVo & VioToUse.Substring(1) 'Use the first digit of the new code from the hardcoded value
             End If
@@ -441,7 +441,7 @@ Public Class FViolate
                 VioToUse = HardCodeTL & VioToUse.Substring(1) 'Use the first digit of the new code from the hardcoded value
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "FISHKILL" Then
+        ElseIf GetCharVal(ClientName) = "FISHKILL" Then
             If VBootReason = 0 Then 'This is the flag from calling form when not sure why its being VBooted it could be several reasons
                 If (VioToUse.Substring(1, 1) = "0" And VioToUse.Substring(2, 1) = "1") Or (VioToUse.Substring(1, 1) = "1" And VioToUse.Substring(2, 1) = "3") Or (VioToUse.Substring(1, 1) = "0" And VioToUse.Substring(2, 1) = "4") Or (VioToUse.Substring(1, 1) = "0" And VioToUse.Substring(2, 1) = "5") Then
                     VioToUse = HardCodeVo & VioToUse.Substring(1) 'Use the first digit of the new code from the hardcoded value
@@ -462,7 +462,7 @@ Public Class FViolate
 
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "LAKEWOOD" Then
+        ElseIf GetCharVal(ClientName) = "LAKEWOOD" Then
             ' Codes ending in 13, 14 or 06 always take CU, whatever the reason.
             If VioToUse.Substring(1, 1) = "1" And VioToUse.Substring(2, 1) = "3" Then
                 VioToUse = HardCodeCU & VioToUse.Substring(1)
@@ -489,7 +489,7 @@ Public Class FViolate
                 End If
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "KETCHUM" And VioToUse.Substring(1, 1) = "3" And VioToUse.Substring(2, 1) = "0" Then
+        ElseIf GetCharVal(ClientName) = "KETCHUM" And VioToUse.Substring(1, 1) = "3" And VioToUse.Substring(2, 1) = "0" Then
             If VBootReason = 0 Then 'This is the flag from calling form when not sure why its being VBooted it could be several reasons
                 VioToUse = HardCodeVo & VioToUse.Substring(1) 'Use the first digit of the new code from the hardcoded value
             End If
@@ -500,7 +500,7 @@ Public Class FViolate
                 VioToUse = HardCodeCP & VioToUse.Substring(1)
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "ATLANTIC" Then
+        ElseIf GetCharVal(ClientName) = "ATLANTIC" Then
             ' Reasons 0 to 2 share slot 245, and every reason of 7 or more uses DB.
             If VBootReason >= 0 And VBootReason <= 2 Then
                 VioToUse = HardCodeVo & VioToUse.Substring(1)
@@ -521,7 +521,7 @@ Public Class FViolate
                 VioToUse = HardCodeDB & VioToUse.Substring(1)
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "BYUID" Then
+        ElseIf GetCharVal(ClientName) = "BYUID" Then
             If VBootReason = 0 Then
                 VioToUse = HardCodeVo & VioToUse.Substring(1)
             End If
@@ -539,7 +539,7 @@ Public Class FViolate
                 VioToUse = HardCodeCU & VioToUse.Substring(1)
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "STEAMBOAT" And VioToUse.Substring(1, 1) = "0" And (VioToUse.Substring(2, 1) = "1" Or VioToUse.Substring(2, 1) = "2" Or VioToUse.Substring(2, 1) = "6" Or VioToUse.Substring(2, 1) = "7") Then
+        ElseIf GetCharVal(ClientName) = "STEAMBOAT" And VioToUse.Substring(1, 1) = "0" And (VioToUse.Substring(2, 1) = "1" Or VioToUse.Substring(2, 1) = "2" Or VioToUse.Substring(2, 1) = "6" Or VioToUse.Substring(2, 1) = "7") Then
             If VBootReason = 0 Then
                 VioToUse = HardCodeVo & VioToUse.Substring(1)
             End If
@@ -556,7 +556,7 @@ Public Class FViolate
                 VioToUse = HardCodeCU & VioToUse.Substring(1)
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "LEXINGTON" And VioToUse.Substring(1, 1) = "0" And VioToUse.Substring(2, 1) = "1" Then
+        ElseIf GetCharVal(ClientName) = "LEXINGTON" And VioToUse.Substring(1, 1) = "0" And VioToUse.Substring(2, 1) = "1" Then
             If VBootReason = 0 Then
                 VioToUse = HardCodeVo & VioToUse.Substring(1)
             End If
@@ -573,7 +573,7 @@ Public Class FViolate
                 VioToUse = HardCodeCU & VioToUse.Substring(1)
             End If
             GoodBarc = True
-        ElseIf GetCharVal(225) = "LOUDON" And VioToUse.Substring(1, 1) = "0" And (VioToUse.Substring(2, 1) = "1" Or VioToUse.Substring(2, 1) = "2" Or VioToUse.Substring(2, 1) = "3" Or VioToUse.Substring(2, 1) = "4") Then
+        ElseIf GetCharVal(ClientName) = "LOUDON" And VioToUse.Substring(1, 1) = "0" And (VioToUse.Substring(2, 1) = "1" Or VioToUse.Substring(2, 1) = "2" Or VioToUse.Substring(2, 1) = "3" Or VioToUse.Substring(2, 1) = "4") Then
             If VBootReason = 0 Then
                 VioToUse = HardCodeVo & VioToUse.Substring(1)
             End If

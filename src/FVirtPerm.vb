@@ -46,12 +46,12 @@ Public Class FVirtPerm
 
         ' VIRTPERM.A: permit in columns 0-9, lot 10-29, days from 30.
         VirtPermLine = SearchData.FindRecordLine(Me.TextBox2.Text.ToUpper, 10, "VIRTPERM.A")
-        WorkingStorage.StoreCharVal(72, "|" + Me.TextBox2.Text.ToUpper)
+        WorkingStorage.StoreCharVal(PrintBootListPlateVal, "|" + Me.TextBox2.Text.ToUpper)
         If VirtPermLine = "NIF" Then
-            WorkingStorage.StoreCharVal(73, "ISSUE TICKET NOW")
+            WorkingStorage.StoreCharVal(PrintBootListReasonVal, "ISSUE TICKET NOW")
         Else
-            WorkingStorage.StoreCharVal(73, Trim(Mid(VirtPermLine, 11, 20)))
-            WorkingStorage.StoreCharVal(188, Trim(Mid(VirtPermLine, 31)))
+            WorkingStorage.StoreCharVal(PrintBootListReasonVal, Trim(Mid(VirtPermLine, 11, 20)))
+            WorkingStorage.StoreCharVal(VirtPermDOWVal, Trim(Mid(VirtPermLine, 31)))
         End If
 
         ' The next form is opened before this one is disposed.
@@ -77,7 +77,7 @@ Public Class FVirtPerm
     End Sub
 
     Private Sub FVirtPerm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If WorkingStorage.GetCharVal(252) = "SPANISH" Then
+        If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
 
             Me.Label3.Text = "NÚMERO DE PERMISO:"
         End If

@@ -25,8 +25,8 @@ Public Class Form1
 
         Dim DordaliaData As sDordaliaJ
         DordaliaData.WholeLine = SearchData.GetRecordNumberNoLength("\dordalia\DORDALIA.J", 1)
-        StoreCharVal(282, DordaliaData.UnitNumber)
-        StoreCharVal(334, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString)
+        StoreCharVal(PrintUnitNumber, DordaliaData.UnitNumber)
+        StoreCharVal(VersionNumberVal, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString)
 
         UnitNumberForm = Nothing
         If UnitNumberForm Is Nothing Then

@@ -113,7 +113,7 @@ Module GetDate
         sMin = "20" & sHour
 
         'date/time with month fully spelled (43-57)
-        If GetCharVal(266) = "YES" Then
+        If GetCharVal(CanadaDateFlag) = "YES" Then
             sWork = DatePart(DateInterval.Year, Date.Today).ToString & "/"
             Select Case DatePart(DateInterval.Month, Date.Today)
                 Case 1 : sWork = sWork & "JAN/"
@@ -138,25 +138,25 @@ Module GetDate
 
         'day of week (125-127)
         Select Case DatePart(DateInterval.Weekday, Date.Now)
-            Case 1 : StoreCharVal(125, "SUN")
-            Case 2 : StoreCharVal(125, "MON")
-            Case 3 : StoreCharVal(125, "TUE")
-            Case 4 : StoreCharVal(125, "WED")
-            Case 5 : StoreCharVal(125, "THU")
-            Case 6 : StoreCharVal(125, "FRI")
-            Case 7 : StoreCharVal(125, "SAT")
+            Case 1 : StoreCharVal(DOWVal, "SUN")
+            Case 2 : StoreCharVal(DOWVal, "MON")
+            Case 3 : StoreCharVal(DOWVal, "TUE")
+            Case 4 : StoreCharVal(DOWVal, "WED")
+            Case 5 : StoreCharVal(DOWVal, "THU")
+            Case 6 : StoreCharVal(DOWVal, "FRI")
+            Case 7 : StoreCharVal(DOWVal, "SAT")
         End Select
 
-        StoreCharVal(43, sWork)
-        StoreCharVal(44, sHour)
-        StoreCharVal(218, sDifDate)
-        StoreCharVal(45, sAmPm)
-        StoreCharVal(46, sMili2)
+        StoreCharVal(PrintDateVal, sWork)
+        StoreCharVal(SaveDateVal, sHour)
+        StoreCharVal(StampDateVal, sDifDate)
+        StoreCharVal(PrintTimeVal, sAmPm)
+        StoreCharVal(SaveTimeVal, sMili2)
 
-        StoreCharVal(77, sMili2)
-        StoreCharVal(78, sMili)
-        StoreCharVal(165, sD365)
-        StoreCharVal(76, sMin)
+        StoreCharVal(HittTimeVal, sMili2)
+        StoreCharVal(CheckTimeVal, sMili)
+        StoreCharVal(PrintAmPmTimeVal, sD365)
+        StoreCharVal(HittDateVal, sMin)
 
     End Sub
 

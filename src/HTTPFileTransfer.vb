@@ -26,8 +26,8 @@ Module HTTPFileTransfer
         request.Timeout = 20000
         ' 331 and 332 give user name and password when 331 is non-empty. Otherwise a fixed pair
         ' built into this code is used.
-        If GetCharVal(331) <> "" Then
-            request.Credentials = New System.Net.NetworkCredential(CStr(GetCharVal(331)), CStr(GetCharVal(332)))
+        If GetCharVal(RemoteUsernameVal) <> "" Then
+            request.Credentials = New System.Net.NetworkCredential(CStr(GetCharVal(RemoteUsernameVal)), CStr(GetCharVal(RemotePasswordVal)))
         Else
             request.Credentials = New System.Net.NetworkCredential("DOMAIN\USER_PLACEHOLDER", "PASSWORD_PLACEHOLDER")
         End If
@@ -72,7 +72,7 @@ Module HTTPFileTransfer
         reqstream = Nothing
 
         ' For one value of 343 the server size check is skipped and only the PUT result counts.
-        If GetCharVal(343) <> "T-Mobile_Rhodium" Then
+        If GetCharVal(PhoneModelVal) <> "T-Mobile_Rhodium" Then
             If bSentGood = True Then
                 'check file size on server
                 Threading.Thread.Sleep(50)
@@ -303,8 +303,8 @@ DoneWriteLog:
             request.AllowWriteStreamBuffering = True
             request.Timeout = 20000
 
-            If GetCharVal(331) <> "" Then
-                request.Credentials = New System.Net.NetworkCredential(CStr(GetCharVal(331)), CStr(GetCharVal(332)))
+            If GetCharVal(RemoteUsernameVal) <> "" Then
+                request.Credentials = New System.Net.NetworkCredential(CStr(GetCharVal(RemoteUsernameVal)), CStr(GetCharVal(RemotePasswordVal)))
             Else
                 request.Credentials = New System.Net.NetworkCredential("DOMAIN\USER_PLACEHOLDER", "PASSWORD_PLACEHOLDER")
             End If
@@ -347,7 +347,7 @@ DoneWriteLog:
             request.Abort()
 
 
-            If GetCharVal(343) <> "T-Mobile_Rhodium" Then
+            If GetCharVal(PhoneModelVal) <> "T-Mobile_Rhodium" Then
 
                 'check file size on server
                 If DidItgoFine = True Then
@@ -395,8 +395,8 @@ DoneWriteLog:
         request.Method = "GET"
         request.Timeout = 20000
 
-        If GetCharVal(331) <> "" Then
-            request.Credentials = New System.Net.NetworkCredential(CStr(GetCharVal(331)), CStr(GetCharVal(332)))
+        If GetCharVal(RemoteUsernameVal) <> "" Then
+            request.Credentials = New System.Net.NetworkCredential(CStr(GetCharVal(RemoteUsernameVal)), CStr(GetCharVal(RemotePasswordVal)))
         Else
             request.Credentials = New System.Net.NetworkCredential("DOMAIN\USER_PLACEHOLDER", "PASSWORD_PLACEHOLDER")
         End If

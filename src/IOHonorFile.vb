@@ -13,30 +13,30 @@ Module IOHonorFile
         TheRightRecord = ""
 
         If OptionalLine = "" Then
-            RecToFind = SearchData.GetRecordNumberNoLength(GetCharVal(257), 1)
+            RecToFind = SearchData.GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), 1)
         Else
             RecToFind = SearchData.GetRecordNumberNoLength(OptionalLine, 1)
-            StoreCharVal(257, OptionalLine)
+            StoreCharVal(HonorFileNameVal, OptionalLine)
         End If
 
         If RecToFind = "ERROR" Then
             Return 0
         End If
 
-        If GetCharVal(258) = "MULTI" Then
+        If GetCharVal(HonorMultiDays) = "MULTI" Then
             GetDateTime()
-            LVTServerDate = GetCharVal(44)
+            LVTServerDate = GetCharVal(SaveDateVal)
             TheRightRecord = Mid(RecToFind, 6, 6)
             If LVTServerDate <> TheRightRecord Then
                 Dim HowManytoDelete As String = ""
-                HowManytoDelete = GetCharVal(46)
+                HowManytoDelete = GetCharVal(SaveTimeVal)
                 If Val(HowManytoDelete) > 600 Then
                     Return 20
                 End If
             End If
         Else
             GetDateTime()
-            LVTServerDate = GetCharVal(44)
+            LVTServerDate = GetCharVal(SaveDateVal)
 
             TheRightRecord = Mid(RecToFind, 6, 6)
 
@@ -130,15 +130,15 @@ Module IOHonorFile
         Looper = 0
         FirstTime = 0
 
-        FileHonorList = GetCharVal(257)
+        FileHonorList = GetCharVal(HonorFileNameVal)
 
-        StartPass = Val(GetCharVal(149))
-        StoreLongVal(9, StartPass) ' Original Honor List Entry
-        HowManyPass = Val(GetCharVal(155))
+        StartPass = Val(GetCharVal(SaveHBoxSpacesVal))
+        StoreLongVal(NumberOfSpacesVal, StartPass) ' Original Honor List Entry
+        HowManyPass = Val(GetCharVal(SaveHBoxEBirdTimeVal))
         If HowManyPass < 1 Then
             HowManyPass = 1
         End If
-        StoreLongVal(12, HowManyPass) ' The Increment
+        StoreLongVal(NumStartSpaceVal, HowManyPass) ' The Increment
 
         ' Get Date
         Dim Loop1 As Integer = 0
@@ -152,7 +152,7 @@ Module IOHonorFile
         For Loop1 = HowManyPass To (StartPass + HowManyPass) - 1
             If FirstTime = 0 Then
                 TempWrite = WhatToWrite.PadRight(5)
-                TempWrite = TempWrite + GetCharVal(44)
+                TempWrite = TempWrite + GetCharVal(SaveDateVal)
                 TempWrite = TempWrite + "0000" & _
                        "    0000    0000    0000    0000    0000" & _
                        "    0000    0000    0000    0000    0000" & _
@@ -163,7 +163,7 @@ Module IOHonorFile
             End If
 
             TempWrite = WhatToWrite.PadRight(5)
-            TempWrite = TempWrite + GetCharVal(44)
+            TempWrite = TempWrite + GetCharVal(SaveDateVal)
             TempWrite = TempWrite + Loop1.ToString.PadLeft(4, CType("0", Char))
             TempWrite = TempWrite + "    0000    0000    0000    0000    0000" & _
                    "    0000    0000    0000    0000    0000" & _

@@ -3,7 +3,7 @@ Imports System.IO
 
 Module MiscFunctions
     Public Sub VoidTheTicket()
-        If GetCharVal(236) = "LINECOUNT" Then
+        If GetCharVal(LineCountFlag) = "LINECOUNT" Then
             PrintThis(Chr(18) + Chr(112) + Chr(0))
             PrintThis("   --VOID VOID VOID VOID VOID VOID--")
             FeedPaperDots2(2)
@@ -31,14 +31,14 @@ Module MiscFunctions
 
     Public Sub EraseVoidedPictures()
         If Directory.Exists("\dordalia\pictures") Then
-            If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-1.jpg") Then
-                File.Delete("\dordalia\pictures\" + GetCharVal(1) + "-1.jpg")
+            If File.Exists("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg") Then
+                File.Delete("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg")
             End If
-            If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-2.jpg") Then
-                File.Delete("\dordalia\pictures\" + GetCharVal(1) + "-2.jpg")
+            If File.Exists("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-2.jpg") Then
+                File.Delete("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-2.jpg")
             End If
-            If File.Exists("\dordalia\pictures\" + GetCharVal(1) + "-3.jpg") Then
-                File.Delete("\dordalia\pictures\" + GetCharVal(1) + "-3.jpg")
+            If File.Exists("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-3.jpg") Then
+                File.Delete("\dordalia\pictures\" + GetCharVal(PrintCitationVal) + "-3.jpg")
             End If
         End If
     End Sub
@@ -47,18 +47,18 @@ Module MiscFunctions
         Dim AddedFee As Decimal
         Dim StringPoint As String = ""
 
-        If GetCharVal(278) = "SKIP" Then
-            StoreCharVal(158, "00.00")
+        If GetCharVal(NoFeeFlag) = "SKIP" Then
+            StoreCharVal(PrintFeeVal, "00.00")
             Return
         End If
 
-        If Val(GetCharVal(158)) = 0D Then
+        If Val(GetCharVal(PrintFeeVal)) = 0D Then
             Return
         End If
 
         AddedFee = 0D
 
-        AddedFee = GetCharVal(19) + Val(GetCharVal(158))
+        AddedFee = GetCharVal(PrintFine1Val) + Val(GetCharVal(PrintFeeVal))
 
         StringPoint = ""
         StringPoint = AddedFee.ToString
@@ -72,25 +72,25 @@ Module MiscFunctions
             StringPoint = StringPoint + ".00"
         End If
 
-        StoreCharVal(19, StringPoint)
+        StoreCharVal(PrintFine1Val, StringPoint)
     End Sub
 
     Public Sub AddFeeFine2()
         Dim AddedFee As Decimal
         Dim StringPoint As String = ""
 
-        If GetCharVal(278) = "SKIP" Then
-            StoreCharVal(158, "00.00")
+        If GetCharVal(NoFeeFlag) = "SKIP" Then
+            StoreCharVal(PrintFeeVal, "00.00")
             Return
         End If
 
-        If Val(GetCharVal(158)) = 0D Then
+        If Val(GetCharVal(PrintFeeVal)) = 0D Then
             Return
         End If
 
         AddedFee = 0D
 
-        AddedFee = GetCharVal(20) + Val(GetCharVal(158))
+        AddedFee = GetCharVal(PrintFine2Val) + Val(GetCharVal(PrintFeeVal))
 
         StringPoint = ""
         StringPoint = AddedFee.ToString
@@ -104,25 +104,25 @@ Module MiscFunctions
             StringPoint = StringPoint + ".00"
         End If
 
-        StoreCharVal(20, StringPoint)
+        StoreCharVal(PrintFine2Val, StringPoint)
     End Sub
 
     Public Sub AddFeeFine3()
         Dim AddedFee As Decimal
         Dim StringPoint As String = ""
 
-        If GetCharVal(278) = "SKIP" Then
-            StoreCharVal(158, "00.00")
+        If GetCharVal(NoFeeFlag) = "SKIP" Then
+            StoreCharVal(PrintFeeVal, "00.00")
             Return
         End If
 
-        If Val(GetCharVal(158)) = 0D Then
+        If Val(GetCharVal(PrintFeeVal)) = 0D Then
             Return
         End If
 
         AddedFee = 0D
 
-        AddedFee = GetCharVal(21) + Val(GetCharVal(158))
+        AddedFee = GetCharVal(PrintFine3Val) + Val(GetCharVal(PrintFeeVal))
 
         StringPoint = ""
         StringPoint = AddedFee.ToString
@@ -136,7 +136,7 @@ Module MiscFunctions
             StringPoint = StringPoint + ".00"
         End If
 
-        StoreCharVal(21, StringPoint)
+        StoreCharVal(PrintFine3Val, StringPoint)
     End Sub
 
 End Module

@@ -16,8 +16,8 @@ Module MustDoSetup
     End Sub
 
     Public Sub SetTheSetupFlag()
-        If GetCharVal(225) = "IXRAREX" Then
-            StoreCharVal(83, "ZZ")
+        If GetCharVal(ClientName) = "IXRAREX" Then
+            StoreCharVal(MustDoSetupVal, "ZZ")
         End If
     End Sub
 

@@ -19,7 +19,7 @@ Module NextCiteNum
 
         NextCiteDate = CitationChar.Substring(121, 8)
 
-        StoreCharVal(146, CiteType)
+        StoreCharVal(PrintPrefixVal, CiteType)
 
         If Val(OriginalJail.Substring(0, 7)) >= Val(NextCiteDate.Substring(0, 7)) Then
             Return True
@@ -28,12 +28,12 @@ Module NextCiteNum
         CiteDate = ValidateCheckDigit(OriginalJail, CheckDigit, AddHowMany)
 
         If AddHowMany = 0 Then
-            StoreCharVal(1, CiteDate)
+            StoreCharVal(PrintCitationVal, CiteDate)
         Else
-            StoreCharVal(84, CiteDate)
+            StoreCharVal(NextCitationVal, CiteDate)
         End If
 
-        StoreCharVal(71, NextCiteDate)
+        StoreCharVal(PrintLastCitationVal, NextCiteDate)
 
         Return False
 
@@ -64,7 +64,7 @@ Module NextCiteNum
 
             Return StringCiteNum
 
-        ElseIf GetCharVal(225) = "VAIL" Then
+        ElseIf GetCharVal(ClientName) = "VAIL" Then
             CiteNum = Val(CitationPassed.Substring(0, 7))
             CiteNum = CiteNum + AddHowMany
             CheckDigit = CiteNum Mod 11
@@ -122,7 +122,7 @@ Module NextCiteNum
 
         Dim SendIt As String = ""
 
-        SendIt = "http://" + CurrentIpAddress.Trim() + "/CiteMaint.asp?UnitNumber=" + GetCharVal(282)
+        SendIt = "http://" + CurrentIpAddress.Trim() + "/CiteMaint.asp?UnitNumber=" + GetCharVal(PrintUnitNumber)
 
 
         OurReturnCode = HTTPFileTransfer.HTTPGetPageContent(SendIt)

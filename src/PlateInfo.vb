@@ -5,7 +5,7 @@ Module PlateInfo
     ''' colour screens start on them. A plate not on file clears the three slots.
     ''' </summary>
     Sub GetPlateInfo()
-        Dim PlateRecord As String = SearchData.SearchPInfo(GetCharVal(3).PadRight(8), 8, "PINFO.A")
+        Dim PlateRecord As String = SearchData.SearchPInfo(GetCharVal(SavePlateVal).PadRight(8), 8, "PINFO.A")
         If PlateRecord = "NIF" Then
             StoreCharVal(AutoMakeVal, "")
             StoreCharVal(AutoBodyVal, "")

@@ -24,8 +24,8 @@ Module PrintPicture
         Dim rect As Rectangle
         Dim rgbValues() As Byte
         bmp = New Bitmap(PictureName.Replace("\", "/"))
-        If WorkingStorage.GetCharVal(340) <> "" Then
-            starter.SerialPortDelay = Val(WorkingStorage.GetCharVal(340))
+        If WorkingStorage.GetCharVal(SerialDelay3) <> "" Then
+            starter.SerialPortDelay = Val(WorkingStorage.GetCharVal(SerialDelay3))
         Else
             starter.SerialPortDelay = 10
         End If
@@ -146,8 +146,8 @@ Module PrintPicture
         SetTheSerialBuffer(Chr(&H1B) + Chr(32) + Chr(4))
         ' Multicolor Printer does not like the following line
         SetTheSerialBuffer(Chr(&H12) + "p" + Chr(0))
-        FeedPaperDots2(Val(WorkingStorage.GetCharVal(329)))
-        PrintThis("            " + WorkingStorage.GetCharVal(1))
+        FeedPaperDots2(Val(WorkingStorage.GetCharVal(PictureCitationDotsVal)))
+        PrintThis("            " + WorkingStorage.GetCharVal(PrintCitationVal))
         FeedPaperDots2(50)
         SetTheSerialBuffer(Chr(&H1B) + Chr(&H3D) + Chr(0))
         SetTheSerialBuffer(Chr(&H1B) + Chr(&H56) + Chr(&HB0) + Chr(1))

@@ -8,8 +8,8 @@ Module ProgramFlow
 
         ' Slot 16 is the position in IOUORDER.A. It is advanced and saved before the file check,
         ' so a missing file still uses up a step.
-        rec = GetLongVal(16) + 1
-        StoreLongVal(16, rec)
+        rec = GetLongVal(CurrentIOUOrderVal) + 1
+        StoreLongVal(CurrentIOUOrderVal, rec)
 
         If SearchData.DoesFileExist("\dordalia\IOUorder.a") = False Then
             MsgBox("IOUORDER.A File Missing!")
@@ -126,8 +126,8 @@ Module ProgramFlow
 
         ' Slot 4 is the position in OFFORDER.A. It is advanced and saved before the file check, so
         ' each call reads the next record.
-        rec = GetLongVal(4) + 1
-        StoreLongVal(4, rec)
+        rec = GetLongVal(CurrentOffOrderVal) + 1
+        StoreLongVal(CurrentOffOrderVal, rec)
 
         If SearchData.DoesFileExist("\dordalia\offorder.a") = False Then
             MsgBox("OFFORDER.A File Missing!")
@@ -217,7 +217,7 @@ Module ProgramFlow
                 ' the messages screen come before the main menu. Example: slot 48 holding 12 looks
                 ' for \dordalia\12.A. Both File.Exists calls always run, because Or does not
                 ' short-circuit.
-                If File.Exists("\dordalia\ALL.A") Or File.Exists("\dordalia\" & Trim(GetCharVal(48)) + ".A") Then
+                If File.Exists("\dordalia\ALL.A") Or File.Exists("\dordalia\" & Trim(GetCharVal(PrintBadgeVal)) + ".A") Then
                     MessagesForm = Nothing
                     If MessagesForm Is Nothing Then
                         MessagesForm = New FMessages
@@ -260,8 +260,8 @@ Module ProgramFlow
 
         ' The position is advanced and saved before the file check. So each call moves one record
         ' on, even when the file turns out to be missing.
-        rec = GetLongVal(3) + 1
-        StoreLongVal(3, rec)
+        rec = GetLongVal(CurrentTicOrderVal) + 1
+        StoreLongVal(CurrentTicOrderVal, rec)
 
         If SearchData.DoesFileExist("\dordalia\ticorder.a") = False Then
             MsgBox("TICORDER.A File Missing!")
@@ -281,7 +281,7 @@ Module ProgramFlow
                 data = GetRecordNumberNoLength("\dordalia\ticorder.a", t)
                 'If current form is same as next form then get out of loop
                 If NextForm.Trim = data.Trim Then
-                    StoreLongVal(3, t)
+                    StoreLongVal(CurrentTicOrderVal, t)
                     t = 26
                 End If
             Next
@@ -289,10 +289,10 @@ Module ProgramFlow
 
 
         'Check if TSKIP FLAG IS SET.  IF SO, skip this form since it's for loop purposes only
-        If data.Trim.StartsWith("*") And GetCharVal(297) <> "YES" Then
-            StoreCharVal(103, data.Trim)
+        If data.Trim.StartsWith("*") And GetCharVal(PrintTicketAtTheEnd) <> "YES" Then
+            StoreCharVal(NextPrintVal, data.Trim)
             PrintALittleBit("\dordalia\playout.a")
-            StoreCharVal(102, data.Trim)
+            StoreCharVal(PreviousPrintVal, data.Trim)
             ' *END ends the chain here and no form is opened. Any other starred marker moves on to
             ' the next record.
             If data.Trim <> "*END" Then
@@ -349,7 +349,7 @@ Module ProgramFlow
                 Case Is = "CommentForm"
                     ' The comment screen is shown only when slot 56 is exactly 1; otherwise the
                     ' flow goes on with the next record.
-                    If GetCharVal(56) = "1" Then
+                    If GetCharVal(CommentFlagVal) = "1" Then
                         CommentForm = Nothing
                         If CommentForm Is Nothing Then
                             CommentForm = New FComment
@@ -488,7 +488,7 @@ Module ProgramFlow
                 Case Is = "NumberForm"
                     ' Agency codes STEAMBOAT and RICHMOND get a different number-entry screen from
                     ' everyone else. The comparison is exact and case-sensitive.
-                    If GetCharVal(225) = "STEAMBOAT" Or GetCharVal(225) = "RICHMOND" Then
+                    If GetCharVal(ClientName) = "STEAMBOAT" Or GetCharVal(ClientName) = "RICHMOND" Then
                         JallerioNumberForm = Nothing
                         If JallerioNumberForm Is Nothing Then
                             JallerioNumberForm = New FJallerioNumber
@@ -511,8 +511,8 @@ Module ProgramFlow
                     ' In CA, only the agency codes PCSCALIF, SANTACRUZ and REGPS go straight to
                     ' printing. Every other CA agency is sent to the last-four screen first.
                     ' Outside CA, printing always comes next.
-                    If GetCharVal(226) = "CA" Then
-                        If GetCharVal(225) = "PCSCALIF" Or GetCharVal(225) = "SANTACRUZ" Or GetCharVal(225) = "REGPS" Then
+                    If GetCharVal(DefaultState) = "CA" Then
+                        If GetCharVal(ClientName) = "PCSCALIF" Or GetCharVal(ClientName) = "SANTACRUZ" Or GetCharVal(ClientName) = "REGPS" Then
                             PrintForm = Nothing
                             If PrintForm Is Nothing Then
                                 PrintForm = New FPrintForm
@@ -539,7 +539,7 @@ Module ProgramFlow
                     ' A permit check searches for a pipe, X and slot 63. Exactly one match shows
                     ' the details screen; any other count skips to the next form without saving
                     ' anything.
-                    Querystring = "|X" + GetCharVal(63)
+                    Querystring = "|X" + GetCharVal(SavePermitVal)
                     MatchNumber = GetBootList(Querystring, 1, 1)
                     If MatchNumber = 1 Then
                         DetailsForm = Nothing
@@ -557,7 +557,7 @@ Module ProgramFlow
                     ' The boot list is searched for a pipe followed by slot 6 and then slot 3, the
                     ' same key the chalking flow uses. Only a single match opens the details
                     ' screen.
-                    Querystring = "|" + GetCharVal(6) + GetCharVal(3)
+                    Querystring = "|" + GetCharVal(SaveStateVal) + GetCharVal(SavePlateVal)
                     MatchNumber = GetBootList(Querystring, 1, 1)
                     If MatchNumber = 1 Then
                         DetailsForm = Nothing
@@ -633,18 +633,18 @@ Module ProgramFlow
 
         ' Slot 6 is the record position in CHAORDER.A. It is incremented and saved on every call,
         ' including when a skip recurses.
-        rec = GetLongVal(6) + 1
+        rec = GetLongVal(CurrentChaOrderVal) + 1
         'If this is the 1st time into chalking loop, then clear some fields
         If rec = 1 Then
-            StoreCharVal(320, "")
-            StoreCharVal(323, "")
-            StoreCharVal(324, "")
-            StoreCharVal(325, "")
-            StoreCharVal(321, "")
-            StoreCharVal(322, "")
-            StoreCharVal(326, "")
+            StoreCharVal(SaveChalkPlateVal, "")
+            StoreCharVal(SaveChalkStreetVal, "")
+            StoreCharVal(SaveChalkDirectionVal, "")
+            StoreCharVal(SaveChalkMeterVal, "")
+            StoreCharVal(SaveChalkStateVal, "")
+            StoreCharVal(SaveChalkStemVal, "")
+            StoreCharVal(SaveChalkNumberVal, "")
         End If
-        StoreLongVal(6, rec)
+        StoreLongVal(CurrentChaOrderVal, rec)
 
         If SearchData.DoesFileExist("\dordalia\chaorder.a") = False Then
             MsgBox("CHAORDER.A File Missing!")
@@ -725,7 +725,7 @@ Module ProgramFlow
                 ' The boot list is searched for a pipe followed by slot 6 and then slot 3. Only
                 ' exactly one match opens the details screen. Zero matches, or several, both take
                 ' the no-hit path.
-                Querystring = "|" + GetCharVal(6) + GetCharVal(3)
+                Querystring = "|" + GetCharVal(SaveStateVal) + GetCharVal(SavePlateVal)
                 MatchNumber = GetBootList(Querystring, 1, 1)
                 If MatchNumber = 1 Then
                     DetailsForm = Nothing
@@ -747,13 +747,13 @@ Module ProgramFlow
         ' The rates screens count down from the value in slot 13, and each step is saved before it
         ' is tested. Step N is shown only when flag slot 200+N is 1. Example: slot 13 holding 17
         ' gives step 16, which tests slot 216.
-        rec = GetLongVal(13)
+        rec = GetLongVal(CurrentRatesOrderVal)
         rec = rec - 1
-        StoreLongVal(13, rec)
+        StoreLongVal(CurrentRatesOrderVal, rec)
 
         Select Case rec
             Case 16
-                If GetCharVal(216) = "1" Then
+                If GetCharVal(SaveHBoxDailyVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -765,7 +765,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 15
-                If GetCharVal(215) = "1" Then
+                If GetCharVal(SaveHBox9HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -775,7 +775,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 14
-                If GetCharVal(214) = "1" Then
+                If GetCharVal(SaveHBox8HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -785,7 +785,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 13
-                If GetCharVal(213) = "1" Then
+                If GetCharVal(SaveHBox7HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -795,7 +795,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 12
-                If GetCharVal(212) = "1" Then
+                If GetCharVal(SaveHBox6HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -805,7 +805,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 11
-                If GetCharVal(211) = "1" Then
+                If GetCharVal(SaveHBox5HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -815,7 +815,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 10
-                If GetCharVal(210) = "1" Then
+                If GetCharVal(SaveHBox4HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -825,7 +825,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 9
-                If GetCharVal(209) = "1" Then
+                If GetCharVal(SaveHBox3HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -835,7 +835,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 8
-                If GetCharVal(208) = "1" Then
+                If GetCharVal(SaveHBox2HoursVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -845,7 +845,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 7
-                If GetCharVal(207) = "1" Then
+                If GetCharVal(SaveHBox100MinVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -855,7 +855,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 6
-                If GetCharVal(206) = "1" Then
+                If GetCharVal(SaveHBox90MinVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -865,7 +865,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 5
-                If GetCharVal(205) = "1" Then
+                If GetCharVal(SaveHBox80MinVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -875,7 +875,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 4
-                If GetCharVal(204) = "1" Then
+                If GetCharVal(SaveHBox60MinVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -885,7 +885,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 3
-                If GetCharVal(203) = "1" Then
+                If GetCharVal(SaveHBox40MinVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -895,7 +895,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 2
-                If GetCharVal(202) = "1" Then
+                If GetCharVal(SaveHBox30MinVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -905,7 +905,7 @@ Module ProgramFlow
                     GetNextRatesForm()
                 End If
             Case 1
-                If GetCharVal(201) = "1" Then
+                If GetCharVal(SaveHBox20MinVal) = "1" Then
                     RatesForm = Nothing
                     If RatesForm Is Nothing Then
                         RatesForm = New FRates
@@ -932,14 +932,14 @@ Module ProgramFlow
     Function AllowDirection()
         ' Direction is allowed if any of slots 90 to 97 holds exactly Y. Every other value,
         ' including lowercase y or blank, counts as off.
-        If GetCharVal(90) = "Y" Then Return True
-        If GetCharVal(91) = "Y" Then Return True
-        If GetCharVal(92) = "Y" Then Return True
-        If GetCharVal(93) = "Y" Then Return True
-        If GetCharVal(94) = "Y" Then Return True
-        If GetCharVal(95) = "Y" Then Return True
-        If GetCharVal(96) = "Y" Then Return True
-        If GetCharVal(97) = "Y" Then Return True
+        If GetCharVal(SaveStreetNVal) = "Y" Then Return True
+        If GetCharVal(SaveStreetSVal) = "Y" Then Return True
+        If GetCharVal(SaveStreetEVal) = "Y" Then Return True
+        If GetCharVal(SaveStreetWVal) = "Y" Then Return True
+        If GetCharVal(SaveStreetNWVal) = "Y" Then Return True
+        If GetCharVal(SaveStreetNEVal) = "Y" Then Return True
+        If GetCharVal(SaveStreetSWVal) = "Y" Then Return True
+        If GetCharVal(SaveStreetSEVal) = "Y" Then Return True
 
         ' This is reached only when all eight slots are something other than Y.
         Return False

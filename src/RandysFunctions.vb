@@ -130,7 +130,7 @@ Module RandysFunctions
                 file.Close()
             End Using
 
-            WorkingStorage.StoreCharVal(356, AddressStr)
+            WorkingStorage.StoreCharVal(PairedPrinterNameVal, AddressStr)
         Else
             MsgBox("No Bluetooth Device discovered yet.")
             w.WidCommStop()

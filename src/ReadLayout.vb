@@ -40,7 +40,7 @@ Module ReadLayout
         SetSerial.SetTheSerialBuffer(CType(Chr(18), String) + CType("p", String) + CType(Chr(0), String))
 
         'Find start of Layout:
-        If GetCharVal(102) = "*START" Then IsGoodFileOk = True
+        If GetCharVal(PreviousPrintVal) = "*START" Then IsGoodFileOk = True
 
         'Read Records from Layout file, and use values and commands to
         '     Print the Ticket
@@ -51,7 +51,7 @@ Module ReadLayout
             CurLine = SearchData.GetRecordNumberNoLength(LayoutFileName, k)
 
             'store the first layout line
-            If k = 1 Then StoreCharVal(329, CurLine.Substring(1, CurLine.Length - 1).Trim)
+            If k = 1 Then StoreCharVal(PictureCitationDotsVal, CurLine.Substring(1, CurLine.Length - 1).Trim)
 
             '    Only print if Found good Ticket layout  file
             If IsGoodFileOk = True Then
@@ -62,55 +62,55 @@ Module ReadLayout
                 If CurLine.Substring(0, 1) = "*" Then
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Citation" Then
-                        If GetCharVal(81) = "REPRINT" Then
+                        If GetCharVal(MenuProgramVal) = "REPRINT" Then
                             PrintThisTrimmed(".")
                         End If
-                        If GetCharVal(225) = "REGPS" Then
+                        If GetCharVal(ClientName) = "REGPS" Then
                             PrintThisTrimmed("6")
                         End If
-                        If GetCharVal(225) = "CENTRALVABEACH" Then
+                        If GetCharVal(ClientName) = "CENTRALVABEACH" Then
                             PrintThisTrimmed("F")
                         End If
-                        If GetCharVal(225) = "PAY2PARK" Then
+                        If GetCharVal(ClientName) = "PAY2PARK" Then
                             Dim CitString As String = ""
                             'get Citation Number to print with a space after the third digit
-                            If GetCharVal(81) = "REPRINT" Then
-                                CitString = CType(GetCharVal(283), String)
+                            If GetCharVal(MenuProgramVal) = "REPRINT" Then
+                                CitString = CType(GetCharVal(ReprintCitationVal), String)
                             Else 'not reprint
-                                CitString = CType(GetCharVal(1), String)
+                                CitString = CType(GetCharVal(PrintCitationVal), String)
                             End If
                             CitString = CitString.Substring(0, 3) + " " + CitString.Substring(3)
                             'printdata
                             p = p + PrintThisTrimmed(CitString)
                         Else
-                            If GetCharVal(225) = "CENTRALVABEACH" Then
+                            If GetCharVal(ClientName) = "CENTRALVABEACH" Then
                                 Dim CitString As String = ""
                                 'get Citation Number to print without the first digit
-                                If GetCharVal(81) = "REPRINT" Then
-                                    CitString = CType(GetCharVal(283), String)
+                                If GetCharVal(MenuProgramVal) = "REPRINT" Then
+                                    CitString = CType(GetCharVal(ReprintCitationVal), String)
                                 Else 'not reprint
-                                    CitString = CType(GetCharVal(1), String)
+                                    CitString = CType(GetCharVal(PrintCitationVal), String)
                                 End If
                                 CitString = CitString.Substring(1)
                                 'printdata
                                 p = p + PrintThisTrimmed(CitString)
                             Else
-                                If GetCharVal(225) = "RICHMOND" Then
+                                If GetCharVal(ClientName) = "RICHMOND" Then
                                     Dim CitString As String = ""
                                     'get Citation Number to print without the first digit
-                                    If GetCharVal(81) = "REPRINT" Then
-                                        CitString = CType(GetCharVal(283), String)
+                                    If GetCharVal(MenuProgramVal) = "REPRINT" Then
+                                        CitString = CType(GetCharVal(ReprintCitationVal), String)
                                     Else 'not reprint
-                                        CitString = CType(GetCharVal(1), String)
+                                        CitString = CType(GetCharVal(PrintCitationVal), String)
                                     End If
                                     CitString = CitString.Substring(1)
                                     'printdata
                                     p = p + PrintThisTrimmed(CitString)
                                 Else
-                                    If GetCharVal(81) = "REPRINT" Then
-                                        p = p + PrintThisTrimmed(CType(GetCharVal(283), String))
+                                    If GetCharVal(MenuProgramVal) = "REPRINT" Then
+                                        p = p + PrintThisTrimmed(CType(GetCharVal(ReprintCitationVal), String))
                                     Else
-                                        p = p + PrintThisTrimmed(CType(GetCharVal(1), String))
+                                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintCitationVal), String))
                                     End If
                                 End If
                             End If
@@ -121,268 +121,268 @@ Module ReadLayout
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Date" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(43), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintDateVal), String))
 
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Time" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(219), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintTimeStartVal), String))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Officer" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(47), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintOfficerVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Badge" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(48), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintBadgeVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Ordinance" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(49), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintOrdinanceVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolDesc1" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(51), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintViolDesc1Val), String))
 
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolDesc2" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(52), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintViolDesc2Val), String))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment1" Then
-                        If GetCharVal(225) = "REGPS" Then
+                        If GetCharVal(ClientName) = "REGPS" Then
                             SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
                         End If
-                        If GetCharVal(23) <> "NO COMMENT" Then
-                            p = p + PrintThisTrimmed(CType(GetCharVal(23), String))
+                        If GetCharVal(PrintComment1Val) <> "NO COMMENT" Then
+                            p = p + PrintThisTrimmed(CType(GetCharVal(PrintComment1Val), String))
                         Else
                             p = p + PrintThisTrimmed(" ")
                         End If
 
-                        If GetCharVal(225) = "REGPS" Then
+                        If GetCharVal(ClientName) = "REGPS" Then
                             SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
                         End If
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment2" Then
-                        If GetCharVal(225) = "REGPS" Then
+                        If GetCharVal(ClientName) = "REGPS" Then
                             SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(24), String))
-                        If GetCharVal(225) = "REGPS" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintComment2Val), String))
+                        If GetCharVal(ClientName) = "REGPS" Then
                             SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
                         End If
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment3" Then
-                        If GetCharVal(225) = "REGPS" Then
+                        If GetCharVal(ClientName) = "REGPS" Then
                             SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(25), String))
-                        If GetCharVal(225) = "REGPS" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintComment3Val), String))
+                        If GetCharVal(ClientName) = "REGPS" Then
                             SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
                         End If
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine1" Then
-                        If GetCharVal(158) <> "" Then
+                        If GetCharVal(PrintFeeVal) <> "" Then
                             AddFeeFine1()
                         End If
 
-                        If GetCharVal(225) = "STEAMBOAT" And GetCharVal(19) = "0.00" Then
+                        If GetCharVal(ClientName) = "STEAMBOAT" And GetCharVal(PrintFine1Val) = "0.00" Then
                             p = p + PrintThisTrimmed("WARNING")
                         Else
-                            p = p + PrintThisTrimmed(CType("$ " + GetCharVal(19), String))
+                            p = p + PrintThisTrimmed(CType("$ " + GetCharVal(PrintFine1Val), String))
                         End If
                     End If
-                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Warning" And GetCharVal(19) = "0.00" Then
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Warning" And GetCharVal(PrintFine1Val) = "0.00" Then
                         p = p + PrintThisTrimmed("WARNING ONLY")
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Special" Then
-                        Dim CodeString As String = CType(GetCharVal(18), String)
+                        Dim CodeString As String = CType(GetCharVal(SaveViolateVal), String)
                         CodeString = CodeString.Substring(1)
-                        If GetCharVal(225) = "PAY2PARK" And CodeString = "50" Then p = p + PrintThisTrimmed("Today at Meter: $ 15.00")
+                        If GetCharVal(ClientName) = "PAY2PARK" And CodeString = "50" Then p = p + PrintThisTrimmed("Today at Meter: $ 15.00")
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fee" Then
-                        p = p + PrintThisTrimmed(CType("Fee: $ " + GetCharVal(158), String))
+                        p = p + PrintThisTrimmed(CType("Fee: $ " + GetCharVal(PrintFeeVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine2" Then
-                        If GetCharVal(158) <> "" Then
+                        If GetCharVal(PrintFeeVal) <> "" Then
                             AddFeeFine2()
                         End If
-                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(20), String))
+                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(PrintFine2Val), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine3" Then
-                        If GetCharVal(158) <> "" Then
+                        If GetCharVal(PrintFeeVal) <> "" Then
                             AddFeeFine3()
                         End If
-                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(21), String))
+                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(PrintFine3Val), String))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Plate" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(2), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintPlateVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "State" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(5), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintStateVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "PlateMonth" Then
                         'does plate have decaling info.?
-                        If GetCharVal(226) <> "PR" Then
-                            p = p + PrintThisTrimmed(CType(GetCharVal(9) + "/", String))
+                        If GetCharVal(DefaultState) <> "PR" Then
+                            p = p + PrintThisTrimmed(CType(GetCharVal(PrintMonthVal) + "/", String))
                         End If
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "PlateYear" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(7), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintYearVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Beat" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(38), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintBeatVal), String))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Color" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(28), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintColorVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Make" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(26), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintMakeVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Body" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(30), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintBodyVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Number" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(35), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintNumberVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Permit" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(62), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintPermitVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Street" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(41), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintStreetVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "CrossStreet" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(131), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintCrossStreetVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Direction" Then
-                        If GetCharVal(225) = "RICHMOND" And GetCharVal(39) = "" Then
+                        If GetCharVal(ClientName) = "RICHMOND" And GetCharVal(PrintDirectionVal) = "" Then
                             PrintThisTrimmed(CType("BLOCK OF ", String))
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(39), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintDirectionVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Type" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(32), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintTypeVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ExtdType" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(190), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintExtdTypeVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "LicColor" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(192), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintLicColorVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "UnitNumber" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(282), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintUnitNumber), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Dept" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(175), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveDeptVal), String))
                     End If
-                    If GetCharVal(128) <> "" Then
+                    If GetCharVal(PrintNYVinVal) <> "" Then
                         If CurLine.Substring(1, CurLine.Length - 1).Trim = "NYVin" Then
                             PrintThisTrimmed(CType("VIN: ", String))
-                            p = p + PrintThisTrimmed(CType(GetCharVal(128), String))
+                            p = p + PrintThisTrimmed(CType(GetCharVal(PrintNYVinVal), String))
                         End If
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Meter" Then
-                        If GetCharVal(37) <> "" Then
+                        If GetCharVal(PrintMeterVal) <> "" Then
 
-                            If GetCharVal(401) = "" Then
-                                If GetCharVal(252) = "SPANISH" Then ' for translation to spanish
+                            If GetCharVal(MeterNumberMessage) = "" Then
+                                If GetCharVal(LanguageType) = "SPANISH" Then ' for translation to spanish
                                     PrintThisTrimmed(CType("Numero del parquimetro: ", String))
                                 Else
                                     PrintThisTrimmed(CType("Meter Number: ", String))
                                 End If
                             Else
-                                PrintThisTrimmed(CType(GetCharVal(401), String))
+                                PrintThisTrimmed(CType(GetCharVal(MeterNumberMessage), String))
                             End If
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(37), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintMeterVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Chalk" Then
-                        If GetCharVal(11) <> "" Then
-                            If GetCharVal(225) = "MEDFORD" Then
+                        If GetCharVal(PrintChalkVal) <> "" Then
+                            If GetCharVal(ClientName) = "MEDFORD" Then
                                 PrintThisTrimmed(CType("FIRST CLOCK TIME: ", String))
                             Else
                                 PrintThisTrimmed(CType("Stamp/Chalk Time: ", String))
                             End If
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(11), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintChalkVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "LastFour" Then
                         PrintThisTrimmed(CType("Last Four of VIN: ", String))
-                        p = p + PrintThisTrimmed(CType(GetCharVal(60), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintLastFourVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolCode" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(18), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveViolateVal), String))
                     End If
 
                     'start PERSONAL INFORMATION AREA
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "DriversLic" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(284), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveDriversLicVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "FirstName" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(285), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveFirstNameVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "LastName" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(286), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveLastNameVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Address1" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(287), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddress1Val), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Address2" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(288), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddress2Val), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrCity" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(289), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddrCityVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrState" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(290), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddrStateVal), String))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrZip" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(291), String))
+                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddrZipVal), String))
                     End If
 
                     'print Court No if fine is not 0.00
-                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Court" AndAlso GetCharVal(19) <> "0.00" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(15), String))
+                    If CurLine.Substring(1, CurLine.Length - 1).Trim = "Court" AndAlso GetCharVal(PrintFine1Val) <> "0.00" Then
+                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintCourtVal), String))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "HCode39BarCode" Then
 
-                        If GetCharVal(225) = "LACROSSE" Then
+                        If GetCharVal(ClientName) = "LACROSSE" Then
                             'prepend 512 to bar code string
-                            HorizontalCode39(CType("512" & GetCharVal(1), String))
+                            HorizontalCode39(CType("512" & GetCharVal(PrintCitationVal), String))
                         Else
-                            HorizontalCode39(CType(GetCharVal(1), String))
+                            HorizontalCode39(CType(GetCharVal(PrintCitationVal), String))
                         End If
 
                     End If
 
                     'Officer's Signature
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Signature" Then
-                        If GetCharVal(81) = "REPRINT" Then
+                        If GetCharVal(MenuProgramVal) = "REPRINT" Then
                             PrintSignature("\dordalia\IOUReprint.jpg")
                         Else
-                            PrintSignature(CType("\dordalia\Pictures\" + GetCharVal(1) + "-1.jpg", String))
+                            PrintSignature(CType("\dordalia\Pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg", String))
                         End If
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "HCode39Plate" Then
 
-                        If GetCharVal(225) = "TAMPA" Then
-                            If GetCharVal(3) = "NOPLATE" Then
+                        If GetCharVal(ClientName) = "TAMPA" Then
+                            If GetCharVal(SavePlateVal) = "NOPLATE" Then
                                 HorizontalCode39(CType("NOTAG", String))
                             Else
-                                HorizontalCode39(CType(GetCharVal(3), String))
+                                HorizontalCode39(CType(GetCharVal(SavePlateVal), String))
                             End If
                         Else
-                            HorizontalCode39(CType(GetCharVal(3), String))
+                            HorizontalCode39(CType(GetCharVal(SavePlateVal), String))
                         End If
                     End If
                 End If 'end curline substring = "*" query
@@ -412,8 +412,8 @@ Module ReadLayout
                 'Print text in the line - do not add a carriage return
 
                 If CurLine.Substring(0, 1) = CType(">", String) Then
-                    If GetCharVal(225) = "SBPD" Then
-                        If GetCharVal(59) = "1" Then
+                    If GetCharVal(ClientName) = "SBPD" Then
+                        If GetCharVal(FootBallFlagVal) = "1" Then
                             PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
                         ElseIf CurLine.Substring(1, CurLine.Length - 1).Trim = "REG EXPIRES" Then
                             PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
@@ -421,8 +421,8 @@ Module ReadLayout
                             PrintThisTrimmed(CType(" ", String))
                         End If
                     Else
-                        If GetCharVal(225) = "ORLANDO" Then
-                            If GetCharVal(19) = "0.00" And (CurLine.Substring(1, CurLine.Length - 1).Trim = "$7.00 of each Fine supports" Or _
+                        If GetCharVal(ClientName) = "ORLANDO" Then
+                            If GetCharVal(PrintFine1Val) = "0.00" And (CurLine.Substring(1, CurLine.Length - 1).Trim = "$7.00 of each Fine supports" Or _
                                 CurLine.Substring(1, CurLine.Length - 1).Trim = "School Crossing Guards") Then
                                 'To remove first line of class 2 Schedule
                                 PrintThisTrimmed(CType(" ", String))
@@ -467,7 +467,7 @@ Module ReadLayout
             '    Do not print this layout line, until found line with the
             '    start string
 
-            If CurLine.Trim = GetCharVal(102) Then
+            If CurLine.Trim = GetCharVal(PreviousPrintVal) Then
                 PrintCount = 2
             End If
 
@@ -480,7 +480,7 @@ Module ReadLayout
 
             '    Stop printing Ticket Layout until line with this string
 
-            If CurLine.Trim = GetCharVal(103) Then
+            If CurLine.Trim = GetCharVal(NextPrintVal) Then
                 PrintCount = 1
             End If
 

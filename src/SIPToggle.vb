@@ -25,7 +25,7 @@ Module SIPToggle
   ''' </summary>
   Public Sub ShowKeyboard()
 
-    If WorkingStorage.GetCharVal(341) = "YES" Then
+    If WorkingStorage.GetCharVal(HideKeyboardVal) = "YES" Then
       Return
     End If
 

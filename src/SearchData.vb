@@ -180,7 +180,7 @@ Module SearchData
         Dim LowPoint, HighPoint As Integer
         LowPoint = 0
         SearchPInfo = "NIF"
-        If GetCharVal(225) = "READING" Then
+        If GetCharVal(ClientName) = "READING" Then
             Exit Function
         End If
         If System.IO.Directory.Exists("\DORDALIA") = True Then

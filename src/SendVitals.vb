@@ -16,7 +16,7 @@ Module SendVitals
         'Vitals Deactivated for AlleVik
 
 
-        If GetCharVal(225) = "ALLEVIK" Then Exit Sub
+        If GetCharVal(ClientName) = "ALLEVIK" Then Exit Sub
 
         Dim VitalsString As String
         Dim DordaliaFile As String
@@ -30,52 +30,52 @@ Module SendVitals
 
         VitalsString = ""
 
-        VitalsString = VitalsString + GetCharVal(282)
+        VitalsString = VitalsString + GetCharVal(PrintUnitNumber)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + GetCharVal(333)
+        VitalsString = VitalsString + GetCharVal(PhoneNumberVal)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + GetCharVal(225)
+        VitalsString = VitalsString + GetCharVal(ClientName)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + GetCharVal(48)
+        VitalsString = VitalsString + GetCharVal(PrintBadgeVal)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + GetCharVal(47)
+        VitalsString = VitalsString + GetCharVal(PrintOfficerVal)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + GetCharVal(334)
+        VitalsString = VitalsString + GetCharVal(VersionNumberVal)
 
         VitalsString = VitalsString & "|"
         VitalsString = VitalsString & WhereAt
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + GetCharVal(43)
+        VitalsString = VitalsString + GetCharVal(PrintDateVal)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + GetCharVal(45)
+        VitalsString = VitalsString + GetCharVal(PrintTimeVal)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + "UI:" + GetCharVal(281)
+        VitalsString = VitalsString + "UI:" + GetCharVal(UploadIPAddress)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + "AI:" + GetCharVal(292)
+        VitalsString = VitalsString + "AI:" + GetCharVal(AlternateIPAddress)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + "S1:" + GetCharVal(293)
+        VitalsString = VitalsString + "S1:" + GetCharVal(SendVitalsIP1)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + "S2:" + GetCharVal(294)
+        VitalsString = VitalsString + "S2:" + GetCharVal(SendVitalsIP2)
 
         VitalsString = VitalsString & "|"
-        VitalsString = VitalsString + "CI:" + GetCharVal(295)
+        VitalsString = VitalsString + "CI:" + GetCharVal(DordaliaWebSiteIP)
 
         VitalsString = VitalsString & "|"
 
         DordaliaFile = ""
 
-        DordaliaFile = "\dordalia\VITALS" + GetCharVal(282) + ".R"
+        DordaliaFile = "\dordalia\VITALS" + GetCharVal(PrintUnitNumber) + ".R"
 
         SingleFileTrans = ""
         SingleFileTrans = "\dordalia\DORDALIA.J"
@@ -96,28 +96,28 @@ Module SendVitals
 
         'see if we can get to VITALS.ASP file on Primary Server
 
-        T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/vitals.asp")
+        T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/vitals.asp")
 
         'File found
         If T1 = 8 Then
             'Transfer Vitals file
-            FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(293) + "/VITALS/VITALS" + GetCharVal(282) + ".R")
+            FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/VITALS" + GetCharVal(PrintUnitNumber) + ".R")
 
             'Transfer Single File Transaction (multipart)
-            FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(293) + "/VITALS/DORDALIA" + GetCharVal(282) + ".R")
+            FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/DORDALIA" + GetCharVal(PrintUnitNumber) + ".R")
 
         Else
 
             'Not Found, try Secondary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(294) + "/Vitals/vitals.asp")
+            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/vitals.asp")
 
             'Found it
             If T1 = 8 Then
                 'Transfer Vitals File
-                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(294) + "/VITALS/VITALS" + GetCharVal(282) + ".R")
+                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/VITALS" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'Transfer Single File Transaction (multipart)
-                FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(294) + "/VITALS/DORDALIA" + GetCharVal(282) + ".R")
+                FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/DORDALIA" + GetCharVal(PrintUnitNumber) + ".R")
             End If
 
         End If
@@ -125,15 +125,15 @@ Module SendVitals
         '*********************************
         'if we just called it the refreshme form, don't call it again in here
 
-        If WhereAt <> "Attempting Refresh" And GetCharVal(156) <> "YES" Then
+        If WhereAt <> "Attempting Refresh" And GetCharVal(HBoxFlowVal) <> "YES" Then
 
             'see if we can get to Refresh file on Primary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/UPDATE" + GetCharVal(282) + ".R")
+            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
             'File Found
             'If refresh file found, transfer vitals file to primary server signalling the refesh PC
             If T1 = 6 Then
-                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(293) + "/VITALS/UPDATE" + GetCharVal(282) + ".R")
+                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
                 If FilesLoaded Then
                     RefreshForm = Nothing
@@ -145,13 +145,13 @@ Module SendVitals
             Else
 
                 'Not Found, try secondary server
-                T1 = HTTPGetFileSize("http://" + GetCharVal(294) + "/Vitals/UPDATE" + GetCharVal(282) + ".R")
+                T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'Refresh file found
                 'If refresh file found, transfer vitals file to secondary server
                 'Secondary will figure out if its the primary or secondary Refresh computer
                 If T1 = 6 Then
-                    FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(294) + "/VITALS/UPDATE" + GetCharVal(282) + ".R")
+                    FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
                     If FilesLoaded Then
                         RefreshForm = Nothing
@@ -167,21 +167,21 @@ Module SendVitals
 
         '*******************************************
         'check whether a reboot is requested
-        If WhereAt <> "Attempting Refresh" And GetCharVal(156) <> "YES" Then
+        If WhereAt <> "Attempting Refresh" And GetCharVal(HBoxFlowVal) <> "YES" Then
 
             'see if we can get to reboot file on Primary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/REBOOT" + GetCharVal(282) + ".R")
+            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
 
             'File found
             'If boot file found, transfer vitals file to primary server signalling to reboot
             If T1 = 6 Then
-                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(293) + "/VITALS/REBOOT" + GetCharVal(282) + ".R")
+                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 SoftReset()
             Else
 
                 'Not Found, try secondary server
-                T1 = HTTPGetFileSize("http://" + GetCharVal(294) + "/Vitals/REBOOT" + GetCharVal(282) + ".R")
+                T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'Found it
                 'If boot file found, reboot
@@ -197,10 +197,10 @@ Module SendVitals
         '******************************************
         'if we just called it the refreshme form, don't call it again in here
 
-        If WhereAt <> "Attempting Refresh" And GetCharVal(156) <> "YES" Then
+        If WhereAt <> "Attempting Refresh" And GetCharVal(HBoxFlowVal) <> "YES" Then
 
             'see if we can get to Refresh file on Primary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/CITEMAINT" + GetCharVal(282) + ".R")
+            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
             'File Found
             'If refresh file found, transfer vitals file to primary server signalling the refesh PC
@@ -215,7 +215,7 @@ Module SendVitals
                 End If
 
                 'write out the "response form the ADMINISTRATIVE Server.
-                DownloadFile("\dordalia\DORDALIA.TMP", "http://" + GetCharVal(293) + "/Vitals/CITEMAINT" + GetCharVal(282) + ".R")
+                DownloadFile("\dordalia\DORDALIA.TMP", "http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'flag to note that this is the last file on vitals
                 END1 = 0
@@ -234,24 +234,24 @@ Module SendVitals
 
                 'set up file to transmit call back file to UIC
                 S1 = ""
-                S1 = "CITEMAINT" + GetCharVal(282) + ".R"
+                S1 = "CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R"
 
                 'write out to dordalia directory
                 Using sw As StreamWriter = New StreamWriter("\dordalia\" & S1)
-                    sw.WriteLine(GetCharVal(282))
+                    sw.WriteLine(GetCharVal(PrintUnitNumber))
                     sw.Flush()
                     sw.Close()
                 End Using
 
                 'transfer file, call back file
-                FilesLoaded = UploadFile("\dordalia\" & S1, "http://" + GetCharVal(293) + "/VITALS/CITEMAINT" + GetCharVal(282) + ".R")
+                FilesLoaded = UploadFile("\dordalia\" & S1, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'delete call back file
                 If File.Exists("\dordalia\" & S1) Then
                     File.Delete("\dordalia\" & S1)
                 End If
 
-                T1 = HTTPGetFileSize("http://" + GetCharVal(293) + "/Vitals/CITEMAINT" + GetCharVal(282) + ".R")
+                T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'if end of file flag END1 is set to greater than 200 characters
                 'and we cannot find file on server (has been deleted) MUST BE LAST FILE ON VITALS
@@ -302,7 +302,7 @@ Module SendVitals
 
         If S1 <> Nothing Then
             If S1.Length > 7 Then
-                StoreCharVal(333, S1)
+                StoreCharVal(PhoneNumberVal, S1)
                 Exit Sub
             End If
         End If
@@ -317,7 +317,7 @@ Module SendVitals
 
         If S1 <> Nothing Then
             If S1.Length > 7 Then
-                StoreCharVal(333, S1)
+                StoreCharVal(PhoneNumberVal, S1)
                 Exit Sub
             End If
         End If
@@ -332,7 +332,7 @@ Module SendVitals
 
         If S1 <> Nothing Then
             If S1.Length > 7 Then
-                StoreCharVal(333, S1)
+                StoreCharVal(PhoneNumberVal, S1)
                 Exit Sub
             End If
         End If
@@ -342,9 +342,9 @@ Module SendVitals
         If S1 = Nothing Then
             S1 = GetSimPhoneNumber()
 
-            StoreCharVal(333, S1)
+            StoreCharVal(PhoneNumberVal, S1)
         Else
-            StoreCharVal(333, "UNKNOWN")
+            StoreCharVal(PhoneNumberVal, "UNKNOWN")
         End If
 
     End Sub
@@ -376,24 +376,24 @@ Module SendVitals
 
                 If S1 <> Nothing Then
 
-                    StoreCharVal(343, "MC65")
+                    StoreCharVal(PhoneModelVal, "MC65")
 
                 Else
 
-                    StoreCharVal(343, "UNKNOWN")
+                    StoreCharVal(PhoneModelVal, "UNKNOWN")
 
                 End If
 
             Else
 
-                StoreCharVal(343, "UNKNOWN")
+                StoreCharVal(PhoneModelVal, "UNKNOWN")
 
 
             End If
 
 
         Else
-            StoreCharVal(343, S1)
+            StoreCharVal(PhoneModelVal, S1)
         End If
 
     End Sub

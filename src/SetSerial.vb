@@ -96,7 +96,7 @@ Module SetSerial
         Try
             ' The models in slot 343 get their port from WidcommOpenConnection, so that connection
             ' is closed here as well.
-            If WorkingStorage.GetCharVal(343) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(343) = "T-Mobile_Rhodium" Then
+            If WorkingStorage.GetCharVal(PhoneModelVal) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(PhoneModelVal) = "T-Mobile_Rhodium" Then
                 'this next line takes a long time and may cause screen flashes
                 Try
                     WidcommCloseConnection()
@@ -141,9 +141,9 @@ Module SetSerial
             End With
             ' The port name depends on slot 343. Some models get it from WidcommOpenConnection
             ' with PairTypeFileName and 500, and the rest use the fixed COM7 or COM8.
-            If WorkingStorage.GetCharVal(343) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(343) = "T-Mobile_Rhodium" Then
+            If WorkingStorage.GetCharVal(PhoneModelVal) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(PhoneModelVal) = "T-Mobile_Rhodium" Then
                 starter.DordaliaPort.PortName = WidcommOpenConnection(PairTypeFileName, 500)
-            ElseIf WorkingStorage.GetCharVal(343) = "MC65" Then
+            ElseIf WorkingStorage.GetCharVal(PhoneModelVal) = "MC65" Then
                 starter.DordaliaPort.PortName = "COM7"
             Else
                 starter.DordaliaPort.PortName = "COM8"
@@ -162,7 +162,7 @@ Module SetSerial
             Else
                 ' The exception text is shown only when slot 225 holds this value. Otherwise the
                 ' failure is reported only by returning 1.
-                If WorkingStorage.GetCharVal(225) = "CLANCYDEMO" Then
+                If WorkingStorage.GetCharVal(ClientName) = "CLANCYDEMO" Then
                     MsgBox(ex.ToString)
                 End If
                 Return 1
@@ -178,14 +178,14 @@ Module SetSerial
     ''' </summary>
     Public Function ClosePortNew()
         Try
-            If WorkingStorage.GetCharVal(343) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(343) = "T-Mobile_Rhodium" Then
+            If WorkingStorage.GetCharVal(PhoneModelVal) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(PhoneModelVal) = "T-Mobile_Rhodium" Then
                 'this next line takes a long time and may cause screen flashes
                 Try
                     WidcommCloseConnection()
                 Catch
                 End Try
 
-            ElseIf WorkingStorage.GetCharVal(343) = "MC65" Then
+            ElseIf WorkingStorage.GetCharVal(PhoneModelVal) = "MC65" Then
                 starter.DordaliaPort.PortName = "COM7"
             Else
                 starter.DordaliaPort.PortName = "COM8"
@@ -197,7 +197,7 @@ Module SetSerial
             starter.DordaliaPort.Close()
         Catch ex As Exception
 
-            If WorkingStorage.GetCharVal(225) = "CLANCYDEMO" Then
+            If WorkingStorage.GetCharVal(ClientName) = "CLANCYDEMO" Then
                 MsgBox(ex.ToString)
             End If
         End Try
@@ -218,7 +218,7 @@ Module SetSerial
         ' which is nonzero on success and is not a byte count.
         Dim written As Integer = 0
 
-        If WorkingStorage.GetCharVal(296) = "NEW" Then
+        If WorkingStorage.GetCharVal(UseNewSerial) = "NEW" Then
 
             If starter.DordaliaPort.IsOpen = True Then
                 Try
@@ -226,11 +226,11 @@ Module SetSerial
                     inBuff = oEnc.GetBytes(WhatToWrite)
                     starter.DordaliaPort.Write(inBuff, 0, inBuff.Length)
                 Catch ex As Exception
-                    If WorkingStorage.GetCharVal(225) = "CLANCYDEMO" Then
+                    If WorkingStorage.GetCharVal(ClientName) = "CLANCYDEMO" Then
                         MsgBox(ex.ToString)
                     End If
                 End Try
-                If WorkingStorage.GetCharVal(343) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(343) = "T-Mobile_Rhodium" Then
+                If WorkingStorage.GetCharVal(PhoneModelVal) = "HTC Touch Pro2" Or WorkingStorage.GetCharVal(PhoneModelVal) = "T-Mobile_Rhodium" Then
                     'required to avoid crash.  above code does not have to have this sleep in it
                     System.Threading.Thread.Sleep(3)
 

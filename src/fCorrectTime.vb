@@ -31,7 +31,7 @@ Public Class fCorrectTime
     End Sub
 
     Private Sub fCorrectTime_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If GetCharVal(252) = "SPANISH" Then
+        If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "CORREGIR HORA:"
             Label1.Text = "HORA:"
             Label2.Text = "MINUTO:"

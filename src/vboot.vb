@@ -9,8 +9,8 @@ Module vboot
     Dim Result As String
     Dim VBootVal As Integer = 0
     Dim SearchString As String = ""
-    SearchString = SearchString & WorkingStorage.GetCharVal(6)
-    SearchString = SearchString & WorkingStorage.GetCharVal(3)
+    SearchString = SearchString & WorkingStorage.GetCharVal(SaveStateVal)
+    SearchString = SearchString & WorkingStorage.GetCharVal(SavePlateVal)
     SearchString = SearchString.PadRight(10, " ")
     Result = ""
     Result = SearchData.SearchVBootT(SearchString, SearchString.Length, "vboot.t")
