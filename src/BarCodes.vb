@@ -4,7 +4,7 @@ Imports Microsoft.WindowsCE.Forms
 
 
 Partial Module BarCodes
-    Dim HorizontalCode39Asterik As String
+    Dim HorizontalCode39Asterisk As String
     Dim HorizontalCode39Space As String
     Dim HorizontalCode39One As String
     Dim HorizontalCode39Two As String
@@ -118,7 +118,7 @@ Partial Module BarCodes
         ' in DistinctChars order, so the range 176 to 176+N defines N+1 glyphs. HorizontalCode39
         ' prints with the same numbering, so the two must stay in step.
         SetSerial.SetTheSerialBuffer(Chr(18) + "P" + Chr(176) + Chr(DistinctChars.Length + 176) + Chr(24) + Chr(24))
-        SetSerial.SetTheSerialBuffer(HorizontalCode39Asterik)
+        SetSerial.SetTheSerialBuffer(HorizontalCode39Asterisk)
 
         Dim I As Integer = 0
         For I = 0 To DistinctChars.Length - 1

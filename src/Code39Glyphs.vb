@@ -14,7 +14,7 @@ Partial Module BarCodes
     Dim Code39GlyphsDefined As Boolean = DefineCode39Glyphs()
 
     Function DefineCode39Glyphs() As Boolean
-        HorizontalCode39Asterik = Code39Glyph("nwnnwnwnn")
+        HorizontalCode39Asterisk = Code39Glyph("nwnnwnwnn")
         HorizontalCode39Space = Code39Glyph("nwwnnnwnn")
         HorizontalCode39One = Code39Glyph("wnnwnnnnw")
         HorizontalCode39Two = Code39Glyph("nnwwnnnnw")

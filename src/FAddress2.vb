@@ -51,7 +51,7 @@ Public Class FAddress2
         Me.Dispose()
     End Sub
 
-    Private Sub FPlate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FAddress2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
         ' Slot 252 holds the language; only "SPANISH" changes the label, otherwise the designer's

@@ -29,7 +29,7 @@ Public Class FBadge
         e.Handled = TrapKey(Asc(e.KeyChar), sender, e)
     End Sub
 
-    Private Sub FOfficer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FBadge_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         TextBox2.Text = GetCharVal(PrintBadgeVal)
         TextBox2.SelectAll()
         TextBox2.Focus()

@@ -45,7 +45,7 @@ Public Class FDriversLic
         Dispose()
     End Sub
 
-    Private Sub FPlate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FDriversLic_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Slot 252 holding "SPANISH" switches the caption.
         If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "Licencia:"

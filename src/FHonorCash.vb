@@ -194,14 +194,14 @@ Public Class FHonorCash
 
         TextBox1.Text = ""
         ' The stored value is in cents: "0150" gives 1.5, which the next checks pad to "$1.50".
-        Label4.Text = "$" + (CDbl(Val(MoneyVal) / 100)).ToString
+        Label4.Text = "$" + (Val(MoneyVal) / 100).ToString
 
         ' "$5" becomes "$5.00" and "$12" becomes "$12.00".
         If Label4.Text.Length = 2 Or Label4.Text.Length = 3 Then
-            Label4.Text = "$" + (CDbl(Val(MoneyVal) / 100)).ToString + ".00"
+            Label4.Text = "$" + (Val(MoneyVal) / 100).ToString + ".00"
         End If
         If Mid(Label4.Text, Label4.Text.Length - 1, 1) = "." Then
-            Label4.Text = "$" + (CDbl(Val(MoneyVal) / 100)).ToString + "0"
+            Label4.Text = "$" + (Val(MoneyVal) / 100).ToString + "0"
         End If
         Button3.Visible = False
         Me.Refresh()

@@ -38,13 +38,13 @@ Public Class FJallerioNumber
         If GetCharVal(LanguageType) = "SPANISH" Then Label3.Text = "ENTRE NÚMERO:"
 
         ' Shows the value last stored in slot 35, selected so that typing replaces it.
-        TextBox2.Text = CStr(GetCharVal(PrintNumberVal))
+        TextBox2.Text = GetCharVal(PrintNumberVal)
         TextBox2.SelectAll()
         TextBox2.Focus()
 
         ' This runs after the Spanish label, so a value in slot 400 overrides both label texts.
         If GetCharVal(StreetNumberMessage) <> "" Then
-            Label3.Text = CStr(GetCharVal(StreetNumberMessage))
+            Label3.Text = GetCharVal(StreetNumberMessage)
         End If
 
     End Sub

@@ -13,7 +13,7 @@ Public Class FLastFour
         Button2.Left = Me.Width - Button2.Width - 5
         Button1.Left = Me.Width - Button1.Width - 5
         ' Any orientation other than the default angle hides the soft keyboard.
-        If SystemSettings.ScreenOrientation <> 0 Then
+        If SystemSettings.ScreenOrientation <> Microsoft.WindowsCE.Forms.ScreenOrientation.Angle0 Then
             Call SIPToggle.HideKeyboard()
         End If
         Me.Refresh()

@@ -18,7 +18,7 @@ Public Class FLastName
         Me.Dispose()
     End Sub
 
-    Private Sub FPlate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FLastName_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Only the caption changes for Spanish; the stored value is the same.
         If GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "APELLIDO:"

@@ -42,13 +42,13 @@ Public Class FNumber
         End If
 
         ' Shows the value last stored in slot 35, selected so that typing replaces it.
-        TextBox2.Text = CStr(GetCharVal(PrintNumberVal))
+        TextBox2.Text = GetCharVal(PrintNumberVal)
         TextBox2.SelectAll()
         TextBox2.Focus()
 
         ' This runs after the Spanish label, so a value in slot 400 overrides both label texts.
         If GetCharVal(StreetNumberMessage) <> "" Then
-            Label3.Text = CStr(GetCharVal(StreetNumberMessage))
+            Label3.Text = GetCharVal(StreetNumberMessage)
         End If
 
     End Sub
@@ -63,7 +63,7 @@ Public Class FNumber
 
         ' A chalk record with an empty number stores "NA" in slot 326, while slots 35 and 36 keep
         ' the empty string.
-        If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+        If GetCharVal(MenuProgramVal) = "CHALK" Then
             If TextBox2.Text.ToUpper() = "" Then
                 StoreCharVal(SaveChalkNumberVal, "NA") 'End street number
             Else

@@ -8,7 +8,7 @@ Public Class FParkByPhone
         Button2.Left = Me.Width - Button2.Width - 5
         Button1.Left = Me.Width - Button1.Width - 5
         TextBox1.Width = Me.Width - 7
-        If Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation <> 0 Then
+        If Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation <> Microsoft.WindowsCE.Forms.ScreenOrientation.Angle0 Then
             SIPToggle.HideKeyboard()
         End If
         Me.Refresh()

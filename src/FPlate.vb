@@ -40,7 +40,7 @@ Public Class FPlate
 
     End Sub
 
-    Private Function TrapKey(ByVal [KCode] As String, ByVal sender As Object, _
+    Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, _
                              ByVal e As EventArgs) As Boolean
 
         ' Character codes for digits, A to Z and backspace equal their Keys values, and 97 to 122
@@ -89,7 +89,7 @@ Public Class FPlate
             WorkingStorage.StoreCharVal(PrintPlateVal, TextBox1.Text.ToUpper)
             WorkingStorage.StoreCharVal(SavePlateVal, TextBox1.Text.ToUpper)
 
-            If WorkingStorage.GetCharVal(MenuProgramVal) = Trim("BOOT") Then
+            If WorkingStorage.GetCharVal(MenuProgramVal) = "BOOT" Then
 
                 Me.Button1.Visible = False
                 Me.Refresh()
@@ -103,7 +103,7 @@ Public Class FPlate
                     Me.Dispose()
                 End If
 
-            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "CHALK" Then
                 ' Only chalking also keeps the plate in slot 320.
                 WorkingStorage.StoreCharVal(SaveChalkPlateVal, TextBox1.Text.ToUpper)
                 Me.Button1.Visible = False
@@ -111,7 +111,7 @@ Public Class FPlate
                 ProgramFlow.GetNextChalkingForm()
                 Me.Dispose()
 
-            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "PARKIOU" Then
                 Me.Button1.Visible = False
 
 
@@ -140,15 +140,15 @@ Public Class FPlate
             End If
         Else
 
-            If WorkingStorage.GetCharVal(MenuProgramVal) = Trim("BOOT") Then
+            If WorkingStorage.GetCharVal(MenuProgramVal) = "BOOT" Then
                 Me.Label1.Text = "Plate Required"
                 Me.TextBox1.Focus()
 
-            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "CHALK" Then
                 Me.Label1.Text = "Plate Required"
                 Me.TextBox1.Focus()
 
-            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then
+            ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "PARKIOU" Then
                 Me.Label1.Text = "Plate Required"
                 Me.TextBox1.Focus()
             Else

@@ -11,7 +11,7 @@ Public Class FPlateHistory
         Button2.Left = Me.Width - Button2.Width - 5
         Button1.Left = Me.Width - Button1.Width - 5
         TextBox1.Width = Me.Width - 7
-        If SystemSettings.ScreenOrientation <> 0 Then
+        If SystemSettings.ScreenOrientation <> ScreenOrientation.Angle0 Then
             SIPToggle.HideKeyboard()
         End If
         Me.Refresh()

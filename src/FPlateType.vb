@@ -10,7 +10,7 @@ Public Class FPlateType
     Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Button2.Left = Me.Width - Button2.Width - 5
         Button1.Left = Me.Width - Button1.Width - 5
-        If SystemSettings.ScreenOrientation <> 0 Then
+        If SystemSettings.ScreenOrientation <> ScreenOrientation.Angle0 Then
             SIPToggle.HideKeyboard()
         End If
         Me.Refresh()

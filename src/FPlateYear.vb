@@ -45,7 +45,7 @@ Public Class FPlateYear
     Private Sub Textbox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         e.Handled = TrapKey(Asc(e.KeyChar), sender, e)
     End Sub
-    Private Sub Textbox2_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyUp
+    Private Sub Textbox1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyUp
         e.Handled = TrapKey2(e.KeyCode, sender, e)
     End Sub
 

@@ -170,10 +170,10 @@ Public Class FSelFunc
                     Exit Sub
                 End If
             Case VehicleHistoryMenu, VehiclePrintoutMenu
-                PlatehistoryForm = Nothing
-                If PlatehistoryForm Is Nothing Then
-                    PlatehistoryForm = New FPlateHistory
-                    PlatehistoryForm.Show()
+                PlateHistoryForm = Nothing
+                If PlateHistoryForm Is Nothing Then
+                    PlateHistoryForm = New FPlateHistory
+                    PlateHistoryForm.Show()
                     Me.Dispose()
                     Exit Sub
                 End If

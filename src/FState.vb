@@ -21,7 +21,7 @@ Public Class FState
         Button1.Left = Me.Width - Button1.Width - 5
 
         ' HIDE KEYBOARD WHEN SCREEN IS RESIZED.  THIS GIVES CONTROL BACK TO PROGRAM.
-        If SystemSettings.ScreenOrientation <> 0 Then
+        If SystemSettings.ScreenOrientation <> ScreenOrientation.Angle0 Then
             ' ORIENTATION 0 IS THE DEFAULT UPRIGHT SCREEN. ANY OTHER ROTATION HIDES THE KEYBOARD.
             SIPToggle.HideKeyboard()
         End If
@@ -52,7 +52,7 @@ Public Class FState
         ' DATE:     12/15/2003
         '
 
-        If CDbl(KCode) = Windows.Forms.Keys.Enter Then
+        If KCode = Windows.Forms.Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
             Exit Function
@@ -75,11 +75,11 @@ Public Class FState
         '
         ' DATE:     1/27/2004
         '
-        If CDbl(KCode) = Windows.Forms.Keys.Right Then
+        If KCode = Windows.Forms.Keys.Right Then
             TrapKey2 = True
             BtnRight_Click(sender, e)
             Exit Function
-        ElseIf CDbl(KCode) = Windows.Forms.Keys.Left Then
+        ElseIf KCode = Windows.Forms.Keys.Left Then
             TrapKey2 = True
             BtnLeft_Click(sender, e)
             Exit Function
@@ -95,7 +95,7 @@ Public Class FState
     End Sub
 
     Private Sub Textbox2_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyUp
-        e.Handled = TrapKey2(CInt(e.KeyCode), sender, e)
+        e.Handled = TrapKey2(e.KeyCode, sender, e)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -127,19 +127,19 @@ Public Class FState
             StoreCharVal(PrintStateVal, Label1.Text)
 
             ' CALL NEXT FORM ACCORDINGLY
-            If GetCharVal(MenuProgramVal) = Trim("BOOT") Then
+            If GetCharVal(MenuProgramVal) = "BOOT" Then
                 BootForm = Nothing
                 If BootForm Is Nothing Then
                     BootForm = New FBoot
                     BootForm.Show()
                     Me.Dispose()
                 End If
-            ElseIf GetCharVal(MenuProgramVal) = Trim("CHALK") Then ' CHALKING
+            ElseIf GetCharVal(MenuProgramVal) = "CHALK" Then ' CHALKING
                 ' CHALKING ALSO KEEPS ITS OWN COPY OF THE STATE CODE IN SLOT 321.
                 StoreCharVal(SaveChalkStateVal, StateCode)
                 ProgramFlow.GetNextChalkingForm()
                 Me.Dispose()
-            ElseIf GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then ' PARKING IOU
+            ElseIf GetCharVal(MenuProgramVal) = "PARKIOU" Then ' PARKING IOU
                 ProgramFlow.GetNextIOUForm()
                 Me.Dispose()
             Else
@@ -167,7 +167,7 @@ Public Class FState
         TextBox2.Focus()
 
         ' RETRIEVE STATE FILE USING SEARCHDATA CLASS
-        StateDesc = FindRecordLine(CStr(GetCharVal(DefaultState)), 2, "state.t")
+        StateDesc = FindRecordLine(GetCharVal(DefaultState), 2, "state.t")
 
         ' PARSE RETRIEVED STRING
         StateCode = StateDesc.Substring(0, 2)
@@ -246,7 +246,7 @@ Public Class FState
         ' UPPERCASED BEFORE THE SEARCH.
         If TextBox2.Text.Length > 0 Then
             ' RETRIEVE STATE FILE USING SEARCHDATA CLASS
-            StateDesc = FindRecordLine(CStr(TextBox2.Text.ToUpper), TextBox2.Text.Length, "state.t")
+            StateDesc = FindRecordLine(TextBox2.Text.ToUpper, TextBox2.Text.Length, "state.t")
 
             ' PARSE RETRIEVED STRING
             StateCode = StateDesc.Substring(0, 2)

@@ -21,7 +21,7 @@ Public Class FStem
         Button1.Left = Me.Width - Button1.Width - 5
 
         ' HIDE KEYBOARD WHEN SCREEN IS RESIZED.  THIS GIVES CONTROL BACK TO PROGRAM.
-        If SystemSettings.ScreenOrientation <> 0 Then
+        If SystemSettings.ScreenOrientation <> ScreenOrientation.Angle0 Then
             SIPToggle.HideKeyboard()
         End If
 
@@ -46,11 +46,11 @@ Public Class FStem
         ' DATE:     12/8/2003
         '
 
-        If CDbl(KCode) = Windows.Forms.Keys.Enter Then
+        If KCode = Windows.Forms.Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
             Exit Function
-        ElseIf CDbl(KCode) >= Windows.Forms.Keys.D0 And CDbl(KCode) <= Windows.Forms.Keys.D9 Or CDbl(KCode) = Windows.Forms.Keys.Back Then
+        ElseIf KCode >= Windows.Forms.Keys.D0 And KCode <= Windows.Forms.Keys.D9 Or KCode = Windows.Forms.Keys.Back Then
             TrapKey = False
             Exit Function
         Else
@@ -94,11 +94,11 @@ Public Class FStem
             Me.Refresh()
 
             ' STORE STEM POSITION IN VARIABLE
-            StoreCharVal(SaveStemVal, CStr(TextBox1.Text.Trim))
+            StoreCharVal(SaveStemVal, TextBox1.Text.Trim)
 
             ' CALL NEXT FORM ACCORDINGLY
-            If GetCharVal(MenuProgramVal) = Trim("CHALK") Then '1ST CHALKING
-                StoreCharVal(SaveChalkStemVal, CStr(TextBox1.Text.Trim))
+            If GetCharVal(MenuProgramVal) = "CHALK" Then '1ST CHALKING
+                StoreCharVal(SaveChalkStemVal, TextBox1.Text.Trim)
                 ProgramFlow.GetNextChalkingForm()
             Else
                 ProgramFlow.GetNextForm("")

@@ -83,7 +83,7 @@ Public Class FStreet
                 StoreCharVal(SaveStreetSEVal, StreetDesc.Substring(33, 1))
             Else
                 ' Chalking needs the street code, which a custom street lacks.
-                If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+                If GetCharVal(MenuProgramVal) = "CHALK" Then
                     MsgBox("Cannot custom enter a street during the chalking program.")
                     TextBox2.SelectAll()
                     TextBox2.Focus()
@@ -105,7 +105,7 @@ Public Class FStreet
             End If
 
             StoreCharVal(PrintStreetVal, Label1.Text.ToUpper)
-            If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+            If GetCharVal(MenuProgramVal) = "CHALK" Then
                 ' In chalking StreetDesc is always a full line here, since a custom street exits
                 ' above.
                 StoreCharVal(SaveChalkStreetVal, StreetDesc.Substring(16, 3))

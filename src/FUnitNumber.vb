@@ -10,7 +10,7 @@ Public Class FUnitNumber
         Button1.Left = Me.Width - Button1.Width - 5
         TextBox2.Width = Me.Width - 7
         'Turn off keyboard
-        If SystemSettings.ScreenOrientation <> 0 Then
+        If SystemSettings.ScreenOrientation <> ScreenOrientation.Angle0 Then
             SIPToggle.HideKeyboard()
         End If
         Me.Refresh()

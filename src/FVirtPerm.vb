@@ -18,7 +18,7 @@ Public Class FVirtPerm
 
     End Sub
 
-    Private Function TrapKey(ByVal [KCode] As String, ByVal sender As Object, _
+    Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, _
                              ByVal e As EventArgs) As Boolean
 
         ' KCode holds the character code, so Enter (13) matches Keys.Enter; returning True

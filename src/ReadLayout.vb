@@ -35,9 +35,9 @@ Module ReadLayout
         l = 0
         p = 0
 
-        SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("A", String) + CType(Chr(0), String))
-        SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType(" ", String) + CType(Chr(4), String))
-        SetSerial.SetTheSerialBuffer(CType(Chr(18), String) + CType("p", String) + CType(Chr(0), String))
+        SetSerial.SetTheSerialBuffer(Chr(27) + "A" + Chr(0))
+        SetSerial.SetTheSerialBuffer(Chr(27) + " " + Chr(4))
+        SetSerial.SetTheSerialBuffer(Chr(18) + "p" + Chr(0))
 
         'Find start of Layout:
         If GetCharVal(PreviousPrintVal) = "*START" Then IsGoodFileOk = True
@@ -75,9 +75,9 @@ Module ReadLayout
                             Dim CitString As String = ""
                             'get Citation Number to print with a space after the third digit
                             If GetCharVal(MenuProgramVal) = "REPRINT" Then
-                                CitString = CType(GetCharVal(ReprintCitationVal), String)
+                                CitString = GetCharVal(ReprintCitationVal)
                             Else 'not reprint
-                                CitString = CType(GetCharVal(PrintCitationVal), String)
+                                CitString = GetCharVal(PrintCitationVal)
                             End If
                             CitString = CitString.Substring(0, 3) + " " + CitString.Substring(3)
                             'printdata
@@ -87,9 +87,9 @@ Module ReadLayout
                                 Dim CitString As String = ""
                                 'get Citation Number to print without the first digit
                                 If GetCharVal(MenuProgramVal) = "REPRINT" Then
-                                    CitString = CType(GetCharVal(ReprintCitationVal), String)
+                                    CitString = GetCharVal(ReprintCitationVal)
                                 Else 'not reprint
-                                    CitString = CType(GetCharVal(PrintCitationVal), String)
+                                    CitString = GetCharVal(PrintCitationVal)
                                 End If
                                 CitString = CitString.Substring(1)
                                 'printdata
@@ -99,18 +99,18 @@ Module ReadLayout
                                     Dim CitString As String = ""
                                     'get Citation Number to print without the first digit
                                     If GetCharVal(MenuProgramVal) = "REPRINT" Then
-                                        CitString = CType(GetCharVal(ReprintCitationVal), String)
+                                        CitString = GetCharVal(ReprintCitationVal)
                                     Else 'not reprint
-                                        CitString = CType(GetCharVal(PrintCitationVal), String)
+                                        CitString = GetCharVal(PrintCitationVal)
                                     End If
                                     CitString = CitString.Substring(1)
                                     'printdata
                                     p = p + PrintThisTrimmed(CitString)
                                 Else
                                     If GetCharVal(MenuProgramVal) = "REPRINT" Then
-                                        p = p + PrintThisTrimmed(CType(GetCharVal(ReprintCitationVal), String))
+                                        p = p + PrintThisTrimmed(GetCharVal(ReprintCitationVal))
                                     Else
-                                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintCitationVal), String))
+                                        p = p + PrintThisTrimmed(GetCharVal(PrintCitationVal))
                                     End If
                                 End If
                             End If
@@ -121,67 +121,67 @@ Module ReadLayout
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Date" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintDateVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintDateVal))
 
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Time" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintTimeStartVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintTimeStartVal))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Officer" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintOfficerVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintOfficerVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Badge" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintBadgeVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintBadgeVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Ordinance" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintOrdinanceVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintOrdinanceVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolDesc1" Then
 
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintViolDesc1Val), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintViolDesc1Val))
 
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolDesc2" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintViolDesc2Val), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintViolDesc2Val))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment1" Then
                         If GetCharVal(ClientName) = "REGPS" Then
-                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
+                            SetSerial.SetTheSerialBuffer(Chr(27) + "w" + Chr(1))
                         End If
                         If GetCharVal(PrintComment1Val) <> "NO COMMENT" Then
-                            p = p + PrintThisTrimmed(CType(GetCharVal(PrintComment1Val), String))
+                            p = p + PrintThisTrimmed(GetCharVal(PrintComment1Val))
                         Else
                             p = p + PrintThisTrimmed(" ")
                         End If
 
                         If GetCharVal(ClientName) = "REGPS" Then
-                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
+                            SetSerial.SetTheSerialBuffer(Chr(27) + "w" + Chr(0))
                         End If
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment2" Then
                         If GetCharVal(ClientName) = "REGPS" Then
-                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
+                            SetSerial.SetTheSerialBuffer(Chr(27) + "w" + Chr(1))
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintComment2Val), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintComment2Val))
                         If GetCharVal(ClientName) = "REGPS" Then
-                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
+                            SetSerial.SetTheSerialBuffer(Chr(27) + "w" + Chr(0))
                         End If
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Comment3" Then
                         If GetCharVal(ClientName) = "REGPS" Then
-                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(1), String))
+                            SetSerial.SetTheSerialBuffer(Chr(27) + "w" + Chr(1))
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintComment3Val), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintComment3Val))
                         If GetCharVal(ClientName) = "REGPS" Then
-                            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("w", String) + CType(Chr(0), String))
+                            SetSerial.SetTheSerialBuffer(Chr(27) + "w" + Chr(0))
                         End If
                     End If
 
@@ -193,98 +193,98 @@ Module ReadLayout
                         If GetCharVal(ClientName) = "STEAMBOAT" And GetCharVal(PrintFine1Val) = "0.00" Then
                             p = p + PrintThisTrimmed("WARNING")
                         Else
-                            p = p + PrintThisTrimmed(CType("$ " + GetCharVal(PrintFine1Val), String))
+                            p = p + PrintThisTrimmed("$ " + GetCharVal(PrintFine1Val))
                         End If
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Warning" And GetCharVal(PrintFine1Val) = "0.00" Then
                         p = p + PrintThisTrimmed("WARNING ONLY")
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Special" Then
-                        Dim CodeString As String = CType(GetCharVal(SaveViolateVal), String)
+                        Dim CodeString As String = GetCharVal(SaveViolateVal)
                         CodeString = CodeString.Substring(1)
                         If GetCharVal(ClientName) = "PAY2PARK" And CodeString = "50" Then p = p + PrintThisTrimmed("Today at Meter: $ 15.00")
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fee" Then
-                        p = p + PrintThisTrimmed(CType("Fee: $ " + GetCharVal(PrintFeeVal), String))
+                        p = p + PrintThisTrimmed("Fee: $ " + GetCharVal(PrintFeeVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine2" Then
                         If GetCharVal(PrintFeeVal) <> "" Then
                             AddFeeFine2()
                         End If
-                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(PrintFine2Val), String))
+                        p = p + PrintThisTrimmed("$ " + GetCharVal(PrintFine2Val))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Fine3" Then
                         If GetCharVal(PrintFeeVal) <> "" Then
                             AddFeeFine3()
                         End If
-                        p = p + PrintThisTrimmed(CType("$ " + GetCharVal(PrintFine3Val), String))
+                        p = p + PrintThisTrimmed("$ " + GetCharVal(PrintFine3Val))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Plate" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintPlateVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintPlateVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "State" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintStateVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintStateVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "PlateMonth" Then
                         'does plate have decaling info.?
                         If GetCharVal(DefaultState) <> "PR" Then
-                            p = p + PrintThisTrimmed(CType(GetCharVal(PrintMonthVal) + "/", String))
+                            p = p + PrintThisTrimmed(GetCharVal(PrintMonthVal) + "/")
                         End If
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "PlateYear" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintYearVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintYearVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Beat" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintBeatVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintBeatVal))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Color" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintColorVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintColorVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Make" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintMakeVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintMakeVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Body" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintBodyVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintBodyVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Number" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintNumberVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintNumberVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Permit" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintPermitVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintPermitVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Street" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintStreetVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintStreetVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "CrossStreet" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintCrossStreetVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintCrossStreetVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Direction" Then
                         If GetCharVal(ClientName) = "RICHMOND" And GetCharVal(PrintDirectionVal) = "" Then
-                            PrintThisTrimmed(CType("BLOCK OF ", String))
+                            PrintThisTrimmed("BLOCK OF ")
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintDirectionVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintDirectionVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Type" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintTypeVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintTypeVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ExtdType" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintExtdTypeVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintExtdTypeVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "LicColor" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintLicColorVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintLicColorVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "UnitNumber" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintUnitNumber), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintUnitNumber))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Dept" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveDeptVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveDeptVal))
                     End If
                     If GetCharVal(PrintNYVinVal) <> "" Then
                         If CurLine.Substring(1, CurLine.Length - 1).Trim = "NYVin" Then
-                            PrintThisTrimmed(CType("VIN: ", String))
-                            p = p + PrintThisTrimmed(CType(GetCharVal(PrintNYVinVal), String))
+                            PrintThisTrimmed("VIN: ")
+                            p = p + PrintThisTrimmed(GetCharVal(PrintNYVinVal))
                         End If
                     End If
 
@@ -293,73 +293,73 @@ Module ReadLayout
 
                             If GetCharVal(MeterNumberMessage) = "" Then
                                 If GetCharVal(LanguageType) = "SPANISH" Then ' for translation to spanish
-                                    PrintThisTrimmed(CType("Numero del parquimetro: ", String))
+                                    PrintThisTrimmed("Numero del parquimetro: ")
                                 Else
-                                    PrintThisTrimmed(CType("Meter Number: ", String))
+                                    PrintThisTrimmed("Meter Number: ")
                                 End If
                             Else
-                                PrintThisTrimmed(CType(GetCharVal(MeterNumberMessage), String))
+                                PrintThisTrimmed(GetCharVal(MeterNumberMessage))
                             End If
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintMeterVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintMeterVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Chalk" Then
                         If GetCharVal(PrintChalkVal) <> "" Then
                             If GetCharVal(ClientName) = "MEDFORD" Then
-                                PrintThisTrimmed(CType("FIRST CLOCK TIME: ", String))
+                                PrintThisTrimmed("FIRST CLOCK TIME: ")
                             Else
-                                PrintThisTrimmed(CType("Stamp/Chalk Time: ", String))
+                                PrintThisTrimmed("Stamp/Chalk Time: ")
                             End If
                         End If
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintChalkVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintChalkVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "LastFour" Then
-                        PrintThisTrimmed(CType("Last Four of VIN: ", String))
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintLastFourVal), String))
+                        PrintThisTrimmed("Last Four of VIN: ")
+                        p = p + PrintThisTrimmed(GetCharVal(PrintLastFourVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "ViolCode" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveViolateVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveViolateVal))
                     End If
 
                     'start PERSONAL INFORMATION AREA
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "DriversLic" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveDriversLicVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveDriversLicVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "FirstName" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveFirstNameVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveFirstNameVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "LastName" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveLastNameVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveLastNameVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Address1" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddress1Val), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveAddress1Val))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Address2" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddress2Val), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveAddress2Val))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrCity" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddrCityVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveAddrCityVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrState" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddrStateVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveAddrStateVal))
                     End If
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "AddrZip" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(SaveAddrZipVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(SaveAddrZipVal))
                     End If
 
                     'print Court No if fine is not 0.00
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "Court" AndAlso GetCharVal(PrintFine1Val) <> "0.00" Then
-                        p = p + PrintThisTrimmed(CType(GetCharVal(PrintCourtVal), String))
+                        p = p + PrintThisTrimmed(GetCharVal(PrintCourtVal))
                     End If
 
                     If CurLine.Substring(1, CurLine.Length - 1).Trim = "HCode39BarCode" Then
 
                         If GetCharVal(ClientName) = "LACROSSE" Then
                             'prepend 512 to bar code string
-                            HorizontalCode39(CType("512" & GetCharVal(PrintCitationVal), String))
+                            HorizontalCode39("512" & GetCharVal(PrintCitationVal))
                         Else
-                            HorizontalCode39(CType(GetCharVal(PrintCitationVal), String))
+                            HorizontalCode39(GetCharVal(PrintCitationVal))
                         End If
 
                     End If
@@ -369,7 +369,7 @@ Module ReadLayout
                         If GetCharVal(MenuProgramVal) = "REPRINT" Then
                             PrintSignature("\dordalia\IOUReprint.jpg")
                         Else
-                            PrintSignature(CType("\dordalia\Pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg", String))
+                            PrintSignature("\dordalia\Pictures\" + GetCharVal(PrintCitationVal) + "-1.jpg")
                         End If
                     End If
 
@@ -377,12 +377,12 @@ Module ReadLayout
 
                         If GetCharVal(ClientName) = "TAMPA" Then
                             If GetCharVal(SavePlateVal) = "NOPLATE" Then
-                                HorizontalCode39(CType("NOTAG", String))
+                                HorizontalCode39("NOTAG")
                             Else
-                                HorizontalCode39(CType(GetCharVal(SavePlateVal), String))
+                                HorizontalCode39(GetCharVal(SavePlateVal))
                             End If
                         Else
-                            HorizontalCode39(CType(GetCharVal(SavePlateVal), String))
+                            HorizontalCode39(GetCharVal(SavePlateVal))
                         End If
                     End If
                 End If 'end curline substring = "*" query
@@ -400,7 +400,7 @@ Module ReadLayout
 
                 'An insert spaces command
 
-                If CurLine.Substring(0, 1) = CType("$", String) Then
+                If CurLine.Substring(0, 1) = "$" Then
                     Dim x As String = ""
 
                     x = x.PadRight(CInt(Val(CurLine.Substring(1, CurLine.Length - 1).Trim)), CType(" ", Char))
@@ -411,21 +411,21 @@ Module ReadLayout
 
                 'Print text in the line - do not add a carriage return
 
-                If CurLine.Substring(0, 1) = CType(">", String) Then
+                If CurLine.Substring(0, 1) = ">" Then
                     If GetCharVal(ClientName) = "SBPD" Then
                         If GetCharVal(FootBallFlagVal) = "1" Then
                             PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
                         ElseIf CurLine.Substring(1, CurLine.Length - 1).Trim = "REG EXPIRES" Then
                             PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
                         Else
-                            PrintThisTrimmed(CType(" ", String))
+                            PrintThisTrimmed(" ")
                         End If
                     Else
                         If GetCharVal(ClientName) = "ORLANDO" Then
                             If GetCharVal(PrintFine1Val) = "0.00" And (CurLine.Substring(1, CurLine.Length - 1).Trim = "$7.00 of each Fine supports" Or _
                                 CurLine.Substring(1, CurLine.Length - 1).Trim = "School Crossing Guards") Then
                                 'To remove first line of class 2 Schedule
-                                PrintThisTrimmed(CType(" ", String))
+                                PrintThisTrimmed(" ")
                             Else
                                 PrintThisTrimmed(CurLine.Substring(1, CurLine.Length - 1).Trim)
                             End If
@@ -437,7 +437,7 @@ Module ReadLayout
 
                 'Pad with spaces up to the given column
 
-                If CurLine.Substring(0, 1) = CType("~", String) Then
+                If CurLine.Substring(0, 1) = "~" Then
                     Dim TxtLen As Integer
                     Dim x As String = ""
                     TxtLen = 0
@@ -514,9 +514,9 @@ Module ReadLayout
 
         If IO.File.Exists("\dordalia\" + ViolationFile) Then
 
-            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType("A", String) + CType(Chr(0), String))
-            SetSerial.SetTheSerialBuffer(CType(Chr(27), String) + CType(" ", String) + CType(Chr(4), String))
-            SetSerial.SetTheSerialBuffer(CType(Chr(18), String) + CType("p", String) + CType(Chr(0), String))
+            SetSerial.SetTheSerialBuffer(Chr(27) + "A" + Chr(0))
+            SetSerial.SetTheSerialBuffer(Chr(27) + " " + Chr(4))
+            SetSerial.SetTheSerialBuffer(Chr(18) + "p" + Chr(0))
 
             Do
 

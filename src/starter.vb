@@ -102,7 +102,7 @@ Module starter
     Public PasswordForm As FPassword
     Public PermitForm As FPermit
     Public PlateForm As FPlate
-    Public PlatehistoryForm As FPlateHistory
+    Public PlateHistoryForm As FPlateHistory
     Public PlateTypeForm As FPlateType
     Public PrintForm As FPrintForm
     Public PrintPicsForm As FPrintPics
