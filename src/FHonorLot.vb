@@ -4,7 +4,7 @@ Public Class FHonorLot
     Dim MaxSpaces As Double = 0
     Dim StartSpaceNumber As Double = 1
     Dim CurrentPass As Double = 0
-    Dim ShowOptions As Boolean = False
+    Dim ShowTicketPrompt As Boolean = False
 
 #Region " Windows Form Designer generated code "
 
@@ -78,7 +78,7 @@ Public Class FHonorLot
         ' the 3-character plate that SaveSpaceInformation writes at CurrentPass * 8 + 15. So only
         ' the status character of this pass's slot is replaced.
         MemoryLocation = (CurrentPass + 1) * 8 + 10
-        ' Uses space 15, the space last saved by SaveSpaceInformation, not CurrentSpace. Example:
+        ' Uses the space in slot 15, last saved by SaveSpaceInformation, not CurrentSpace. Example:
         ' start 1, last space 5, pass 2: 5 * 177 + 26 = 911.
         MemoryLocation = (GetLongVal(NoTicketReasonSpaceVal) - StartSpaceNumber + 1) * 177 + MemoryLocation
 
@@ -103,7 +103,7 @@ Public Class FHonorLot
 
         'reprompt for lot space and load the next blank
 
-        If ShowOptions = True Then
+        If ShowTicketPrompt = True Then
             TicketPromptForm = Nothing
             If TicketPromptForm Is Nothing Then
                 TicketPromptForm = New FTicketPrompt
@@ -185,10 +185,7 @@ Public Class FHonorLot
         ReadLine = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace + 1 - (StartSpaceNumber - 1))
         If ReadLine = "ERROR" Then Return False
 
-        Dim tempstring As String = ""
-
-        tempstring = Mid(ReadLine, 12, 4)  'lot official number
-        TextBox2.Text = Val(tempstring).ToString
+        TextBox2.Text = Val(Mid(ReadLine, 12, 4)).ToString  'lot official number
 
         ' The plate entered this pass, if any, fills the entry box.
         TextBox1.Text = Mid(ReadLine, CurrentPass * 8 + 16, 3) 'plate
@@ -344,9 +341,9 @@ Public Class FHonorLot
 
         ' Only "T" opens the ticket prompt after saving.
         If TicketType = "T" Then
-            ShowOptions = True
+            ShowTicketPrompt = True
         Else
-            ShowOptions = False
+            ShowTicketPrompt = False
         End If
 
 
@@ -357,31 +354,31 @@ Public Class FHonorLot
         Dim TicketTypeString As String = ""
 
         Dim DollarsFromFile As Double = 0
-        Dim OneDayNightlyRateAmount As Double = 0
-        Dim OneDayHonorRateAmount As Double = 0
-        Dim TwoHourNightlyRateAmount As Double = 0
-        Dim TwoHourHonorRateAmount As Double = 0
-        Dim LostNightlyRateAmount As Double = 0
-        Dim LostHonorRateAmount As Double = 0
-        Dim OnHourNightlyRateAmount As Double = 0
-        Dim OnHourHonorRateAmount As Double = 0
-        Dim ThirtyNightlyRateAmount As Double = 0
-        Dim ThirtyHonorRateAmount As Double = 0
-        Dim FifteenNightlyRateAmount As Double = 0
-        Dim FifteenHonorRateAmount As Double = 0
-        Dim TenNightlyRateAmount As Double = 0
-        Dim TenHonorRateAmount As Double = 0
-        Dim FiveNightlyRateAmount As Double = 0
-        Dim FiveHonorRateAmount As Double = 0
-        Dim FreeHonorRateAmount As Double = 0
-        Dim InsertString As String
+        Dim RateHalfAmount As Double = 0
+        Dim Rate40MinAmount As Double = 0
+        Dim RateHourAmount As Double = 0
+        Dim Rate80MinAmount As Double = 0
+        Dim Rate90MinAmount As Double = 0
+        Dim Rate100MinAmount As Double = 0
+        Dim Rate2HoursAmount As Double = 0
+        Dim Rate3HoursAmount As Double = 0
+        Dim Rate4HoursAmount As Double = 0
+        Dim Rate5HoursAmount As Double = 0
+        Dim Rate6HoursAmount As Double = 0
+        Dim Rate7HoursAmount As Double = 0
+        Dim Rate8HoursAmount As Double = 0
+        Dim Rate9HoursAmount As Double = 0
+        Dim RateDayAmount As Double = 0
+        Dim RateEBirdAmount As Double = 0
+        Dim Rate20MinAmount As Double = 0
+        Dim SpaceRecord As String
 
-        InsertString = ""
+        SpaceRecord = ""
 
-        InsertString = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace + 1 - (StartSpaceNumber - 1))
+        SpaceRecord = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace + 1 - (StartSpaceNumber - 1))
 
         ' Amount paid this pass, stored in cents: "0250" gives 2.50.
-        ThisPassAmount = Mid(InsertString, CurrentPass * 8 + 20, 4)
+        ThisPassAmount = Mid(SpaceRecord, CurrentPass * 8 + 20, 4)
         DollarsFromFile = Val(ThisPassAmount) / 100
 
         ' A blank plate gets "$" when money was paid for an empty space, else "E"; no rate is
@@ -394,57 +391,57 @@ Public Class FHonorLot
             End If
         End If
 
-        FreeHonorRateAmount = Val(GetCharVal(SaveHBox20MinAmtVal))
-        OneDayNightlyRateAmount = Val(GetCharVal(SaveHBoxHalfAmtVal))
-        OneDayHonorRateAmount = Val(GetCharVal(SaveHBox40MinAmtVal))
-        TwoHourNightlyRateAmount = Val(GetCharVal(SaveHBoxHourAmtVal))
-        TwoHourHonorRateAmount = Val(GetCharVal(SaveHBox80MinAmtVal))
-        LostNightlyRateAmount = Val(GetCharVal(SaveHBox90MinAmtVal))
-        LostHonorRateAmount = Val(GetCharVal(SaveHBox100MinAmtVal))
-        OnHourNightlyRateAmount = Val(GetCharVal(SaveHBox2HoursAmtVal))
-        OnHourHonorRateAmount = Val(GetCharVal(SaveHBox3HoursAmtVal))
-        ThirtyNightlyRateAmount = Val(GetCharVal(SaveHBox4HoursAmtVal))
-        ThirtyHonorRateAmount = Val(GetCharVal(SaveHBox5HoursAmtVal))
-        FifteenNightlyRateAmount = Val(GetCharVal(SaveHBox6HoursAmtVal))
-        FifteenHonorRateAmount = Val(GetCharVal(SaveHBox7HoursAmtVal))
-        TenNightlyRateAmount = Val(GetCharVal(SaveHBox8HoursAmtVal))
-        TenHonorRateAmount = Val(GetCharVal(SaveHBox9HoursAmtVal))
-        FiveNightlyRateAmount = Val(GetCharVal(SaveHBoxDayAmtVal))
-        FiveHonorRateAmount = Val(GetCharVal(SaveHBoxEBirdAmtVal))
+        Rate20MinAmount = Val(GetCharVal(SaveHBox20MinAmtVal))
+        RateHalfAmount = Val(GetCharVal(SaveHBoxHalfAmtVal))
+        Rate40MinAmount = Val(GetCharVal(SaveHBox40MinAmtVal))
+        RateHourAmount = Val(GetCharVal(SaveHBoxHourAmtVal))
+        Rate80MinAmount = Val(GetCharVal(SaveHBox80MinAmtVal))
+        Rate90MinAmount = Val(GetCharVal(SaveHBox90MinAmtVal))
+        Rate100MinAmount = Val(GetCharVal(SaveHBox100MinAmtVal))
+        Rate2HoursAmount = Val(GetCharVal(SaveHBox2HoursAmtVal))
+        Rate3HoursAmount = Val(GetCharVal(SaveHBox3HoursAmtVal))
+        Rate4HoursAmount = Val(GetCharVal(SaveHBox4HoursAmtVal))
+        Rate5HoursAmount = Val(GetCharVal(SaveHBox5HoursAmtVal))
+        Rate6HoursAmount = Val(GetCharVal(SaveHBox6HoursAmtVal))
+        Rate7HoursAmount = Val(GetCharVal(SaveHBox7HoursAmtVal))
+        Rate8HoursAmount = Val(GetCharVal(SaveHBox8HoursAmtVal))
+        Rate9HoursAmount = Val(GetCharVal(SaveHBox9HoursAmtVal))
+        RateDayAmount = Val(GetCharVal(SaveHBoxDayAmtVal))
+        RateEBirdAmount = Val(GetCharVal(SaveHBoxEBirdAmtVal))
 
         ' Order matters: the first rate that is above zero and not above the amount paid decides
         ' the code. A rate of zero is switched off, and if none match the car gets "T".
-        If DollarsFromFile >= FiveNightlyRateAmount And FiveNightlyRateAmount > 0 Then
+        If DollarsFromFile >= RateDayAmount And RateDayAmount > 0 Then
             TicketTypeString = "D"
-        ElseIf DollarsFromFile >= TenHonorRateAmount And TenHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate9HoursAmount And Rate9HoursAmount > 0 Then
             TicketTypeString = "9"
-        ElseIf DollarsFromFile >= TenNightlyRateAmount And TenNightlyRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate8HoursAmount And Rate8HoursAmount > 0 Then
             TicketTypeString = "8"
-        ElseIf DollarsFromFile >= FifteenHonorRateAmount And FifteenHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate7HoursAmount And Rate7HoursAmount > 0 Then
             TicketTypeString = "7"
-        ElseIf DollarsFromFile >= FifteenNightlyRateAmount And FifteenNightlyRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate6HoursAmount And Rate6HoursAmount > 0 Then
             TicketTypeString = "6"
-        ElseIf DollarsFromFile >= ThirtyHonorRateAmount And ThirtyHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate5HoursAmount And Rate5HoursAmount > 0 Then
             TicketTypeString = "5"
-        ElseIf DollarsFromFile >= ThirtyNightlyRateAmount And ThirtyNightlyRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate4HoursAmount And Rate4HoursAmount > 0 Then
             TicketTypeString = "4"
-        ElseIf DollarsFromFile >= OnHourHonorRateAmount And OnHourHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate3HoursAmount And Rate3HoursAmount > 0 Then
             TicketTypeString = "3"
-        ElseIf DollarsFromFile >= OnHourNightlyRateAmount And OnHourNightlyRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate2HoursAmount And Rate2HoursAmount > 0 Then
             TicketTypeString = "2"
-        ElseIf DollarsFromFile >= LostHonorRateAmount And LostHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate100MinAmount And Rate100MinAmount > 0 Then
             TicketTypeString = "Q"
-        ElseIf DollarsFromFile >= LostNightlyRateAmount And LostNightlyRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate90MinAmount And Rate90MinAmount > 0 Then
             TicketTypeString = "J"
-        ElseIf DollarsFromFile >= TwoHourHonorRateAmount And TwoHourHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate80MinAmount And Rate80MinAmount > 0 Then
             TicketTypeString = "K"
-        ElseIf DollarsFromFile >= TwoHourNightlyRateAmount And TwoHourNightlyRateAmount > 0 Then
+        ElseIf DollarsFromFile >= RateHourAmount And RateHourAmount > 0 Then
             TicketTypeString = "H"
-        ElseIf DollarsFromFile >= OneDayHonorRateAmount And OneDayHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate40MinAmount And Rate40MinAmount > 0 Then
             TicketTypeString = "V"
-        ElseIf DollarsFromFile >= OneDayNightlyRateAmount And OneDayNightlyRateAmount > 0 Then
+        ElseIf DollarsFromFile >= RateHalfAmount And RateHalfAmount > 0 Then
             TicketTypeString = "A"
-        ElseIf DollarsFromFile >= FreeHonorRateAmount And FreeHonorRateAmount > 0 Then
+        ElseIf DollarsFromFile >= Rate20MinAmount And Rate20MinAmount > 0 Then
             TicketTypeString = "W"
         Else
             TicketTypeString = "T"           'cannot leave the lot
@@ -452,10 +449,10 @@ Public Class FHonorLot
 
         'search for multiple passes
         If TicketTypeString = "T" And CurrentPass >= 1 Then
-            Dim Lot As Double
-            Dim LotData As String
+            Dim Pass As Double
+            Dim PassData As String
             Dim ThisSpaceCardData As String
-            Dim AmountPaidFromFile As String
+            Dim PassStartTime As String
             Dim LotCardData As String = ""
 
             LotCardData = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), 1)
@@ -463,55 +460,55 @@ Public Class FHonorLot
             ThisSpaceCardData = ""
             ThisSpaceCardData = GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), CurrentSpace - StartSpaceNumber + 1)
 
-            Lot = 0
-            LotData = ""
-            AmountPaidFromFile = ""
+            Pass = 0
+            PassData = ""
+            PassStartTime = ""
 
             ' Runs from the newest earlier pass back to pass 1. A match with status T, D, M, O or
-            ' 1 returns at once, so the newest such match wins. AmountPaidFromFile ends up holding
+            ' 1 returns at once, so the newest such match wins. PassStartTime ends up holding
             ' record 1's field for the oldest matching pass.
-            For Lot = CurrentPass To 1 Step -1
-                LotData = Mid(InsertString, (Lot - 1) * 8 + 16, 4)
-                If Mid(LotData, 1, 3) = Platenumber Then  'check last cars recorded parking in that space
+            For Pass = CurrentPass To 1 Step -1
+                PassData = Mid(SpaceRecord, (Pass - 1) * 8 + 16, 4)
+                If Mid(PassData, 1, 3) = Platenumber Then  'check last cars recorded parking in that space
 
-                    ThisPassAmount = Mid(InsertString, (Lot - 1) * 8 + 20, 4)
+                    ThisPassAmount = Mid(SpaceRecord, (Pass - 1) * 8 + 20, 4)
 
                     DollarsFromFile = DollarsFromFile + Val(ThisPassAmount) / 100
 
                     'if free ticket or parked in space for free then return "P" parking permit "s" stay overnight
 
-                    AmountPaidFromFile = Mid(LotCardData, (Lot - 1) * 8 + 16, 4)
+                    PassStartTime = Mid(LotCardData, (Pass - 1) * 8 + 16, 4)
 
-                    If Mid(LotData, 4, 1) = "T" Then
+                    If Mid(PassData, 4, 1) = "T" Then
                         Return "S"
-                    ElseIf Mid(LotData, 4, 1) = "D" Then
+                    ElseIf Mid(PassData, 4, 1) = "D" Then
                         Return "P"
-                    ElseIf Mid(LotData, 4, 1) = "M" Then
-                        Return Mid(LotData, 4, 1)
-                    ElseIf Mid(LotData, 4, 1) = "O" Then
-                        Return Mid(LotData, 4, 1)
-                    ElseIf Mid(LotData, 4, 1) = "1" Then
-                        Return Mid(LotData, 4, 1)
+                    ElseIf Mid(PassData, 4, 1) = "M" Then
+                        Return Mid(PassData, 4, 1)
+                    ElseIf Mid(PassData, 4, 1) = "O" Then
+                        Return Mid(PassData, 4, 1)
+                    ElseIf Mid(PassData, 4, 1) = "1" Then
+                        Return Mid(PassData, 4, 1)
                     End If
 
                 End If
 
-            Next Lot
+            Next Pass
 
             'ok he only went into one space with a paid ticket
-            If DollarsFromFile > 0 And AmountPaidFromFile.Trim <> "" Then
+            If DollarsFromFile > 0 And PassStartTime.Trim <> "" Then
                 'figure out how much left is on his ticket as of now
                 'find out how much in the space and let him in without drag up
                 Dim TimeElapsed As Double = 0
                 Dim LostAmountPaid As Double = 0
 
                 'get the time elapsed
-                TimeElapsed = GetTimeElapsed(AmountPaidFromFile)
+                TimeElapsed = GetTimeElapsed(PassStartTime)
                 ' Each block below runs only while the code is still "T", in the same rate order
                 ' as above. Example: 270 minutes elapsed, rate 4.00: 270 / 540 * 4.00 = 2.00; with
                 ' 3.00 paid the car gets "L".
-                If TenHonorRateAmount > 0 And DollarsFromFile >= TenHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 540 * TenHonorRateAmount
+                If Rate9HoursAmount > 0 And DollarsFromFile >= Rate9HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 540 * Rate9HoursAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -523,8 +520,8 @@ Public Class FHonorLot
                 End If
 
 
-                If TicketTypeString = "T" And TenNightlyRateAmount > 0 And DollarsFromFile >= TenNightlyRateAmount Then
-                    LostAmountPaid = TimeElapsed / 480 * TenNightlyRateAmount
+                If TicketTypeString = "T" And Rate8HoursAmount > 0 And DollarsFromFile >= Rate8HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 480 * Rate8HoursAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -532,8 +529,8 @@ Public Class FHonorLot
                     End If
 
                 End If
-                If TicketTypeString = "T" And FifteenHonorRateAmount > 0 And DollarsFromFile >= FifteenHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 420 * FifteenHonorRateAmount
+                If TicketTypeString = "T" And Rate7HoursAmount > 0 And DollarsFromFile >= Rate7HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 420 * Rate7HoursAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -541,27 +538,8 @@ Public Class FHonorLot
                     End If
 
                 End If
-                If TicketTypeString = "T" And FifteenNightlyRateAmount > 0 And DollarsFromFile >= FifteenNightlyRateAmount Then
-                    LostAmountPaid = TimeElapsed / 360 * FifteenNightlyRateAmount
-                    If LostAmountPaid > DollarsFromFile Then
-                        TicketTypeString = "T" 'cannot leave lot
-                    Else
-                        TicketTypeString = "L" 'dropped ticket
-                    End If
-
-                End If
-
-                If TicketTypeString = "T" And ThirtyHonorRateAmount > 0 And DollarsFromFile >= ThirtyHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 300 * ThirtyHonorRateAmount
-                    If LostAmountPaid > DollarsFromFile Then
-                        TicketTypeString = "T" 'cannot leave lot
-                    Else
-                        TicketTypeString = "L" 'dropped ticket
-                    End If
-
-                End If
-                If TicketTypeString = "T" And ThirtyNightlyRateAmount > 0 And DollarsFromFile >= ThirtyNightlyRateAmount Then
-                    LostAmountPaid = TimeElapsed / 240 * ThirtyNightlyRateAmount
+                If TicketTypeString = "T" And Rate6HoursAmount > 0 And DollarsFromFile >= Rate6HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 360 * Rate6HoursAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -570,8 +548,17 @@ Public Class FHonorLot
 
                 End If
 
-                If TicketTypeString = "T" And OnHourHonorRateAmount > 0 And DollarsFromFile >= OnHourHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 180 * OnHourHonorRateAmount
+                If TicketTypeString = "T" And Rate5HoursAmount > 0 And DollarsFromFile >= Rate5HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 300 * Rate5HoursAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And Rate4HoursAmount > 0 And DollarsFromFile >= Rate4HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 240 * Rate4HoursAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -580,17 +567,8 @@ Public Class FHonorLot
 
                 End If
 
-                If TicketTypeString = "T" And OnHourNightlyRateAmount > 0 And DollarsFromFile >= OnHourNightlyRateAmount Then
-                    LostAmountPaid = TimeElapsed / 120 * OnHourNightlyRateAmount
-                    If LostAmountPaid > DollarsFromFile Then
-                        TicketTypeString = "T" 'cannot leave lot
-                    Else
-                        TicketTypeString = "L" 'dropped ticket
-                    End If
-
-                End If
-                If TicketTypeString = "T" And LostHonorRateAmount > 0 And DollarsFromFile >= LostHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 100 * LostHonorRateAmount
+                If TicketTypeString = "T" And Rate3HoursAmount > 0 And DollarsFromFile >= Rate3HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 180 * Rate3HoursAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -599,8 +577,17 @@ Public Class FHonorLot
 
                 End If
 
-                If TicketTypeString = "T" And LostNightlyRateAmount > 0 And DollarsFromFile >= LostNightlyRateAmount Then
-                    LostAmountPaid = TimeElapsed / 90 * LostNightlyRateAmount
+                If TicketTypeString = "T" And Rate2HoursAmount > 0 And DollarsFromFile >= Rate2HoursAmount Then
+                    LostAmountPaid = TimeElapsed / 120 * Rate2HoursAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And Rate100MinAmount > 0 And DollarsFromFile >= Rate100MinAmount Then
+                    LostAmountPaid = TimeElapsed / 100 * Rate100MinAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -609,26 +596,8 @@ Public Class FHonorLot
 
                 End If
 
-                If TicketTypeString = "T" And TwoHourHonorRateAmount > 0 And DollarsFromFile >= TwoHourHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 80 * TwoHourHonorRateAmount
-                    If LostAmountPaid > DollarsFromFile Then
-                        TicketTypeString = "T" 'cannot leave lot
-                    Else
-                        TicketTypeString = "L" 'dropped ticket
-                    End If
-
-                End If
-                If TicketTypeString = "T" And TwoHourNightlyRateAmount > 0 And DollarsFromFile >= TwoHourNightlyRateAmount Then
-                    LostAmountPaid = TimeElapsed / 60 * TwoHourNightlyRateAmount
-                    If LostAmountPaid > DollarsFromFile Then
-                        TicketTypeString = "T" 'cannot leave lot
-                    Else
-                        TicketTypeString = "L" 'dropped ticket
-                    End If
-
-                End If
-                If TicketTypeString = "T" And OneDayHonorRateAmount > 0 And DollarsFromFile >= OneDayHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 40 * OneDayHonorRateAmount
+                If TicketTypeString = "T" And Rate90MinAmount > 0 And DollarsFromFile >= Rate90MinAmount Then
+                    LostAmountPaid = TimeElapsed / 90 * Rate90MinAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -637,8 +606,26 @@ Public Class FHonorLot
 
                 End If
 
-                If TicketTypeString = "T" And OneDayNightlyRateAmount > 0 And DollarsFromFile >= OneDayNightlyRateAmount Then
-                    LostAmountPaid = TimeElapsed / 30 * OneDayNightlyRateAmount
+                If TicketTypeString = "T" And Rate80MinAmount > 0 And DollarsFromFile >= Rate80MinAmount Then
+                    LostAmountPaid = TimeElapsed / 80 * Rate80MinAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And RateHourAmount > 0 And DollarsFromFile >= RateHourAmount Then
+                    LostAmountPaid = TimeElapsed / 60 * RateHourAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+                If TicketTypeString = "T" And Rate40MinAmount > 0 And DollarsFromFile >= Rate40MinAmount Then
+                    LostAmountPaid = TimeElapsed / 40 * Rate40MinAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -647,8 +634,18 @@ Public Class FHonorLot
 
                 End If
 
-                If TicketTypeString = "T" And FreeHonorRateAmount > 0 And DollarsFromFile >= FreeHonorRateAmount Then
-                    LostAmountPaid = TimeElapsed / 20 * FreeHonorRateAmount
+                If TicketTypeString = "T" And RateHalfAmount > 0 And DollarsFromFile >= RateHalfAmount Then
+                    LostAmountPaid = TimeElapsed / 30 * RateHalfAmount
+                    If LostAmountPaid > DollarsFromFile Then
+                        TicketTypeString = "T" 'cannot leave lot
+                    Else
+                        TicketTypeString = "L" 'dropped ticket
+                    End If
+
+                End If
+
+                If TicketTypeString = "T" And Rate20MinAmount > 0 And DollarsFromFile >= Rate20MinAmount Then
+                    LostAmountPaid = TimeElapsed / 20 * Rate20MinAmount
                     If LostAmountPaid > DollarsFromFile Then
                         TicketTypeString = "T" 'cannot leave lot
                     Else
@@ -662,17 +659,17 @@ Public Class FHonorLot
             ThisPassAmount = ""
 
             ' Remaining balance against the rate at 150, kept at 158. Example: 5.00 - 3.50 = 1.50.
-            ThisPassAmount = (FiveNightlyRateAmount - DollarsFromFile).ToString    'subtotal amount
+            ThisPassAmount = (RateDayAmount - DollarsFromFile).ToString    'subtotal amount
 
-            StoreCharVal(PrintFeeVal, (FiveNightlyRateAmount - DollarsFromFile).ToString)
+            StoreCharVal(PrintFeeVal, (RateDayAmount - DollarsFromFile).ToString)
         End If
 
         ' First pass has no history, so an unpaid car goes straight to the balance at 158.
         If TicketTypeString = "T" And CurrentPass = 0 Then
             ThisPassAmount = ""
-            ThisPassAmount = ((FiveNightlyRateAmount - DollarsFromFile) * 100).ToString    'subtotal amount
+            ThisPassAmount = ((RateDayAmount - DollarsFromFile) * 100).ToString    'subtotal amount
 
-            StoreCharVal(PrintFeeVal, (FiveNightlyRateAmount - DollarsFromFile).ToString)
+            StoreCharVal(PrintFeeVal, (RateDayAmount - DollarsFromFile).ToString)
         End If
 
 
@@ -682,16 +679,16 @@ Public Class FHonorLot
     End Function
 
     ''' <summary>
-    ''' StampTime is the earlier HHMM stamp and 157 the current HHMM, despite the Begin/End names.
+    ''' StampTime is the earlier HHMM stamp and 157 the current HHMM.
     ''' Result in minutes.
     ''' </summary>
     Private Function GetTimeElapsed(ByVal StampTime As String)
 
         Dim TimeNow As String = ""
-        Dim EndHour As Double = 0
-        Dim EndMinute As Double = 0
-        Dim BeginHour As Double = 0
-        Dim BeginMinute As Double = 0
+        Dim StampHour As Double = 0
+        Dim StampMinute As Double = 0
+        Dim NowHour As Double = 0
+        Dim NowMinute As Double = 0
         Dim Total As Double = 0
         Dim TotalString As String = ""
 
@@ -699,28 +696,28 @@ Public Class FHonorLot
 
         TimeNow = GetCharVal(CurrentPassTimeVal)   'get time HHMM
 
-        EndHour = Val(Mid(StampTime, 1, 2))
-        EndMinute = Val(Mid(StampTime, 3, 2))
+        StampHour = Val(Mid(StampTime, 1, 2))
+        StampMinute = Val(Mid(StampTime, 3, 2))
 
-        BeginHour = Val(Mid(TimeNow, 1, 2))
-        BeginMinute = Val(Mid(TimeNow, 3, 2))
+        NowHour = Val(Mid(TimeNow, 1, 2))
+        NowMinute = Val(Mid(TimeNow, 3, 2))
 
         'get time elapsed in minutes
 
         Total = 0
         ' A stamp later than now, as happens past midnight, gives 1 minute rather than a negative
         ' or wrapped value.
-        If EndHour > BeginHour Or (EndHour = BeginHour And EndMinute > BeginMinute) Then
+        If StampHour > NowHour Or (StampHour = NowHour And StampMinute > NowMinute) Then
             Return 1
         End If
         ' Example: stamp 0945, now 1120: minutes 20 < 45, so (11 - 9 - 1) * 60 + 20 + 60 - 45 =
         ' 95.
-        If BeginMinute >= EndMinute Then
-            Total = (BeginHour - EndHour) * 60
-            Total = Total + BeginMinute - EndMinute
+        If NowMinute >= StampMinute Then
+            Total = (NowHour - StampHour) * 60
+            Total = Total + NowMinute - StampMinute
         Else
-            Total = (BeginHour - EndHour - 1) * 60
-            Total = Total + BeginMinute + 60 - EndMinute
+            Total = (NowHour - StampHour - 1) * 60
+            Total = Total + NowMinute + 60 - StampMinute
         End If
 
         Return Total
@@ -741,7 +738,7 @@ Public Class FHonorLot
 
         GetLotPlateNumber()
 
-        If ShowOptions = True Then
+        If ShowTicketPrompt = True Then
             TicketPromptForm = Nothing
             If TicketPromptForm Is Nothing Then
                 TicketPromptForm = New FTicketPrompt

@@ -143,9 +143,7 @@ Public Class FRates
             r += WorkingStorage.GetCharVal(PrintTimeVal)
             r += "    "
             r += ps
-            Dim path As String = ""
-            path = "\dordalia\WHBox\"
-            IOHonorFile.SaveToFile(path + WorkingStorage.GetCharVal(SaveHBoxCodeVal) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".RTE", r)
+            IOHonorFile.SaveToFile("\dordalia\WHBox\" + WorkingStorage.GetCharVal(SaveHBoxCodeVal) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".RTE", r)
             ' The box is visible only when Load found a free slot. The price goes into the first
             ' empty slot from 316 to 319. When all four are filled, no quick-pick amount is kept.
             If CheckBox1.Visible And CheckBox1.Checked Then

@@ -2,21 +2,21 @@ Imports System.IO
 
 
 Module IOHonorFile
-    Public Function HowManyPasses(ByVal OptionalLine As String)
+    Public Function HowManyPasses(ByVal HonorFileName As String)
         Dim RecToFind As String
         Dim WhereAreWe As Integer = 0
-        Dim LVTServerDate As String = ""
-        Dim TheRightRecord As String
+        Dim TodayDate As String = ""
+        Dim FileDate As String
 
         RecToFind = ""
-        LVTServerDate = ""
-        TheRightRecord = ""
+        TodayDate = ""
+        FileDate = ""
 
-        If OptionalLine = "" Then
+        If HonorFileName = "" Then
             RecToFind = SearchData.GetRecordNumberNoLength(GetCharVal(HonorFileNameVal), 1)
         Else
-            RecToFind = SearchData.GetRecordNumberNoLength(OptionalLine, 1)
-            StoreCharVal(HonorFileNameVal, OptionalLine)
+            RecToFind = SearchData.GetRecordNumberNoLength(HonorFileName, 1)
+            StoreCharVal(HonorFileNameVal, HonorFileName)
         End If
 
         If RecToFind = "ERROR" Then
@@ -25,22 +25,22 @@ Module IOHonorFile
 
         If GetCharVal(HonorMultiDays) = "MULTI" Then
             GetDateTime()
-            LVTServerDate = GetCharVal(SaveDateVal)
-            TheRightRecord = Mid(RecToFind, 6, 6)
-            If LVTServerDate <> TheRightRecord Then
-                Dim HowManytoDelete As String = ""
-                HowManytoDelete = GetCharVal(SaveTimeVal)
-                If Val(HowManytoDelete) > 600 Then
+            TodayDate = GetCharVal(SaveDateVal)
+            FileDate = Mid(RecToFind, 6, 6)
+            If TodayDate <> FileDate Then
+                Dim TimeNow As String = ""
+                TimeNow = GetCharVal(SaveTimeVal)
+                If Val(TimeNow) > 600 Then
                     Return 20
                 End If
             End If
         Else
             GetDateTime()
-            LVTServerDate = GetCharVal(SaveDateVal)
+            TodayDate = GetCharVal(SaveDateVal)
 
-            TheRightRecord = Mid(RecToFind, 6, 6)
+            FileDate = Mid(RecToFind, 6, 6)
 
-            If LVTServerDate <> TheRightRecord Then
+            If TodayDate <> FileDate Then
                 Return 20
             End If
         End If
@@ -114,9 +114,9 @@ Module IOHonorFile
     End Function
 
 
-    Public Function ExpandHonorList(ByVal WhatToWrite As String)
-        Dim StartPass As Integer = 0
-        Dim HowManyPass As Integer = 0
+    Public Function ExpandHonorList(ByVal LotCode As String)
+        Dim NumberOfSpaces As Integer = 0
+        Dim FirstSpaceNumber As Integer = 0
         Dim FillerPrint As String = ""
 
         Dim TicketDateTime As String = ""
@@ -124,34 +124,34 @@ Module IOHonorFile
 
         Dim Looper As Integer
         Dim FirstTime As Integer
-        Dim FileHonorList As String
+        Dim HonorFileName As String
 
-        FileHonorList = ""
+        HonorFileName = ""
         Looper = 0
         FirstTime = 0
 
-        FileHonorList = GetCharVal(HonorFileNameVal)
+        HonorFileName = GetCharVal(HonorFileNameVal)
 
-        StartPass = Val(GetCharVal(SaveHBoxSpacesVal))
-        StoreLongVal(NumberOfSpacesVal, StartPass) ' Original Honor List Entry
-        HowManyPass = Val(GetCharVal(SaveHBoxEBirdTimeVal))
-        If HowManyPass < 1 Then
-            HowManyPass = 1
+        NumberOfSpaces = Val(GetCharVal(SaveHBoxSpacesVal))
+        StoreLongVal(NumberOfSpacesVal, NumberOfSpaces) ' Original Honor List Entry
+        FirstSpaceNumber = Val(GetCharVal(SaveHBoxEBirdTimeVal))
+        If FirstSpaceNumber < 1 Then
+            FirstSpaceNumber = 1
         End If
-        StoreLongVal(NumStartSpaceVal, HowManyPass) ' The Increment
+        StoreLongVal(NumStartSpaceVal, FirstSpaceNumber) ' The first space number
 
         ' Get Date
-        Dim Loop1 As Integer = 0
+        Dim SpaceNumber As Integer = 0
 
-        If File.Exists(FileHonorList) Then
+        If File.Exists(HonorFileName) Then
             Return 0
         End If
 
         GetDateTime()
 
-        For Loop1 = HowManyPass To (StartPass + HowManyPass) - 1
+        For SpaceNumber = FirstSpaceNumber To (NumberOfSpaces + FirstSpaceNumber) - 1
             If FirstTime = 0 Then
-                TempWrite = WhatToWrite.PadRight(5)
+                TempWrite = LotCode.PadRight(5)
                 TempWrite = TempWrite + GetCharVal(SaveDateVal)
                 TempWrite = TempWrite + "0000" & _
                        "    0000    0000    0000    0000    0000" & _
@@ -159,29 +159,29 @@ Module IOHonorFile
                        "    0000    0000    0000    0000    0000" & _
                        "    0000    0000    0000    0000    0000"
                 FirstTime = 1
-                SaveToFile(FileHonorList, TempWrite)
+                SaveToFile(HonorFileName, TempWrite)
             End If
 
-            TempWrite = WhatToWrite.PadRight(5)
+            TempWrite = LotCode.PadRight(5)
             TempWrite = TempWrite + GetCharVal(SaveDateVal)
-            TempWrite = TempWrite + Loop1.ToString.PadLeft(4, CType("0", Char))
+            TempWrite = TempWrite + SpaceNumber.ToString.PadLeft(4, CType("0", Char))
             TempWrite = TempWrite + "    0000    0000    0000    0000    0000" & _
                    "    0000    0000    0000    0000    0000" & _
                    "    0000    0000    0000    0000    0000" & _
                    "    0000    0000    0000    0000    0000"
 
-            SaveToFile(FileHonorList, TempWrite)
-        Next Loop1
+            SaveToFile(HonorFileName, TempWrite)
+        Next SpaceNumber
         Return 0
     End Function
 
     Public Function SaveToFile(ByVal FileName As String, ByVal WriteThis As String)
-        Dim TempFileName As String = ""
+        Dim HonorFolder As String = ""
         Dim WriteDone As Boolean = False
 
-        TempFileName = "\dordalia\WHBox\"
+        HonorFolder = "\dordalia\WHBox\"
 
-        If Directory.Exists(TempFileName) Then
+        If Directory.Exists(HonorFolder) Then
             If File.Exists(FileName) Then
                 Dim objWriteFile3 As StreamWriter = File.AppendText(FileName)
 

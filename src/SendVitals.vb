@@ -19,10 +19,10 @@ Module SendVitals
         If GetCharVal(ClientName) = "ALLEVIK" Then Exit Sub
 
         Dim VitalsString As String
-        Dim DordaliaFile As String
+        Dim VitalsFile As String
         Dim SingleFileTrans As String
         Dim FilesLoaded As Boolean
-        Dim T1 As Long
+        Dim FileSize As Long
 
 
         GetDateTime()
@@ -73,35 +73,35 @@ Module SendVitals
 
         VitalsString = VitalsString & "|"
 
-        DordaliaFile = ""
+        VitalsFile = ""
 
-        DordaliaFile = "\dordalia\VITALS" + GetCharVal(PrintUnitNumber) + ".R"
+        VitalsFile = "\dordalia\VITALS" + GetCharVal(PrintUnitNumber) + ".R"
 
         SingleFileTrans = ""
         SingleFileTrans = "\dordalia\DORDALIA.J"
 
-        If File.Exists(DordaliaFile) Then
-            File.Delete(DordaliaFile)
+        If File.Exists(VitalsFile) Then
+            File.Delete(VitalsFile)
         End If
 
-        Using sw As StreamWriter = New StreamWriter(DordaliaFile)
+        Using sw As StreamWriter = New StreamWriter(VitalsFile)
             sw.WriteLine(VitalsString)
             sw.Flush()
             sw.Close()
         End Using
 
 
-        T1 = 0
+        FileSize = 0
         FilesLoaded = False
 
         'see if we can get to VITALS.ASP file on Primary Server
 
-        T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/vitals.asp")
+        FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/vitals.asp")
 
         'File found
-        If T1 = 8 Then
+        If FileSize = 8 Then
             'Transfer Vitals file
-            FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/VITALS" + GetCharVal(PrintUnitNumber) + ".R")
+            FilesLoaded = UploadFile(VitalsFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/VITALS" + GetCharVal(PrintUnitNumber) + ".R")
 
             'Transfer Single File Transaction (multipart)
             FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/DORDALIA" + GetCharVal(PrintUnitNumber) + ".R")
@@ -109,12 +109,12 @@ Module SendVitals
         Else
 
             'Not Found, try Secondary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/vitals.asp")
+            FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/vitals.asp")
 
             'Found it
-            If T1 = 8 Then
+            If FileSize = 8 Then
                 'Transfer Vitals File
-                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/VITALS" + GetCharVal(PrintUnitNumber) + ".R")
+                FilesLoaded = UploadFile(VitalsFile, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/VITALS" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'Transfer Single File Transaction (multipart)
                 FilesLoaded = UploadFile(SingleFileTrans, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/DORDALIA" + GetCharVal(PrintUnitNumber) + ".R")
@@ -128,12 +128,12 @@ Module SendVitals
         If WhereAt <> "Attempting Refresh" And GetCharVal(HBoxFlowVal) <> "YES" Then
 
             'see if we can get to Refresh file on Primary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
+            FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
             'File Found
             'If refresh file found, transfer vitals file to primary server signalling the refesh PC
-            If T1 = 6 Then
-                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
+            If FileSize = 6 Then
+                FilesLoaded = UploadFile(VitalsFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
                 If FilesLoaded Then
                     RefreshForm = Nothing
@@ -145,13 +145,13 @@ Module SendVitals
             Else
 
                 'Not Found, try secondary server
-                T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
+                FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'Refresh file found
                 'If refresh file found, transfer vitals file to secondary server
                 'Secondary will figure out if its the primary or secondary Refresh computer
-                If T1 = 6 Then
-                    FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
+                If FileSize = 6 Then
+                    FilesLoaded = UploadFile(VitalsFile, "http://" + GetCharVal(SendVitalsIP2) + "/VITALS/UPDATE" + GetCharVal(PrintUnitNumber) + ".R")
 
                     If FilesLoaded Then
                         RefreshForm = Nothing
@@ -170,22 +170,22 @@ Module SendVitals
         If WhereAt <> "Attempting Refresh" And GetCharVal(HBoxFlowVal) <> "YES" Then
 
             'see if we can get to reboot file on Primary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
+            FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
 
             'File found
             'If boot file found, transfer vitals file to primary server signalling to reboot
-            If T1 = 6 Then
-                FilesLoaded = UploadFile(DordaliaFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
+            If FileSize = 6 Then
+                FilesLoaded = UploadFile(VitalsFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 SoftReset()
             Else
 
                 'Not Found, try secondary server
-                T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
+                FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP2) + "/Vitals/REBOOT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'Found it
                 'If boot file found, reboot
-                If T1 = 6 Then
+                If FileSize = 6 Then
                     SoftReset()
                 End If
 
@@ -200,14 +200,14 @@ Module SendVitals
         If WhereAt <> "Attempting Refresh" And GetCharVal(HBoxFlowVal) <> "YES" Then
 
             'see if we can get to Refresh file on Primary Server
-            T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
+            FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
             'File Found
             'If refresh file found, transfer vitals file to primary server signalling the refesh PC
-            If T1 > 20 Then
+            If FileSize > 20 Then
 
-                Dim END1 As Integer
-                Dim S1, S2 As String
+                Dim FirstLineLength As Integer
+                Dim CallBackFile, FirstLine As String
 
                 'transfer to memory
                 If File.Exists("\dordalia\DORDALIA.TMP") Then
@@ -218,46 +218,46 @@ Module SendVitals
                 DownloadFile("\dordalia\DORDALIA.TMP", "http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'flag to note that this is the last file on vitals
-                END1 = 0
+                FirstLineLength = 0
 
                 If File.Exists("\dordalia\DORDALIA.TMP") Then
-                    S2 = ""
+                    FirstLine = ""
                     Dim objReader As StreamReader
 
                     objReader = New StreamReader("\dordalia\DORDALIA.TMP")
 
-                    S2 = objReader.ReadLine()
+                    FirstLine = objReader.ReadLine()
 
-                    END1 = S2.Length
+                    FirstLineLength = FirstLine.Length
                     objReader.Close()
                 End If
 
                 'set up file to transmit call back file to UIC
-                S1 = ""
-                S1 = "CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R"
+                CallBackFile = ""
+                CallBackFile = "CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R"
 
                 'write out to dordalia directory
-                Using sw As StreamWriter = New StreamWriter("\dordalia\" & S1)
+                Using sw As StreamWriter = New StreamWriter("\dordalia\" & CallBackFile)
                     sw.WriteLine(GetCharVal(PrintUnitNumber))
                     sw.Flush()
                     sw.Close()
                 End Using
 
                 'transfer file, call back file
-                FilesLoaded = UploadFile("\dordalia\" & S1, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
+                FilesLoaded = UploadFile("\dordalia\" & CallBackFile, "http://" + GetCharVal(SendVitalsIP1) + "/VITALS/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
                 'delete call back file
-                If File.Exists("\dordalia\" & S1) Then
-                    File.Delete("\dordalia\" & S1)
+                If File.Exists("\dordalia\" & CallBackFile) Then
+                    File.Delete("\dordalia\" & CallBackFile)
                 End If
 
-                T1 = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
+                FileSize = HTTPGetFileSize("http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
-                'if end of file flag END1 is set to greater than 200 characters
+                'if the first line length FirstLineLength is greater than 200 characters
                 'and we cannot find file on server (has been deleted) MUST BE LAST FILE ON VITALS
                 'copy to DORDALIA.J file and delete exisitng DORDALIA.J file
 
-                If END1 > 200 And T1 <= 6 Then
+                If FirstLineLength > 200 And FileSize <= 6 Then
                     If File.Exists("\dordalia\DORDALIA.OLD") Then
                         File.Delete("\dordalia\DORDALIA.OLD")
                     End If
