@@ -61,7 +61,7 @@ Public Class FGetBoot
         Dim blnReturn As Boolean = False
         Dim strWork As String
         Dim lngFileSize As Long = 0
-        Dim strRsqHeader As String
+        Dim strCurrentChalkFile As String
         Dim strFileFound As String
         Dim strFileName As String
         strWork = ""
@@ -142,13 +142,13 @@ Public Class FGetBoot
 
             ' The chalk file named after values 282 and 218 alone is skipped and kept. Every other
             ' CHAL* file is sent under its own name.
-            strRsqHeader = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
+            strCurrentChalkFile = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
             For Each fname As String In System.IO.Directory.GetFiles("\dordalia", "CHAL*")
                 strFileFound = System.IO.Path.GetFileName(fname)
 
                 strFileName = "\dordalia\" & strFileFound
-                If (strFileFound <> strRsqHeader) Then
+                If (strFileFound <> strCurrentChalkFile) Then
                     blnReturn = HTTPFileTransfer.UploadFileBinary(strFileName, "http://" & starter.CurrentIpAddress.Trim & "/DemoTickets/" & strFileFound)
                     If (blnReturn = True) Then
                         System.IO.File.Delete("\dordalia\" & strFileFound)

@@ -14,9 +14,8 @@ Public Class FIOUPrint
         ' with the same name is deleted first, so it keeps only this one line.
         If Len(GetCharVal(IOUReadStringVal)) > 10 Then
             Dim HistFileName As String = ("\dordalia\DL-" + GetCharVal(PrintCitationVal) + "-" + Trim(GetCharVal(PrintPlateVal)) + "-" + Trim(GetCharVal(SaveStateVal)) + ".r")
-            Dim FilePath As String = HistFileName.ToString
-            If System.IO.File.Exists(FilePath) = True Then
-                System.IO.File.Delete(FilePath)
+            If System.IO.File.Exists(HistFileName) = True Then
+                System.IO.File.Delete(HistFileName)
             End If
             Using objWriter As New System.IO.StreamWriter(HistFileName)
                 objWriter.WriteLine(GetCharVal(IOUReadStringVal))

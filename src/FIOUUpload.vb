@@ -11,11 +11,11 @@ Public Class FIOUUpload
     ''' after its own upload reports success, so failed files stay for the next run.
     ''' </summary>
     Private Sub UploadIOUFiles()
-        Dim ReportFielName As String
+        Dim ReportFileName As String
         Dim Syncd As Boolean = False
         Dim FileSize As Long = 0
 
-        ReportFielName = ""
+        ReportFileName = ""
         Button1.Visible = False
 
         Label3.Text = "Connecting..."
@@ -40,13 +40,13 @@ Public Class FIOUUpload
             GetDateTime()
             ' With slot values "a", "b" and "c" this gives "a_b_c", and the ticket goes to
             ' "/DemoTickets/TICKA_B_C.R" after upper-casing.
-            ReportFielName = GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + "_" + GetCharVal(CheckTimeVal)
+            ReportFileName = GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + "_" + GetCharVal(CheckTimeVal)
             Label3.Text = "Uploading Ticket"
             Me.Refresh()
             Dim UploadSourceFile As String = "\dordalia\ticket.r"
-            Dim UploadDestUrl As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/TICK" & ReportFielName.ToUpper & ".R"
+            Dim UploadDestUrl As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/TICK" & ReportFileName.ToUpper & ".R"
             Dim MyFile As String
-            Dim MyFilePat As String
+            Dim MyFileName As String
             Dim FileName As String
             Syncd = HTTPFileTransfer.UploadFile(UploadSourceFile, UploadDestUrl)
             ' dordalia.j is sent only after the ticket upload succeeds, and it is not deleted
@@ -54,12 +54,12 @@ Public Class FIOUUpload
             If Syncd = True Then
                 File.Delete("\dordalia\ticket.r")
                 Dim UploadSourceFilej As String = "\dordalia\dordalia.j"
-                Dim UploadDestUrlj As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/CLAN" & ReportFielName.ToUpper & ".R"
+                Dim UploadDestUrlj As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/CLAN" & ReportFileName.ToUpper & ".R"
                 Syncd = HTTPFileTransfer.UploadFile(UploadSourceFilej, UploadDestUrlj)
             End If
 
             Dim UploadSourceFilea As String = "\dordalia\addi.r"
-            Dim UploadDestUrlaa As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/ADDI" & ReportFielName.ToUpper & ".R"
+            Dim UploadDestUrlaa As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/ADDI" & ReportFileName.ToUpper & ".R"
             ' Each later file is tried whatever the earlier results were, because Syncd is
             ' overwritten on every upload.
             Syncd = HTTPFileTransfer.UploadFile(UploadSourceFilea, UploadDestUrlaa)
@@ -68,28 +68,28 @@ Public Class FIOUUpload
             End If
 
             Dim UploadSourceFileb As String = "\dordalia\void.r"
-            Dim UploadDestUrlbb As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/VOID" & ReportFielName.ToUpper & ".R"
+            Dim UploadDestUrlbb As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/VOID" & ReportFileName.ToUpper & ".R"
             Syncd = HTTPFileTransfer.UploadFile(UploadSourceFileb, UploadDestUrlbb)
             If Syncd = True Then
                 File.Delete("\dordalia\void.r")
             End If
 
             Dim UploadSourceFilec As String = "\dordalia\hitt.r"
-            Dim UploadDestUrlcc As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/HITT" & ReportFielName.ToUpper & ".R"
+            Dim UploadDestUrlcc As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/HITT" & ReportFileName.ToUpper & ".R"
             Syncd = HTTPFileTransfer.UploadFile(UploadSourceFilec, UploadDestUrlcc)
             If Syncd = True Then
                 File.Delete("\dordalia\hitt.r")
             End If
 
             Dim UploadSourceFiled As String = "\dordalia\chec.r"
-            Dim UploadDestUrldd As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/CHEC" & ReportFielName.ToUpper & ".R"
+            Dim UploadDestUrldd As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/CHEC" & ReportFileName.ToUpper & ".R"
             Syncd = HTTPFileTransfer.UploadFile(UploadSourceFiled, UploadDestUrldd)
             If Syncd = True Then
                 File.Delete("\dordalia\chec.r")
             End If
 
             Dim UploadSourceFilee As String = "\dordalia\pict.r"
-            Dim UploadDestUrlee As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/PICT" & ReportFielName.ToUpper & ".R"
+            Dim UploadDestUrlee As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/PICT" & ReportFileName.ToUpper & ".R"
             Syncd = HTTPFileTransfer.UploadFile(UploadSourceFilee, UploadDestUrlee)
             If Syncd = True Then
                 File.Delete("\dordalia\pict.r")
@@ -101,10 +101,10 @@ Public Class FIOUUpload
                 ' Only .jpg files are sent, in binary. The remote name keeps the local file name.
                 Dim aryFiles As String() = Directory.GetFiles("\dordalia\pictures", "*.jpg")
                 For Each MyFile In aryFiles
-                    MyFilePat = System.IO.Path.GetFileName(MyFile)
-                    Syncd = HTTPFileTransfer.UploadFileBinary("\dordalia\pictures\" + MyFilePat, "http://" & CurrentIpAddress.Trim & "/DemoTickets/pictures/" + MyFilePat)
+                    MyFileName = System.IO.Path.GetFileName(MyFile)
+                    Syncd = HTTPFileTransfer.UploadFileBinary("\dordalia\pictures\" + MyFileName, "http://" & CurrentIpAddress.Trim & "/DemoTickets/pictures/" + MyFileName)
                     If Syncd = True Then
-                        File.Delete("\dordalia\pictures\" + MyFilePat)
+                        File.Delete("\dordalia\pictures\" + MyFileName)
                     End If
                 Next
             End If
@@ -116,10 +116,10 @@ Public Class FIOUUpload
                 ' This pattern matches the DL-...r reading files that the print form writes.
                 Dim MdirectoryFiles As String() = Directory.GetFiles("\dordalia\", "dl*.r")
                 For Each MyFile In MdirectoryFiles
-                    MyFilePat = System.IO.Path.GetFileName(MyFile)
-                    Syncd = HTTPFileTransfer.UploadFile("\dordalia\" + MyFilePat, "http://" & CurrentIpAddress.Trim & "/DemoTickets/" + MyFilePat)
+                    MyFileName = System.IO.Path.GetFileName(MyFile)
+                    Syncd = HTTPFileTransfer.UploadFile("\dordalia\" + MyFileName, "http://" & CurrentIpAddress.Trim & "/DemoTickets/" + MyFileName)
                     If Syncd = True Then
-                        File.Delete("\dordalia\" + MyFilePat)
+                        File.Delete("\dordalia\" + MyFileName)
                     End If
                 Next
             End If
@@ -129,13 +129,13 @@ Public Class FIOUUpload
             FileName = "CHAL" + GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + ".R"
             Dim arrayFiles As String() = Directory.GetFiles("\dordalia", "CHAL*")
             For Each MyFile In arrayFiles
-                MyFilePat = System.IO.Path.GetFileName(MyFile)
-                If MyFilePat <> FileName Then
-                    Dim UploadSourceFilef As String = "\dordalia\" & MyFilePat
-                    Dim UploadDestUrlff As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/" & MyFilePat
+                MyFileName = System.IO.Path.GetFileName(MyFile)
+                If MyFileName <> FileName Then
+                    Dim UploadSourceFilef As String = "\dordalia\" & MyFileName
+                    Dim UploadDestUrlff As String = "http://" & CurrentIpAddress.Trim & "/DemoTickets/" & MyFileName
                     Syncd = HTTPFileTransfer.UploadFileBinary(UploadSourceFilef, UploadDestUrlff)
                     If Syncd = True Then
-                        File.Delete("\dordalia\" & MyFilePat)
+                        File.Delete("\dordalia\" & MyFileName)
                     End If
                 End If
 

@@ -55,20 +55,20 @@ Public Class FMessages
 
 
     Sub ReadAllFile()
-        Dim myreadvar As String
+        Dim LineRead As String
         Me.TextBox1.Text = ""
         ' If the file is missing, the box is left empty.
-        Dim fileexist As String = ("\DORDALIA\ALL.A")
-        If System.IO.File.Exists(fileexist) = True Then
-            Using SR As New System.IO.StreamReader(fileexist)
+        Dim AllFile As String = ("\DORDALIA\ALL.A")
+        If System.IO.File.Exists(AllFile) = True Then
+            Using SR As New System.IO.StreamReader(AllFile)
                 Do
-                    myreadvar = SR.ReadLine
+                    LineRead = SR.ReadLine
                     ' In VB an empty string equals Nothing, so blank lines are skipped as well.
-                    If Not myreadvar = Nothing Then
+                    If Not LineRead = Nothing Then
                         ' All lines are joined into one space-separated paragraph.
-                        Me.TextBox1.Text = TextBox1.Text & myreadvar & " "
+                        Me.TextBox1.Text = TextBox1.Text & LineRead & " "
                     End If
-                Loop Until myreadvar Is Nothing
+                Loop Until LineRead Is Nothing
                 SR.Close()
             End Using
 

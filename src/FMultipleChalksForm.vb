@@ -79,7 +79,7 @@ Public Class FMultipleChalksForm
 
     Private Sub SaveTheChalkTime()
 
-        Dim AProgram As String
+        Dim ChalkFileName As String
         Dim Dordalia As String = ""
 
         ' Fixed-width 45-character record; the comments give 1-based columns. PadRight only pads,
@@ -108,21 +108,21 @@ Public Class FMultipleChalksForm
 
 
         ' GetChalkTimes builds the same file name; keep both in step.
-        AProgram = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
+        ChalkFileName = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
-        If System.IO.File.Exists("\dordalia\" & AProgram) Then
+        If System.IO.File.Exists("\dordalia\" & ChalkFileName) Then
 
-            Dim LongString As System.IO.StreamWriter
+            Dim ChalkWriter As System.IO.StreamWriter
 
-            LongString = System.IO.File.AppendText("\dordalia\" & AProgram)
-            LongString.WriteLine(Dordalia)
-            LongString.Flush()
-            LongString.Close()
+            ChalkWriter = System.IO.File.AppendText("\dordalia\" & ChalkFileName)
+            ChalkWriter.WriteLine(Dordalia)
+            ChalkWriter.Flush()
+            ChalkWriter.Close()
 
 
         Else
 
-            Using FileIO As New System.IO.StreamWriter("\dordalia\" & AProgram)
+            Using FileIO As New System.IO.StreamWriter("\dordalia\" & ChalkFileName)
                 FileIO.WriteLine(Dordalia)
                 FileIO.Flush()
                 FileIO.Close()
@@ -139,12 +139,12 @@ Public Class FMultipleChalksForm
 
         Dim Scanline As String = ""
         Dim Line As ChalkLineRecord = New ChalkLineRecord
-        Dim aControlNo As String = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
+        Dim ChalkFileName As String = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
 
 
-        If System.IO.File.Exists("\DORDALIA\" & aControlNo) Then
+        If System.IO.File.Exists("\DORDALIA\" & ChalkFileName) Then
 
-            Using Filein As New System.IO.StreamReader("\DORDALIA\" & aControlNo)
+            Using Filein As New System.IO.StreamReader("\DORDALIA\" & ChalkFileName)
 
                 Do
                     Line.WholeLine = Filein.ReadLine()

@@ -42,7 +42,7 @@ Public Class FPrintPics
     End Sub
 
     ''' <summary>
-    ''' KCode is compared as a number. 49, 50 and 51 are the character codes of '1', '2' and '3'.
+    ''' KCode is compared as a number. Keys.D1, D2 and D3 are the character codes of '1', '2' and '3'.
     ''' Returns True when the key was consumed so it never reaches TextBox1.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
@@ -50,21 +50,21 @@ Public Class FPrintPics
         If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf KCode = 49 And IsPicture1 = True Then
+        ElseIf KCode = Keys.D1 And IsPicture1 = True Then
             TrapKey = True
             If (CheckBox1.Checked = True) Then
                 CheckBox1.Checked = False
             Else
                 CheckBox1.Checked = True
             End If
-        ElseIf KCode = 50 And IsPicture2 = True Then
+        ElseIf KCode = Keys.D2 And IsPicture2 = True Then
             TrapKey = True
             If (CheckBox2.Checked = True) Then
                 CheckBox2.Checked = False
             Else
                 CheckBox2.Checked = True
             End If
-        ElseIf KCode = 51 And IsPicture3 = True Then
+        ElseIf KCode = Keys.D3 And IsPicture3 = True Then
             TrapKey = True
             If (CheckBox3.Checked = True) Then
                 CheckBox3.Checked = False
@@ -193,7 +193,7 @@ Public Class FPrintPics
     Private Sub UploadFilesAfterPrint()
         Dim XferResult As Boolean = False
         Dim filesize As Long = 0
-        Dim TimeQualier As String = ""
+        Dim TimeQualifier As String = ""
         Dim chalname As String
 
         ' A size above 0 from connected.asp gates the whole upload. Otherwise nothing is sent and
@@ -205,44 +205,44 @@ Public Class FPrintPics
             GetDate.GetDateTime()
             ' One qualifier is built per run from char values 282, 218 and 78, read after
             ' GetDateTime. For example, "a", "b" and "c" give "TICKA_B_C.R".
-            TimeQualier = GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + "_" + GetCharVal(CheckTimeVal)
+            TimeQualifier = GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + "_" + GetCharVal(CheckTimeVal)
             XferResult = HTTPFileTransfer.UploadFile("\dordalia\ticket.r", "http://" + starter.CurrentIpAddress.Trim + _
-                                                       "/DemoTickets/TICK" + TimeQualier.ToUpper + ".R")
+                                                       "/DemoTickets/TICK" + TimeQualifier.ToUpper + ".R")
             ' A local file is deleted only when its own upload succeeded, so files that fail stay
             ' on the device. dordalia.j is sent only after ticket.r succeeds, and it is not
             ' deleted here.
             If XferResult Then
                 System.IO.File.Delete("\dordalia\ticket.r")
                 XferResult = HTTPFileTransfer.UploadFile("\dordalia\dordalia.j", "http://" + starter.CurrentIpAddress.Trim + _
-                                                           "/DemoTickets/CLAN" + TimeQualier.ToUpper + ".R")
+                                                           "/DemoTickets/CLAN" + TimeQualifier.ToUpper + ".R")
             End If
             ' XferResult is overwritten, so each later file is judged only on its own upload.
             XferResult = HTTPFileTransfer.UploadFile("\dordalia\addi.r", "http://" + starter.CurrentIpAddress.Trim + _
-                                                       "/DemoTickets/ADDI" + TimeQualier.ToUpper + ".R")
+                                                       "/DemoTickets/ADDI" + TimeQualifier.ToUpper + ".R")
 
             If XferResult Then
                 System.IO.File.Delete("\dordalia\addi.r")
             End If
             XferResult = HTTPFileTransfer.UploadFile("\dordalia\void.r", "http://" + starter.CurrentIpAddress.Trim + _
-                                                       "/DemoTickets/VOID" + TimeQualier.ToUpper + ".R")
+                                                       "/DemoTickets/VOID" + TimeQualifier.ToUpper + ".R")
 
             If XferResult Then
                 System.IO.File.Delete("\dordalia\void.r")
             End If
             XferResult = HTTPFileTransfer.UploadFile("\dordalia\hitt.r", "http://" + starter.CurrentIpAddress.Trim + _
-                                                       "/DemoTickets/HITT" + TimeQualier.ToUpper + ".R")
+                                                       "/DemoTickets/HITT" + TimeQualifier.ToUpper + ".R")
 
             If XferResult Then
                 System.IO.File.Delete("\dordalia\hitt.r")
             End If
             XferResult = HTTPFileTransfer.UploadFile("\dordalia\chec.r", "http://" + starter.CurrentIpAddress.Trim + _
-                                                       "/DemoTickets/CHEC" + TimeQualier.ToUpper + ".R")
+                                                       "/DemoTickets/CHEC" + TimeQualifier.ToUpper + ".R")
 
             If XferResult Then
                 System.IO.File.Delete("\dordalia\chec.r")
             End If
             XferResult = HTTPFileTransfer.UploadFile("\dordalia\pict.r", "http://" + starter.CurrentIpAddress.Trim + _
-                                                       "/DemoTickets/PICT" + TimeQualier.ToUpper + ".R")
+                                                       "/DemoTickets/PICT" + TimeQualifier.ToUpper + ".R")
             If XferResult Then
                 System.IO.File.Delete("\dordalia\pict.r")
             End If
@@ -267,9 +267,9 @@ Public Class FPrintPics
             If System.IO.Directory.Exists("\dordalia") = True Then
                 Label3.Text = "Uploading Read(s)"
                 Me.Refresh()
-                Dim pictures() As String = System.IO.Directory.GetFiles("\dordalia\", "dl*.r")
-                For Each picture As String In pictures
-                    Dim fname3 As String = System.IO.Path.GetFileName(picture)
+                Dim readFiles() As String = System.IO.Directory.GetFiles("\dordalia\", "dl*.r")
+                For Each readFile As String In readFiles
+                    Dim fname3 As String = System.IO.Path.GetFileName(readFile)
                     XferResult = HTTPFileTransfer.UploadFileBinary("\dordalia\" + fname3, _
                                                                  "http://" + starter.CurrentIpAddress.Trim + _
                                                                  "/DemoTickets/" + fname3)
@@ -281,9 +281,9 @@ Public Class FPrintPics
             ' The CHAL file named from the current 282 and 218 values stays on the device. Every
             ' other CHAL file is sent under its own name.
             chalname = "CHAL" + GetCharVal(PrintUnitNumber) + "_" + GetCharVal(StampDateVal) + ".R"
-            Dim temp() As String = System.IO.Directory.GetFiles("\dordalia", "CHAL*")
-            For Each s2 As String In temp
-                Dim fname As String = System.IO.Path.GetFileName(s2)
+            Dim chalFiles() As String = System.IO.Directory.GetFiles("\dordalia", "CHAL*")
+            For Each chalFile As String In chalFiles
+                Dim fname As String = System.IO.Path.GetFileName(chalFile)
                 If fname <> chalname Then
                     XferResult = HTTPFileTransfer.UploadFileBinary("\dordalia\" + fname, "http://" + _
                                                                   starter.CurrentIpAddress.Trim + _

@@ -144,11 +144,11 @@ Public Class FUploadNow
 
             ' The CHAL file named with values 282 and 218 and no ConName suffix is kept and not
             ' sent. The name test is case-sensitive.
-            Dim strcurrentChallange As String = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
+            Dim strCurrentChalkFile As String = "CHAL" + WorkingStorage.GetCharVal(PrintUnitNumber) + "_" + WorkingStorage.GetCharVal(StampDateVal) + ".R"
             Dim filePath As String
             For Each filePath In Directory.GetFiles("\dordalia", "CHAL*")
                 fileName = Path.GetFileName(filePath)
-                If fileName <> strcurrentChallange Then
+                If fileName <> strCurrentChalkFile Then
                     ' Every other CHAL file is sent under its own name.
                     uploaded = HTTPFileTransfer.UploadFileBinary("\dordalia\" + fileName, "http://" + CurrentIpAddress.Trim + "/DemoTickets/" + fileName) 'upload files
                     If uploaded Then

@@ -21,64 +21,64 @@ Module GetDate
     ''' </summary>
     Sub GetDateTime()
         Dim sWork As String = ""
-        Dim sHour As String
-        Dim sMin As String
-        Dim sAmPm As String
-        Dim sTax As String
-        Dim sD365 As String
+        Dim sSaveDate As String
+        Dim sHittDate As String
+        Dim sTime As String
+        Dim sMinute As String
+        Dim sAmPmTime As String
         Dim sMili As String
         Dim sMili2 As String
-        Dim sDifDate As String
+        Dim sStampDate As String
 
-        sHour = ""
-        sMin = ""
-        sAmPm = ""
-        sTax = ""
-        sD365 = ""
+        sSaveDate = ""
+        sHittDate = ""
+        sTime = ""
+        sMinute = ""
+        sAmPmTime = ""
         sMili = ""
         sMili2 = ""
-        sDifDate = ""
+        sStampDate = ""
 
         ' *****************  2 0 1 0 0 0 7 9
-        sHour = DatePart(DateInterval.Year, Date.Today).ToString.Substring(2, 2)
+        sSaveDate = DatePart(DateInterval.Year, Date.Today).ToString.Substring(2, 2)
 
         ' *****************  0 0 / 0 / 0 / 0 0
         If DatePart(DateInterval.Month, Date.Today) < 10 Then
             sWork = "0" & DatePart(DateInterval.Month, Date.Today).ToString & "/"
-            sHour = sHour & "0" & DatePart(DateInterval.Month, Date.Today).ToString
-            sDifDate = sDifDate & "0" & DatePart(DateInterval.Month, Date.Today).ToString
+            sSaveDate = sSaveDate & "0" & DatePart(DateInterval.Month, Date.Today).ToString
+            sStampDate = sStampDate & "0" & DatePart(DateInterval.Month, Date.Today).ToString
         Else
             sWork = DatePart(DateInterval.Month, Date.Today).ToString & "/"
-            sHour = sHour & DatePart(DateInterval.Month, Date.Today).ToString
-            sDifDate = sDifDate & DatePart(DateInterval.Month, Date.Today).ToString
+            sSaveDate = sSaveDate & DatePart(DateInterval.Month, Date.Today).ToString
+            sStampDate = sStampDate & DatePart(DateInterval.Month, Date.Today).ToString
         End If
 
         'DAY
         If DatePart(DateInterval.Day, Date.Today) < 10 Then
             sWork = sWork & "0" & DatePart(DateInterval.Day, Date.Now).ToString & "/"
-            sHour = sHour & "0" & DatePart(DateInterval.Day, Date.Now).ToString
-            sDifDate = sDifDate & "0" & DatePart(DateInterval.Day, Date.Now).ToString
+            sSaveDate = sSaveDate & "0" & DatePart(DateInterval.Day, Date.Now).ToString
+            sStampDate = sStampDate & "0" & DatePart(DateInterval.Day, Date.Now).ToString
         Else
             sWork = sWork & DatePart(DateInterval.Day, Date.Now).ToString & "/"
-            sHour = sHour & DatePart(DateInterval.Day, Date.Now).ToString
-            sDifDate = sDifDate & DatePart(DateInterval.Day, Date.Now).ToString
+            sSaveDate = sSaveDate & DatePart(DateInterval.Day, Date.Now).ToString
+            sStampDate = sStampDate & DatePart(DateInterval.Day, Date.Now).ToString
         End If
 
-        ' sDifDate ends up mmddyy, for example "030710".
-        sDifDate = sDifDate & DatePart(DateInterval.Year, Date.Today).ToString.Substring(2, 2)
+        ' sStampDate ends up mmddyy, for example "030710".
+        sStampDate = sStampDate & DatePart(DateInterval.Year, Date.Today).ToString.Substring(2, 2)
 
         sWork = sWork & DatePart(DateInterval.Year, Date.Today).ToString
 
-        sAmPm = DatePart(DateInterval.Hour, Date.Now).ToString
+        sTime = DatePart(DateInterval.Hour, Date.Now).ToString
         ' Hours and minutes are zero-padded to two digits, so 9:05 gives "09:05".
-        sAmPm = sAmPm.PadLeft(2, "0")
+        sTime = sTime.PadLeft(2, "0")
 
-        sAmPm = sAmPm & ":"
+        sTime = sTime & ":"
 
-        sTax = DatePart(DateInterval.Minute, Date.Now).ToString
-        sTax = sTax.PadLeft(2, "0")
+        sMinute = DatePart(DateInterval.Minute, Date.Now).ToString
+        sMinute = sMinute.PadLeft(2, "0")
 
-        sAmPm = sAmPm & sTax
+        sTime = sTime & sMinute
 
         ' HOUR MILI2
         sMili2 = IIf(DatePart(DateInterval.Hour, Date.Now) <= 9, "0", "") + DatePart(DateInterval.Hour, Date.Now).ToString
@@ -96,21 +96,21 @@ Module GetDate
         'date/time for d365 (523-23)
         If DatePart(DateInterval.Hour, Date.Now) = 0 Then
             ' Midnight prints as 12 rather than 0, for example "12:05 AM".
-            sD365 = "12:" & sTax & " AM"
+            sAmPmTime = "12:" & sMinute & " AM"
         ElseIf DatePart(DateInterval.Hour, Date.Now) <= 11 Then
-            ' Morning hours keep the zero pad from sAmPm, for example "09:05 AM".
-            sD365 = sAmPm & " AM"
+            ' Morning hours keep the zero pad from sTime, for example "09:05 AM".
+            sAmPmTime = sTime & " AM"
         ElseIf DatePart(DateInterval.Hour, Date.Now) = 12 Then
-            sD365 = "12:" & sTax & " PM"
+            sAmPmTime = "12:" & sMinute & " PM"
         Else
             ' Hours 13 to 23 become 1 to 11 with no zero pad, so 14:05 gives "2:05".
-            sD365 = (DatePart(DateInterval.Hour, Date.Now) - 12).ToString & ":"
-            sD365 = sD365 & sTax & " PM"
+            sAmPmTime = (DatePart(DateInterval.Hour, Date.Now) - 12).ToString & ":"
+            sAmPmTime = sAmPmTime & sMinute & " PM"
         End If
 
 
         'date dif from 2000 (76008-76013)
-        sMin = "20" & sHour
+        sHittDate = "20" & sSaveDate
 
         'date/time with month fully spelled (43-57)
         If GetCharVal(CanadaDateFlag) = "YES" Then
@@ -148,15 +148,15 @@ Module GetDate
         End Select
 
         StoreCharVal(PrintDateVal, sWork)
-        StoreCharVal(SaveDateVal, sHour)
-        StoreCharVal(StampDateVal, sDifDate)
-        StoreCharVal(PrintTimeVal, sAmPm)
+        StoreCharVal(SaveDateVal, sSaveDate)
+        StoreCharVal(StampDateVal, sStampDate)
+        StoreCharVal(PrintTimeVal, sTime)
         StoreCharVal(SaveTimeVal, sMili2)
 
         StoreCharVal(HittTimeVal, sMili2)
         StoreCharVal(CheckTimeVal, sMili)
-        StoreCharVal(PrintAmPmTimeVal, sD365)
-        StoreCharVal(HittDateVal, sMin)
+        StoreCharVal(PrintAmPmTimeVal, sAmPmTime)
+        StoreCharVal(HittDateVal, sHittDate)
 
     End Sub
 

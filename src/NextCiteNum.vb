@@ -1,39 +1,39 @@
 Module NextCiteNum
     Public Function GetNextCitationNumber(ByVal AddHowMany As Integer)
-        Dim CitationChar As String = ""
+        Dim DordaliaJLine As String = ""
 
-        Dim OriginalJail As String = ""
-        Dim CiteDate = ""
-        Dim CiteType As String = ""
-        Dim NextCiteDate As String
-        Dim CheckDigit As String = ""
-        NextCiteDate = ""
-        CitationChar = ""
+        Dim CurrentCitation As String = ""
+        Dim NewCitation = ""
+        Dim CitePrefix As String = ""
+        Dim EndingCitation As String
+        Dim CheckDigitType As String = ""
+        EndingCitation = ""
+        DordaliaJLine = ""
 
-        CitationChar = SearchData.GetRecordNumberNoLength("\dordalia\dordalia.j", 1)
+        DordaliaJLine = SearchData.GetRecordNumberNoLength("\dordalia\dordalia.j", 1)
 
-        CiteType = CitationChar.Substring(32, 2)
+        CitePrefix = DordaliaJLine.Substring(32, 2)
 
-        OriginalJail = CitationChar.Substring(113, 8)
-        CheckDigit = CitationChar.Substring(43, 3)
+        CurrentCitation = DordaliaJLine.Substring(113, 8)
+        CheckDigitType = DordaliaJLine.Substring(43, 3)
 
-        NextCiteDate = CitationChar.Substring(121, 8)
+        EndingCitation = DordaliaJLine.Substring(121, 8)
 
-        StoreCharVal(PrintPrefixVal, CiteType)
+        StoreCharVal(PrintPrefixVal, CitePrefix)
 
-        If Val(OriginalJail.Substring(0, 7)) >= Val(NextCiteDate.Substring(0, 7)) Then
+        If Val(CurrentCitation.Substring(0, 7)) >= Val(EndingCitation.Substring(0, 7)) Then
             Return True
         End If
 
-        CiteDate = ValidateCheckDigit(OriginalJail, CheckDigit, AddHowMany)
+        NewCitation = ValidateCheckDigit(CurrentCitation, CheckDigitType, AddHowMany)
 
         If AddHowMany = 0 Then
-            StoreCharVal(PrintCitationVal, CiteDate)
+            StoreCharVal(PrintCitationVal, NewCitation)
         Else
-            StoreCharVal(NextCitationVal, CiteDate)
+            StoreCharVal(NextCitationVal, NewCitation)
         End If
 
-        StoreCharVal(PrintLastCitationVal, NextCiteDate)
+        StoreCharVal(PrintLastCitationVal, EndingCitation)
 
         Return False
 

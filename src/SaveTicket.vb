@@ -15,13 +15,13 @@ Module SaveTicket
             ' Define towed citation number: 
             '  First 2 digits = seq # of tow driver "DW" seq #
             '  2nd 2 digits = seq # of fined officer id
-            Dim XcNew As String = ""
-            XcNew = WorkingStorage.GetCharVal(PrintDateVal)
+            Dim cTowPlate As String = ""
+            cTowPlate = WorkingStorage.GetCharVal(PrintDateVal)
             ' The result is "TOW-" plus characters 1-2 and 9-10 of slot 43. For example,
             ' "1234567890" gives "TOW-1290". Slot 43 needs at least 10 characters or Substring
             ' throws. The 8-character result exactly fills the plate field at columns 39-46.
-            XcNew = "TOW-" + XcNew.Substring(0, 2) + XcNew.Substring(8, 2)
-            WorkingStorage.StoreCharVal(SavePlateVal, XcNew)
+            cTowPlate = "TOW-" + cTowPlate.Substring(0, 2) + cTowPlate.Substring(8, 2)
+            WorkingStorage.StoreCharVal(SavePlateVal, cTowPlate)
         End If
 
         cCitation = WorkingStorage.GetCharVal(PrintCitationVal)
@@ -174,7 +174,6 @@ Module SaveTicket
             SaveAddiFile(cCitation, "PC3", WorkingStorage.GetCharVal(PrivateComment3Val))
         End If
 
-        '   Add color of vehicle to additional file if present
         If WorkingStorage.GetCharVal(SaveStemVal) <> "" Then
             SaveAddiFile(cCitation, "STM", WorkingStorage.GetCharVal(SaveStemVal))
         End If
@@ -339,7 +338,6 @@ Module SaveTicket
     Sub SaveReprintFile()
         'save the ticket record info in a file to allow for reprint
         Dim nFillIndx As Integer
-        Dim cBuffer As Object
 
         If IO.File.Exists("\dordalia\Reprint.txt") Then       'remove file if already there
             IO.File.Delete("\dordalia\Reprint.txt")
@@ -351,8 +349,7 @@ Module SaveTicket
             ' Line n of Reprint.txt holds slot n. Readers depend on that, so the count of 500 and
             ' the order fix the file layout.
             Do While nFillIndx <= 500
-                cBuffer = WorkingStorage.GetCharVal(nFillIndx)
-                N.WriteLine(cBuffer)
+                N.WriteLine(WorkingStorage.GetCharVal(nFillIndx))
                 nFillIndx = nFillIndx + 1
             Loop
             N.Flush()
@@ -475,18 +472,18 @@ Module SaveTicket
         End If
     End Sub
     Sub WriteNextCitationNumber()
-        Dim cNewDate As String = ""
+        Dim cNextCitation As String = ""
         Dim cRecord As String = ""
         NextCiteNum.GetNextCitationNumber(1)
 
-        cNewDate = WorkingStorage.GetCharVal(NextCitationVal)
+        cNextCitation = WorkingStorage.GetCharVal(NextCitationVal)
         cRecord = SearchData.GetRecordNumberNoLength("\dordalia\dordalia.j", 1)
         ' Zero-based columns 113 to 120 (8 characters) are replaced by slot 84, and the rest of
         ' the record is kept. Substring(121, 123) needs the record to be at least 244 characters
         ' long, or it throws ArgumentOutOfRangeException. Anything after column 243 is dropped.
         ' For example, a 244-character record with an 8-character slot 84 gives 113 + 8 + 123 =
         ' 244. A shorter slot 84 shifts every later field left.
-        cRecord = cRecord.Substring(0, 113) + cNewDate + cRecord.Substring(121, 123)
+        cRecord = cRecord.Substring(0, 113) + cNextCitation + cRecord.Substring(121, 123)
 
         ' The file is rewritten with this one line only, so any other lines of dordalia.j are not
         ' carried over.
@@ -501,19 +498,19 @@ Module SaveTicket
         Dim cRecord As String = ""
 
         GetDate.GetDateTime()
-        ' The meter number and slot 78 run together with no gap and share columns 0-11. Plate goes
+        ' Slot 44 and slot 78 run together with no gap and share columns 0-11. Plate goes
         ' at 12, state at 20, slot 48 at 22 and slot 47 at 27, for a line of at least 39
         ' characters.
-        cRecord = WorkingStorage.GetCharVal(SaveDateVal)                    'Meter #
-        cRecord = cRecord + WorkingStorage.GetCharVal(CheckTimeVal)             'Expl text of reason
+        cRecord = WorkingStorage.GetCharVal(SaveDateVal)
+        cRecord = cRecord + WorkingStorage.GetCharVal(CheckTimeVal)
         cRecord = cRecord.PadRight(12, " ")
         cRecord = cRecord + WorkingStorage.GetCharVal(PrintPlateVal)             'License plate
         cRecord = cRecord.PadRight(20, " ")
         cRecord = cRecord + WorkingStorage.GetCharVal(SaveStateVal)             ' State
         cRecord = cRecord.PadRight(22, " ")
-        cRecord = cRecord + WorkingStorage.GetCharVal(PrintBadgeVal)       'License expiration date
+        cRecord = cRecord + WorkingStorage.GetCharVal(PrintBadgeVal)
         cRecord = cRecord.PadRight(27, " ")
-        cRecord = cRecord + WorkingStorage.GetCharVal(PrintOfficerVal)    'billing jurisdiction
+        cRecord = cRecord + WorkingStorage.GetCharVal(PrintOfficerVal)
         cRecord = cRecord.PadRight(39, " ")
 
         If IO.File.Exists("\dordalia\chec.r") Then        'open file
@@ -535,15 +532,15 @@ Module SaveTicket
         Dim cRecord As String = ""
 
         GetDate.GetDateTime()
-        ' This layout differs from chec.r even for the same slots: slot 77 at 11, jurisdiction at
+        ' This layout differs from chec.r even for the same slots: slot 77 at 11, slot 47 at
         ' 19, slot 48 at 36, state at 41 and slot 2 at 46, padded to 67.
-        cRecord = WorkingStorage.GetCharVal(HittDateVal)                     'scn meter #
+        cRecord = WorkingStorage.GetCharVal(HittDateVal)
         cRecord = cRecord.PadRight(11, " ")
-        cRecord = cRecord + WorkingStorage.GetCharVal(HittTimeVal)       'license #
+        cRecord = cRecord + WorkingStorage.GetCharVal(HittTimeVal)
         cRecord = cRecord.PadRight(19, " ")
-        cRecord = cRecord + WorkingStorage.GetCharVal(PrintOfficerVal)        'jur
+        cRecord = cRecord + WorkingStorage.GetCharVal(PrintOfficerVal)
         cRecord = cRecord.PadRight(36, " ")
-        cRecord = cRecord + WorkingStorage.GetCharVal(PrintBadgeVal)      'expires
+        cRecord = cRecord + WorkingStorage.GetCharVal(PrintBadgeVal)
         cRecord = cRecord.PadRight(41, " ")
         cRecord = cRecord + WorkingStorage.GetCharVal(SaveStateVal)        'state
         cRecord = cRecord.PadRight(46, " ")

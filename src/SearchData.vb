@@ -139,34 +139,34 @@ Module SearchData
             Exit Function
         End If
         Dim NumberOfRecords As Integer = FileSize / 14
-        Dim TicketMidPoint As Integer
+        Dim MidPoint As Integer
         Dim CompletedSort As Boolean = False
-        TicketMidPoint = Int(Round((NumberOfRecords / 2), 0))
+        MidPoint = Int(Round((NumberOfRecords / 2), 0))
         Dim RecordRead As String = ""
         Dim TicketHolder As Integer = 0
         Dim LastMidPoint As Integer = 0
         Dim HighPointTest As Integer = NumberOfRecords
         Do
-            RecordRead = GetRecordNumber("\DORDALIA\" & FileName, TicketMidPoint, 14)
+            RecordRead = GetRecordNumber("\DORDALIA\" & FileName, MidPoint, 14)
             If SearchedString = RecordRead.Substring(0, SearchedString.Length) Then
                 SearchVBootT = RecordRead
                 Exit Do
             End If
             If SearchedString < RecordRead Then
-                HighPointTest = TicketMidPoint
+                HighPointTest = MidPoint
                 ' Halves the remaining range above LowPoint. For example, with 100 records the
                 ' first probe is 50; if the key sorts lower, the next probe is Round(25) + 0 = 25.
-                TicketMidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
+                MidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
             Else
-                LowPoint = TicketMidPoint
-                TicketMidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
+                LowPoint = MidPoint
+                MidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
             End If
 
             ' An unchanged midpoint means no record is left to probe, so the result stays "NIF".
-            If LastMidPoint = TicketMidPoint Then
+            If LastMidPoint = MidPoint Then
                 CompletedSort = True
             Else
-                LastMidPoint = TicketMidPoint
+                LastMidPoint = MidPoint
             End If
         Loop Until CompletedSort = True
 
@@ -197,31 +197,31 @@ Module SearchData
             Exit Function
         End If
         Dim NumberOfRecords As Integer = FileSize / 18
-        Dim TicketMidPoint As Integer
+        Dim MidPoint As Integer
         Dim CompletedSort As Boolean = False
-        TicketMidPoint = Int(Round((NumberOfRecords / 2), 0))
+        MidPoint = Int(Round((NumberOfRecords / 2), 0))
         Dim RecordRead As String = ""
         Dim TicketHolder As Integer = 0
         Dim LastMidPoint As Integer = 0
         Dim HighPointTest As Integer = NumberOfRecords
         Do
-            RecordRead = GetRecordNumber("\DORDALIA\" & FileName, TicketMidPoint, 18)
+            RecordRead = GetRecordNumber("\DORDALIA\" & FileName, MidPoint, 18)
             If SearchedString = RecordRead.Substring(0, SearchedString.Length) Then
                 SearchPInfo = RecordRead
                 Exit Do
             End If
             If SearchedString < RecordRead Then
-                HighPointTest = TicketMidPoint
-                TicketMidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
+                HighPointTest = MidPoint
+                MidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
             Else
-                LowPoint = TicketMidPoint
-                TicketMidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
+                LowPoint = MidPoint
+                MidPoint = Int(Round((HighPointTest - LowPoint) / 2, 0) + LowPoint)
             End If
 
-            If LastMidPoint = TicketMidPoint Then
+            If LastMidPoint = MidPoint Then
                 CompletedSort = True
             Else
-                LastMidPoint = TicketMidPoint
+                LastMidPoint = MidPoint
             End If
         Loop Until CompletedSort = True
 
