@@ -33,10 +33,10 @@ Public Class FBody
     ''' is swallowed.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or KCode = 8 Or KCode = 32 Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Or KCode = Keys.Space Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
             TrapKey = False
         Else
             TrapKey = True
@@ -47,10 +47,10 @@ Public Class FBody
     ''' The right and left arrow keys step through the body file just like the two arrow buttons.
     ''' </summary>
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 39 Then
+        If KCode = Keys.Right Then
             TrapKey2 = True
             BtnRight_Click(sender, e)
-        ElseIf KCode = 37 Then
+        ElseIf KCode = Keys.Left Then
             TrapKey2 = True
             BtnLeft_Click(sender, e)
         Else
@@ -112,22 +112,22 @@ Public Class FBody
         Me.TextBox2.SelectAll()
         Me.TextBox2.Focus()
 
-        Dim V As String = ""
-        V = GetCharVal(AutoBodyVal)
+        Dim BodyStr As String = ""
+        BodyStr = GetCharVal(AutoBodyVal)
         ' Slot 351 takes precedence over slot 30 when the screen reopens.
-        If V = "" Then V = GetCharVal(PrintBodyVal) 'Grab Description
-        If V = "" Then
+        If BodyStr = "" Then BodyStr = GetCharVal(PrintBodyVal) 'Grab Description
+        If BodyStr = "" Then
             ' With nothing saved, the pointer is reset so the first entry shown comes from
             ' position 0.
             RecordPointer = 0
             BodyDesc = ScrollUpThroughFile("\dordalia\Body.a")
         Else
-            BodyDesc = FindRecordLine(V, V.Length, "Body.a")
+            BodyDesc = FindRecordLine(BodyStr, BodyStr.Length, "Body.a")
         End If
         If BodyDesc.Length >= 13 Then
             Me.Label1.Text = BodyDesc.Substring(0, 12)
         Else
-            Me.Label1.Text = V
+            Me.Label1.Text = BodyStr
         End If
     End Sub
     Private Sub BtnRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRight.Click

@@ -23,10 +23,10 @@ Public Class FBoot
     ''' one.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or KCode = 8 Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
             TrapKey = False
         Else 'leave just in case a key needs to get trapped
             TrapKey = True
@@ -66,7 +66,7 @@ Public Class FBoot
     ''' </summary>
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
         'set boot list to find plate then jump to details
-        Dim BootListLength As Integer = 0
+        Dim BootListResult As Integer = 0
         Dim Bootlist As String = ""
         Bootlist = Me.TextBox1.Text
         If Bootlist.Length > 0 Then
@@ -77,8 +77,8 @@ Public Class FBoot
             Bootlist += Me.TextBox1.Text.ToUpper
             ' The plate is saved to slot 2 before the search runs.
             StoreCharVal(PrintPlateVal, Me.TextBox1.Text.ToUpper)
-            BootListLength = GetBootList(Bootlist, 0, 1)
-            If BootListLength = 2 Then
+            BootListResult = GetBootList(Bootlist, 0, 1)
+            If BootListResult = 2 Then
                 DetailsForm = Nothing
                 If DetailsForm Is Nothing Then
                     DetailsForm = New FDetails
@@ -99,14 +99,14 @@ Public Class FBoot
         If Me.TextBox1.Text <> "" Then
             Button1.Visible = False
             Me.Refresh()
-            Dim BootListLength As Integer = 0
+            Dim BootListResult As Integer = 0
             Dim Bootlist As String = ""
 
             Bootlist = "|" + GetCharVal(SaveStateVal) + Me.TextBox1.Text.ToUpper      'Parm code (usually 5)
             StoreCharVal(PrintPlateVal, Me.TextBox1.Text.ToUpper)
 
-            BootListLength = GetBootList(Bootlist, 1, 1)
-            If BootListLength = 0 Then
+            BootListResult = GetBootList(Bootlist, 1, 1)
+            If BootListResult = 0 Then
                 MsgBox("UNABLE TO SEARCH BOOT LIST")
                 SelFuncForm = Nothing
                 If SelFuncForm Is Nothing Then

@@ -3,7 +3,7 @@ Imports Microsoft.WindowsCE.Forms
 Public Class FDetails
     Dim PlateTwoEnd As String = ""
     Dim PrintBoot As String = ""
-    Dim z As Int32 = 2
+    Dim BootOccurrence As Int32 = 2
     Dim Beeps As Integer = 1
 
     Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
@@ -112,13 +112,13 @@ Public Class FDetails
             Else
                 PrintBoot = WorkingStorage.GetCharVal(PrintBootListPlateVal)
             End If
-            ' While GetBootList reports a hit and z is at most 10, each Enter moves z on and the
-            ' form stays, so z runs from 2 to 11. Any other result resets z to 2 and leaves the
+            ' While GetBootList reports a hit and BootOccurrence is at most 10, each Enter moves BootOccurrence on and the
+            ' form stays, so BootOccurrence runs from 2 to 11. Any other result resets BootOccurrence to 2 and leaves the
             ' form.
-            If BootRoutines.GetBootList(PrintBoot, 1, z) = 1 And z <= 10 Then
-                z = z + 1
+            If BootRoutines.GetBootList(PrintBoot, 1, BootOccurrence) = 1 And BootOccurrence <= 10 Then
+                BootOccurrence = BootOccurrence + 1
             Else
-                z = 2
+                BootOccurrence = 2
                 If WorkingStorage.GetCharVal(MenuProgramVal) = "TICKET" Then
                     ' Enter is hidden first, so TrapKey ignores a second Enter while the next form
                     ' loads.
@@ -126,7 +126,7 @@ Public Class FDetails
                     Me.Refresh()
                     ProgramFlow.GetNextForm("")
                     Me.Dispose()
-                ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+                ElseIf WorkingStorage.GetCharVal(MenuProgramVal) = "CHALK" Then
                     Button1.Visible = False
                     Me.Refresh()
                     ProgramFlow.GetNextChalkingForm()

@@ -18,10 +18,10 @@ Public Class FDirection
         ' KCode holds the character's numeric code as text and is compared as a number. Enter
         ' submits, and digits, letters, space and backspace pass through. Every other key is
         ' swallowed.
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or (KCode = 8) Or (KCode = 32) Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or (KCode = Keys.Back) Or (KCode = Keys.Space) Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
             TrapKey = False
         Else
             'Discard other keys
@@ -31,11 +31,11 @@ Public Class FDirection
 
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
         ' Arrow keys come through KeyUp, because KeyPress gives no character for them.
-        If KCode = 39 Then
+        If KCode = Keys.Right Then
             '                                *  right arrow key
             TrapKey2 = True
             BtnRight_Click(sender, e)
-        ElseIf KCode = 37 Then
+        ElseIf KCode = Keys.Left Then
             '                                  *  left arrow key
             TrapKey2 = True
             BtnLeft_Click(sender, e)
@@ -75,7 +75,7 @@ Public Class FDirection
             StoreCharVal(PreviousDirectCodeVal, DirectionDesc.Substring(0, 1))
             ' Everything after the code character is stored as the description.
             StoreCharVal(PrintDirectionVal, DirectionDesc.Substring(1))
-            If GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+            If GetCharVal(MenuProgramVal) = "CHALK" Then
                 '                          * if from chalking then go to next chalking screen
                 '                          * save the direction
                 '                          * and the description for the ID field
@@ -203,23 +203,23 @@ Public Class FDirection
         Dim CodeS As String = ""
         Dim CodeE As String
         Dim CodeW As String = ""
-        Dim CodeNE As String
-        Dim CodeNW As String
         Dim CodeSE As String
         Dim CodeSW As String
-        CodeSW = ""
-        CodeE = ""
-        CodeSE = ""
+        Dim CodeNE As String
+        Dim CodeNW As String
         CodeNW = ""
+        CodeE = ""
         CodeNE = ""
+        CodeSW = ""
+        CodeSE = ""
         CodeN = GetCharVal(SaveStreetNVal)      ' = pi^.e_quadrant_flag(1) = "N"
         CodeS = GetCharVal(SaveStreetSVal)      ' = pi^.e_quadrant_flag(2) = "N"
         CodeE = GetCharVal(SaveStreetEVal)      ' = pi^.e_quadrant_flag(3) = "N"
         CodeW = GetCharVal(SaveStreetWVal)      ' = pi^.e_quadrant_flag(4) = "N"
-        CodeSW = GetCharVal(SaveStreetNWVal)      ' = pi^.e_quadrant_flag(5) = "N"
-        CodeSE = GetCharVal(SaveStreetNEVal)      ' = pi^.e_quadrant_flag(6) = "N"
-        CodeNW = GetCharVal(SaveStreetSWVal)      ' = pi^.e_quadrant_flag(7) = "N"
-        CodeNE = GetCharVal(SaveStreetSEVal)      ' = pi^.e_quadrant_flag(8) = "N"
+        CodeNW = GetCharVal(SaveStreetNWVal)      ' = pi^.e_quadrant_flag(5) = "N"
+        CodeNE = GetCharVal(SaveStreetNEVal)      ' = pi^.e_quadrant_flag(6) = "N"
+        CodeSW = GetCharVal(SaveStreetSWVal)      ' = pi^.e_quadrant_flag(7) = "N"
+        CodeSE = GetCharVal(SaveStreetSEVal)      ' = pi^.e_quadrant_flag(8) = "N"
         If (CodeToCheck = "8" Or CodeToCheck = "N") AndAlso CodeN = "N" Then
             Return False
         ElseIf (CodeToCheck = "2" Or CodeToCheck = "S") AndAlso CodeS = "N" Then
@@ -231,16 +231,16 @@ Public Class FDirection
         ElseIf (CodeToCheck = "4" Or CodeToCheck = "W") AndAlso CodeW = "N" Then
             '             * code is disabled
             Return False
-        ElseIf CodeToCheck = "7" And CodeSW = "N" Then
+        ElseIf CodeToCheck = "7" And CodeNW = "N" Then
             '             * code is disabled
             Return False
-        ElseIf CodeToCheck = "9" And CodeSE = "N" Then
+        ElseIf CodeToCheck = "9" And CodeNE = "N" Then
             '             * code is disabled
             Return False
-        ElseIf CodeToCheck = "1" And CodeNW = "N" Then
+        ElseIf CodeToCheck = "1" And CodeSW = "N" Then
             '             * code is disabled
             Return False
-        ElseIf CodeToCheck = "3" And CodeNE = "N" Then
+        ElseIf CodeToCheck = "3" And CodeSE = "N" Then
             '             * code is disabled
             Return False
         ElseIf CodeToCheck = "5" Then

@@ -22,10 +22,10 @@ Public Class FExtdType
     ''' swallowed.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or (KCode = 8) Or (KCode = 32) Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or (KCode = Keys.Back) Or (KCode = Keys.Space) Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
             TrapKey = False
         Else
             TrapKey = True
@@ -36,10 +36,10 @@ Public Class FExtdType
     ''' On key-up, right arrow (39) runs BtnRight and left arrow (37) runs BtnLeft.
     ''' </summary>
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 39 Then
+        If KCode = Keys.Right Then
             TrapKey2 = True
             BtnRight_Click(sender, e)
-        ElseIf KCode = 37 Then
+        ElseIf KCode = Keys.Left Then
             TrapKey2 = True
             BtnLeft_Click(sender, e)
         Else
@@ -72,15 +72,15 @@ Public Class FExtdType
         TextBox2.SelectAll()
         TextBox2.Focus()
 
-        Dim X As String = ""
+        Dim PreviousExtdType As String = ""
         ' Slot 348 holds the last chosen description; empty means start from record 0.
-        X = GetCharVal(PreviousExtdTypeCodeVal)
-        If X = "" Then
+        PreviousExtdType = GetCharVal(PreviousExtdTypeCodeVal)
+        If PreviousExtdType = "" Then
             RecordPointer = 0
             ExtdTypeDesc = ScrollUpThroughFile("\dordalia\EXTDTYPE.A")
         Else
             'First show where pointer is via key stored in WorkStore348
-            ExtdTypeDesc = FindRecordLine(X, X.Length, "EXTDTYPE.A")
+            ExtdTypeDesc = FindRecordLine(PreviousExtdType, PreviousExtdType.Length, "EXTDTYPE.A")
         End If
 
         ShowData()

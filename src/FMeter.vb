@@ -21,7 +21,7 @@ Public Class FMeter
     Private Function TrapKey(ByVal KCode As String, ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean
         ' Enter (character 13) submits the entry as if the Enter button were tapped; other keys go
         ' on to the text box.
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
 
             Button1_Click(sender, e)
@@ -37,7 +37,6 @@ Public Class FMeter
 
     Private Sub FMeter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim a As String
         If WorkingStorage.GetCharVal(LanguageType) = "SPANISH" Then
             Label3.Text = "PARQUÍMETRO:"
         End If
@@ -48,8 +47,7 @@ Public Class FMeter
             Label3.Text = WorkingStorage.GetCharVal(MeterNumberMessage)
         End If
         If WorkingStorage.GetCharVal(HBoxFlowVal) = "YES" Then
-            a = WorkingStorage.GetCharVal(HBoxMeterVal)
-            TextBox2.Text = a
+            TextBox2.Text = WorkingStorage.GetCharVal(HBoxMeterVal)
         End If
 
         ' When these settings all match, the screen moves on during Load, without waiting for
@@ -64,7 +62,7 @@ Public Class FMeter
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim barcode As Integer
+        Dim NextFormOpened As Integer
 
         ' Hiding the button stops a second tap while the next form is being opened.
         Button1.Visible = False
@@ -72,7 +70,7 @@ Public Class FMeter
 
         ' Stored before branching so every route sees the upper-cased meter number.
         WorkingStorage.StoreCharVal(PrintMeterVal, TextBox2.Text.ToUpper)
-        If WorkingStorage.GetCharVal(MenuProgramVal) = Trim("CHALK") Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "CHALK" Then
             'Request to implement chalking for "metered" vehicle
             If TextBox2.Text.ToUpper = "" Then
                 ' Chalking gets "NA" rather than a blank meter number.
@@ -85,17 +83,17 @@ Public Class FMeter
         Else
             ' Flag for "next form already opened"; each branch sets it so only the first matching
             ' route runs.
-            barcode = 0
+            NextFormOpened = 0
             'If customer has restricted bar code scanning after enter prompt, 
             'do not go to bar code screens
             If WorkingStorage.GetCharVal(MeterLastPrompt) = "YES" And WorkingStorage.GetCharVal(SecondTicketVal) <> "YES" Then
-                barcode = 1
+                NextFormOpened = 1
                 ProgramFlow.GetNextForm("")
                 Dispose()
             End If
 
-            If WorkingStorage.GetCharVal(ChalkFlagVal) = "1" And barcode = 0 And WorkingStorage.GetCharVal(ChalkData) <> "CHALKDATA" Then
-                barcode = 1
+            If WorkingStorage.GetCharVal(ChalkFlagVal) = "1" And NextFormOpened = 0 And WorkingStorage.GetCharVal(ChalkData) <> "CHALKDATA" Then
+                NextFormOpened = 1
 
                 ' Cleared first, so a new chalk form is always created and shown.
                 starter.ChalkForm = Nothing
@@ -105,8 +103,8 @@ Public Class FMeter
                 End If
                 Dispose()
             End If
-            If WorkingStorage.GetCharVal(StickerFlagVal) = "1" And barcode = 0 Then
-                barcode = 1
+            If WorkingStorage.GetCharVal(StickerFlagVal) = "1" And NextFormOpened = 0 Then
+                NextFormOpened = 1
                 starter.StickerForm = Nothing
                 If starter.StickerForm Is Nothing Then
                     starter.StickerForm = New FSticker
@@ -115,7 +113,7 @@ Public Class FMeter
                 End If
             End If
 
-            If barcode = 0 Then
+            If NextFormOpened = 0 Then
                 ProgramFlow.GetNextForm("")
                 Dispose()
             End If

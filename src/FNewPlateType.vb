@@ -35,12 +35,12 @@ Partial Public Class FNewPlateType
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
 
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             Button1_Click(sender, e)
             Return True
         End If
 
-        If (KCode >= 48 And KCode <= 57) Or KCode = 8 Or KCode = 32 Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
+        If (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Or KCode = Keys.Space Or (KCode >= 65 And KCode <= 90) Or (KCode >= 97 And KCode <= 122) Then
             ' allow only numbers, back space, space, A-Z, a-z
             Return False
         End If
@@ -54,12 +54,12 @@ Partial Public Class FNewPlateType
     ''' </summary>
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
 
-        If KCode = 39 Then
+        If KCode = Keys.Right Then
             BtnRight_Click(sender, e)
             Return True
         End If
 
-        If KCode = 37 Then
+        If KCode = Keys.Left Then
             BtnLeft_Click(sender, e)
             Return True
         End If

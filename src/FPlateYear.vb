@@ -17,10 +17,10 @@ Public Class FPlateYear
     ''' and every other character is swallowed.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Call Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or KCode = 8 Then
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Then
             TrapKey = False
         Else
             TrapKey = True
@@ -31,10 +31,10 @@ Public Class FPlateYear
     ''' keys are left alone.
     ''' </summary>
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 39 Then
+        If KCode = Keys.Right Then
             TrapKey2 = True
             Call YearUp()
-        ElseIf KCode = 37 Then
+        ElseIf KCode = Keys.Left Then
             TrapKey2 = True
             Call YearDown()
         Else
@@ -66,7 +66,7 @@ Public Class FPlateYear
             ' Hidden before the work starts so a second tap cannot submit twice.
             Button1.Visible = False
             Me.Refresh()
-            If WorkingStorage.GetCharVal(MenuProgramVal) = "TCLANCY".Trim Then
+            If WorkingStorage.GetCharVal(MenuProgramVal) = "TCLANCY" Then
                 WorkingStorage.StoreCharVal(DefaultYearVal, starter.YearForm.TextBox1.Text)
                 Call ProgramFlow.GetNextSetupForm()
             Else
@@ -86,12 +86,10 @@ Public Class FPlateYear
     End Sub
 
     Private Sub FPlateYear_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim TempValue As String = ""
         ' Defaults to the current year. A year already stored in slot 99 replaces it below.
-        TempValue = Date.Today.Year.ToString
-        TextBox1.Text = TempValue
+        TextBox1.Text = Date.Today.Year.ToString
 
-        If WorkingStorage.GetCharVal(MenuProgramVal) = "TCLANCY".Trim Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) = "TCLANCY" Then
             starter.YearForm.Label1.Text = "Default Plate Year:"
         End If
 
@@ -108,7 +106,7 @@ Public Class FPlateYear
         starter.YearForm.TextBox1.Select(2, 2)
         starter.YearForm.TextBox1.Focus()
 
-        If WorkingStorage.GetCharVal(MenuProgramVal) <> "TCLANCY".Trim Then
+        If WorkingStorage.GetCharVal(MenuProgramVal) <> "TCLANCY" Then
             starter.YearForm.Button3.Visible = True
         End If
 

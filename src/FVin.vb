@@ -22,10 +22,10 @@ Public Class FVin
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
         ' Enter runs the Enter button handler and returns True so no carriage return is inserted.
         ' Only digits, backspace and ASCII letters pass through; every other key is swallowed.
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf KCode >= 48 And KCode <= 57 Or KCode = 8 Or KCode >= 65 And KCode <= 90 Or KCode >= 97 And KCode <= 122 Then
+        ElseIf KCode >= Keys.D0 And KCode <= Keys.D9 Or KCode = Keys.Back Or KCode >= 65 And KCode <= 90 Or KCode >= 97 And KCode <= 122 Then
             TrapKey = False
         Else
             TrapKey = True
@@ -37,7 +37,7 @@ Public Class FVin
         e.Handled = TrapKey(Asc(e.KeyChar), sender, e)
     End Sub
     Private Function TrapKey(ByVal KCode As String) As Boolean
-        If KCode >= 48 And KCode <= 57 Or KCode = 8 Or KCode >= 65 And KCode <= 90 Or KCode >= 97 And KCode <= 122 Then
+        If KCode >= Keys.D0 And KCode <= Keys.D9 Or KCode = Keys.Back Or KCode >= 65 And KCode <= 90 Or KCode >= 97 And KCode <= 122 Then
             TrapKey = False
         Else
             TrapKey = True
@@ -97,7 +97,7 @@ Public Class FVin
             Button1.Visible = False
             Me.Refresh()
 
-            'if TextBox1.Text is empty and ChkStickreq contains info, then store "NOPLATE"
+            'if TextBox1.Text is empty and SaveDriversLicVal contains info, then store "NOPLATE"
             WorkingStorage.StoreCharVal(SavePlateVal, "NOPLATE")
             ' The text is empty here, so slots 2 and 4 receive an empty string while slot 3
             ' records NOPLATE.

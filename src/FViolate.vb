@@ -25,7 +25,7 @@ Public Class FViolate
         Label1.Width = Me.Width - 5
         Label2.Width = Me.Width - 5
         ' Hides the soft keyboard whenever the screen is rotated away from Angle0.
-        If Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation <> 0 Then
+        If Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation <> Microsoft.WindowsCE.Forms.ScreenOrientation.Angle0 Then
             SIPToggle.HideKeyboard()
         End If
         Me.Refresh()
@@ -207,7 +207,7 @@ Public Class FViolate
 
         ' In the PARKIOU mode the code comes from slot 354 and is stored without the time-window
         ' check or any screen input. The form then disposes itself during Load.
-        If GetCharVal(MenuProgramVal) = Trim("PARKIOU") Then
+        If GetCharVal(MenuProgramVal) = "PARKIOU" Then
             ViolateDesc = FindRecordLine(GetCharVal(IOUViolationCodeVal), 3, "violate.a")
             Dim NewTime As String
             Dim FrTime As String = ""

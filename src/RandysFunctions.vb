@@ -100,7 +100,7 @@ Module RandysFunctions
         sReturnValue = "ERROR"
 
         'Find our device in the avaialble device list
-        Dim iCount As Integer
+        Dim iConnectResult As Integer
         Dim w As New WidCommDll
         If w.WidCommStart = False Then
             w = Nothing
@@ -137,12 +137,12 @@ Module RandysFunctions
             Return "ERROR"
         End If
 
-        iCount = 0
+        iConnectResult = 0
 
         '1a.  Connect to Address
-        iCount = w.WidCommConnectSerialFromAddr()
+        iConnectResult = w.WidCommConnectSerialFromAddr()
         ' Any nonzero result counts as failure, including 125 when the native call throws.
-        If iCount > 0 Then
+        If iConnectResult > 0 Then
             w.WidCommStop()
             w = Nothing
             Return sReturnValue
@@ -217,7 +217,7 @@ Module RandysFunctions
         ''' out.
         ''' </summary>
         Public addr(255) As Byte
-        Public Shared SomeIndex As Integer = 0                  'Will hold connection index
+        Public Shared ConnectionIndex As Integer = 0                  'Will hold connection index
         Private oEncoder As New System.Text.ASCIIEncoding
         Private oEnc As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
 
@@ -326,17 +326,17 @@ Module RandysFunctions
             Dim iReturnValue As Integer = 125    'Set to an arbtirary error number to start
             Dim sService As String = "SPP"
             Try
-                ' SomeIndex receives the connection index by reference. Like the handle it is kept
+                ' ConnectionIndex receives the connection index by reference. Like the handle it is kept
                 ' for every instance, so the status and pairing pin calls of a later instance read
                 ' the same connection.
-                iReturnValue = RandyConnectSerialFromAddr(starter.WidCommPort, SmallAddr, sService, SomeIndex)
+                iReturnValue = RandyConnectSerialFromAddr(starter.WidCommPort, SmallAddr, sService, ConnectionIndex)
             Catch
             End Try
             Return iReturnValue
         End Function
         Function WidCommProgramPairingPin(ByVal Pin As String)
             Try
-                RandyProgramPairingPin(starter.WidCommPort, SomeIndex, Pin)
+                RandyProgramPairingPin(starter.WidCommPort, ConnectionIndex, Pin)
             Catch
             End Try
             ' Always returns True, whatever the native call did.
@@ -356,7 +356,7 @@ Module RandysFunctions
 
             For i = 1 To Loops
                 Try
-                    BDevConnected = RandyReturnDeviceConnectedStatus(starter.WidCommPort, SomeIndex, iPortString)
+                    BDevConnected = RandyReturnDeviceConnectedStatus(starter.WidCommPort, ConnectionIndex, iPortString)
                 Catch
                 End Try
                 If BDevConnected = True Then Exit For

@@ -26,8 +26,8 @@ Module SetSerial
     Public Declare Function CeWriteFileW Lib "CoreDll.dll" Alias "WriteFile" _
          (ByVal hObject As IntPtr, _
           ByVal lpBuffer() As Byte, _
-          ByVal nNumberOfBytesToRead As UInt32, _
-          ByVal lpNumberOfBytesRead As Integer, _
+          ByVal nNumberOfBytesToWrite As UInt32, _
+          ByVal lpNumberOfBytesWritten As Integer, _
           ByVal lpOverlapped As Integer) As Integer
 
     Public Declare Function CeReadFileW Lib "CoreDll.dll" Alias "ReadFile" _
@@ -213,7 +213,7 @@ Module SetSerial
 
 
         'decide on the new port or the handle port
-        Dim nNumberOfBytesRead As Integer
+        Dim nNumberOfBytesWritten As Integer
         ' Stays 0 on the DordaliaPort path. On the handle path it holds the WriteFile result,
         ' which is nonzero on success and is not a byte count.
         Dim written As Integer = 0
@@ -243,7 +243,7 @@ Module SetSerial
                 Dim inBuff1(1024) As Byte
                 inBuff1 = oEnc.GetBytes(WhatToWrite)
 
-                written = CeWriteFileW(starter.hCommPort, inBuff1, inBuff1.Length, nNumberOfBytesRead, 0)
+                written = CeWriteFileW(starter.hCommPort, inBuff1, inBuff1.Length, nNumberOfBytesWritten, 0)
             End If
 
         End If
