@@ -18,7 +18,7 @@ Public Class FAddrZip
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
 
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
         Else

@@ -1,4 +1,3 @@
-Imports System.IO
 ''' <summary>
 ''' Ticket photos: up to three, named slot 1 + "-1.jpg" to "-3.jpg" in \dordalia\pictures, the
 ''' names FPrintPics, FUploadNow and EraseVoidedPictures look for.

@@ -17,11 +17,11 @@ Public Class FChalk
     Private Function TrapKey(ByVal KCode As String, ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean
         ' 13 is Enter, 48 to 57 are the digits 0 to 9 and 8 is Backspace. Returning True marks the
         ' key handled, so every other key is dropped.
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e) 'treat as the Enter Button
         Else
-            If (KCode >= 48 And KCode <= 57 Or KCode = 8) Then
+            If (KCode >= Keys.D0 And KCode <= Keys.D9 Or KCode = Keys.Back) Then
                 TrapKey = False
             Else
                 TrapKey = True

@@ -18,12 +18,12 @@ Public Class FColor
     Private Function TrapKey(ByVal KCode As String, ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean
 
         Select Case KCode
-            Case 13
+            Case Keys.Enter
                 TrapKey = True
                 Button1_Click(sender, e)
             ' Only digits, letters, space and backspace reach the box. Enter saves as if Enter
             ' were tapped.
-            Case 48 To 57, 8, 32, 65 To 90, 97 To 122
+            Case Keys.D0 To Keys.D9, Keys.Back, Keys.Space, 65 To 90, 97 To 122
                 TrapKey = False
             Case Else
                 TrapKey = True  'gobble everything else
@@ -35,10 +35,10 @@ Public Class FColor
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As System.Object, ByVal e As System.EventArgs) As Boolean
 
         Select Case KCode
-            Case 39 'MoveNext to right
+            Case Keys.Right 'MoveNext to right
                 TrapKey2 = True
                 BtnRight_Click(sender, e)
-            Case 37 'MoveBack to left
+            Case Keys.Left 'MoveBack to left
                 TrapKey2 = True
                 BtnLeft_Click(sender, e)
             Case Else

@@ -13,7 +13,7 @@ Public Class FComment2
     End Sub
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
         Select Case KCode
-            Case 13
+            Case Keys.Enter
                 TrapKey = True
                 Button1_Click(sender, e)
             Case Else

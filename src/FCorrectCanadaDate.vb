@@ -17,10 +17,10 @@ Public Class FCorrectCanadaDate
     ''' is swallowed.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or KCode = 8 Then
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Then
             TrapKey = False
         Else
             TrapKey = True

@@ -24,7 +24,7 @@ Public Class FDLPrompt
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
         ' While NO reads "Next", only Enter acts; every other key is left unhandled.
         If BtnNo.Text = "Next" Then
-            If KCode = 13 Then  'CR
+            If KCode = Keys.Enter Then  'CR
                 TrapKey = True
                 BtnNo_Click(sender, e)
             End If

@@ -26,11 +26,11 @@ Partial Public Class FDept
 
         ' Returning True marks the key handled and drops it. Only digits, letters, space and
         ' backspace reach the box, and Enter confirms.
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
 
-        ElseIf KCode >= 48 And KCode <= 57 Or KCode = 8 Or KCode = 32 Or _
+        ElseIf KCode >= Keys.D0 And KCode <= Keys.D9 Or KCode = Keys.Back Or KCode = Keys.Space Or _
                 KCode >= 65 And KCode <= 90 Or KCode >= 97 And KCode <= 122 Then
 
             TrapKey = False
@@ -43,10 +43,10 @@ Partial Public Class FDept
 
 
         ' Key codes 39 and 37 are the right and left arrow keys, which page through the list.
-        If KCode = 39 Then
+        If KCode = Keys.Right Then
             TrapKey2 = True
             BtnRight_Click(sender, e)
-        ElseIf KCode = 37 Then
+        ElseIf KCode = Keys.Left Then
             TrapKey2 = True
             BtnLeft_Click(sender, e)
 

@@ -12,10 +12,10 @@ Public Class FDriversLic
     End Sub
 
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then  'CR
+        If KCode = Keys.Enter Then  'CR
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf KCode >= Asc("0") And KCode <= Asc("9") Or KCode = 8 Or KCode >= Asc("A") And KCode <= Asc("Z") Or KCode >= Asc("a") And KCode <= Asc("z") Then 'ok
+        ElseIf KCode >= Asc("0") And KCode <= Asc("9") Or KCode = Keys.Back Or KCode >= Asc("A") And KCode <= Asc("Z") Or KCode >= Asc("a") And KCode <= Asc("z") Then 'ok
             TrapKey = False
         Else
             TrapKey = True  'Suppress it

@@ -108,7 +108,7 @@ Public Class FHBoxUpload
         UploadHonorbox()
     End Sub
 
-    Private Sub Timer1_Tick_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Disabled first, so the automatic upload runs once after the form opens. Later attempts
         ' come only from Retry.
         Timer1.Enabled = False

@@ -240,7 +240,7 @@ Public Class FHonorCash
 
     Private Function TrapKey(ByVal KCode As String) As Boolean
         ' Only digits and backspace (8) reach the space number box.
-        If (KCode >= Asc("0") And KCode <= Asc("9")) Or KCode = 8 Then
+        If (KCode >= Asc("0") And KCode <= Asc("9")) Or KCode = Keys.Back Then
             Return False
         Else
             Return True

@@ -23,7 +23,7 @@ Public Class FLastFour
         TrapKey = False
         ' KCode holds the character code as a string and is compared numerically. 13 is Enter,
         ' which submits like the Enter button and is marked handled.
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Call Button1_Click(sender, e)
         End If

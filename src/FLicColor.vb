@@ -16,12 +16,12 @@ Public Class FLicColor
     ''' through, and anything else is dropped.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then  'enter key
+        If KCode = Keys.Enter Then  'enter key
             TrapKey = True
             Call Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or _
-               KCode = 8 Or _
-               KCode = 32 Or _
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or _
+               KCode = Keys.Back Or _
+               KCode = Keys.Space Or _
                (KCode >= 65 And KCode <= 90) Or _
                (KCode >= 97 And KCode <= 122) Then
             ' valid- do nothing             
@@ -34,10 +34,10 @@ Public Class FLicColor
     ''' Arrow keys give no KeyPress character, so they are caught on KeyUp and used to scroll.
     ''' </summary>
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 39 Then  'right arrow
+        If KCode = Keys.Right Then  'right arrow
             TrapKey2 = True
             Call BtnRight_Click(sender, e)
-        ElseIf KCode = 37 Then  'left arrow
+        ElseIf KCode = Keys.Left Then  'left arrow
             TrapKey2 = True
             Call BtnLeft_Click(sender, e)
         Else

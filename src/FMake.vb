@@ -25,10 +25,10 @@ Public Class FMake
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, _
    ByVal e As System.EventArgs) As Boolean
         'Enter Key
-        If KCode = 13 Then		 'enter key
+        If KCode = Keys.Enter Then		 'enter key
             TrapKey = True
             Button1_Click(sender, e)
-        ElseIf (KCode >= 48 And KCode <= 57) Or KCode = 8 Or KCode = 32 Or (Kcode >= 65 And KCode <= 90) Or (Kcode >= 97 And KCode <= 122) Then
+        ElseIf (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Or KCode = Keys.Space Or (Kcode >= 65 And KCode <= 90) Or (Kcode >= 97 And KCode <= 122) Then
             TrapKey = False
         Else
             TrapKey = True
@@ -40,11 +40,11 @@ Public Class FMake
     Private Function TrapKey2(ByVal KCode As String, ByVal sender As Object, _
        ByVal e As System.EventArgs) As Boolean
         ' move right '
-        If KCode = 39 Then		 'right arror key
+        If KCode = Keys.Right Then		 'right arror key
             TrapKey2 = True
             BtnRight_Click(sender, e)
             'move left'
-        ElseIf KCode = 37 Then		 'left arror key
+        ElseIf KCode = Keys.Left Then		 'left arror key
             TrapKey2 = True
             BtnLeft_Click(sender, e)
         Else

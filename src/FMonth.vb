@@ -15,7 +15,7 @@ Public Class FMonth
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
         ' Enter (13) submits the form like the Enter button. Returning True marks the key as
         ' handled, so the character never reaches the textbox.
-        If KCode = 13 Then ' is this the Enter Key?
+        If KCode = Keys.Enter Then ' is this the Enter Key?
             TrapKey = True
             Button1_Click(sender, e) 'move to the next control
         Else

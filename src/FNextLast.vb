@@ -23,7 +23,7 @@ Partial Public Class FNextLast
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
 
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             Button1_Click(sender, e)
             Return True
         End If

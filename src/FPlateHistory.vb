@@ -24,12 +24,12 @@ Public Class FPlateHistory
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, _
                    ByVal e As System.EventArgs) As Boolean
 
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
             Exit Function
         End If
-        If (KCode >= 48 And KCode <= 57) Or KCode = 8 Or _
+        If (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Or _
                 (KCode >= 65 And KCode <= 90) Or _
                 (KCode >= 97 And KCode <= 122) Then
             TrapKey = False

@@ -82,14 +82,14 @@ Public Class FPlateType
 
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, _
             ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Button1_Click(sender, e)
             Exit Function
         End If
         ' Same filter as the plate screen plus space; with MaxLength 1 the box holds a single code
         ' character.
-        If (KCode >= 48 And KCode <= 57) Or KCode = 8 Or KCode = 32 Or _
+        If (KCode >= Keys.D0 And KCode <= Keys.D9) Or KCode = Keys.Back Or KCode = Keys.Space Or _
                 (KCode >= 65 And KCode <= 90) Or _
                 (KCode >= 97 And KCode <= 122) Then
             TrapKey = False
@@ -104,12 +104,12 @@ Public Class FPlateType
         ByVal e As System.EventArgs) As Boolean
         ' Runs on KeyUp with the key code: 39 is the right arrow, 37 the left, mapped to >>> and
         ' <<<.
-        If KCode = 39 Then
+        If KCode = Keys.Right Then
             TrapKey2 = True
             BtnRight_Click(sender, e)
             Exit Function
         End If
-        If KCode = 37 Then
+        If KCode = Keys.Left Then
             TrapKey2 = True
             BtnLeft_Click(sender, e)
         Else

@@ -14,7 +14,7 @@ Public Class FPrinterOn
     ''' Enter acts as Continue. Other characters pass through to the box.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then
+        If KCode = Keys.Enter Then
             TrapKey = True
             Call Button2_Click(sender, e)
         Else

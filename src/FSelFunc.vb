@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Main menu. Lists \dordalia\MENU.A: the menu code in columns 0-7 and the description from
 ''' column 8. Enter stores the code in 79 and 81 and the description in 80, then runs the code.
@@ -24,7 +22,7 @@ Public Class FSelFunc
 
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
         Select Case KCode
-            Case 13
+            Case Keys.Enter
                 TrapKey = True
                 Button1_Click(sender, e)
             Case Else

@@ -18,7 +18,7 @@ Public Class FShowTime
     ''' Enter and Y answer YES, N answers NO.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
-        If KCode = 13 Or KCode = Asc("y") Or KCode = Asc("Y") Then
+        If KCode = Keys.Enter Or KCode = Asc("y") Or KCode = Asc("Y") Then
             TrapKey = True
             Button1_Click(sender, e)
         ElseIf KCode = Asc("n") Or KCode = Asc("N") Then

@@ -20,7 +20,7 @@ Public Class FSwipeDL
     End Sub
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
         Select Case KCode
-            Case 13
+            Case Keys.Enter
                 TrapKey = True
                 Button1_Click(sender, e) '"ok"
             Case Else

@@ -13,7 +13,7 @@ Public Class FTicketPrompt
     ''' Enter on the reason box answers NO with that reason.
     ''' </summary>
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As System.EventArgs) As Boolean
-        If KCode = 13 Then  'CR
+        If KCode = Keys.Enter Then  'CR
             TrapKey = True
             BtnNo_Click(sender, e)
         Else

@@ -15,7 +15,7 @@ Public Class FUserName
     Private Function TrapKey(ByVal KCode As String, ByVal sender As Object, ByVal e As EventArgs) As Boolean
         'On TouchScreen, Pressing the "enter" key performs no action. the "enter" =13 code must be trap
         Select Case KCode
-            Case 13
+            Case Keys.Enter
                 TrapKey = True
                 Button1_Click(sender, e) '"ok"
             Case Else
