@@ -197,53 +197,33 @@ End Class
 Structure ChalkTimeRecord
     Dim WholeLine As String
     Function PlateField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(0, 8))
-        Return Temp
+        Return Trim(WholeLine.Substring(0, 8))
     End Function
     Function StreetField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(8, 3))
-        Return Temp
+        Return Trim(WholeLine.Substring(8, 3))
     End Function
     Function DirectionField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(11, 1))
-        Return Temp
+        Return Trim(WholeLine.Substring(11, 1))
     End Function
     Function MeterField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(12, 8))
-        Return Temp
+        Return Trim(WholeLine.Substring(12, 8))
     End Function
     Function StateField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(20, 2))
-        Return Temp
+        Return Trim(WholeLine.Substring(20, 2))
     End Function
     Function TimeField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(22, 4))
-        Return Temp
+        Return Trim(WholeLine.Substring(22, 4))
     End Function
     Function IdField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(26, 5))
-        Return Temp
+        Return Trim(WholeLine.Substring(26, 5))
     End Function
     Function DateField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(31, 6))
-        Return Temp
+        Return Trim(WholeLine.Substring(31, 6))
     End Function
     Function StemField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(37, 2))
-        Return Temp
+        Return Trim(WholeLine.Substring(37, 2))
     End Function
     Function NumberField() As String
-        Dim Temp As String
-        Temp = Trim(WholeLine.Substring(39, 6))
-        Return Temp
+        Return Trim(WholeLine.Substring(39, 6))
     End Function
 End Structure

@@ -12,18 +12,14 @@ Module ReadCustom
         ''' skipping lines shorter than three.
         ''' </summary>
         Public Function CodeField() As String
-            Dim X As String
-            X = Code.Substring(0, 2)
-            Return X
+            Return Code.Substring(0, 2)
         End Function
         ''' <summary>
         ''' Returns everything after the code with spaces trimmed. For example, "ML  42 " gives "42"
         ''' and "AI " gives "".
         ''' </summary>
         Public Function Descrip() As String
-            Dim X As String
-            X = Trim(Code.Substring(2, Code.Length - 2))
-            Return X
+            Return Trim(Code.Substring(2, Code.Length - 2))
         End Function
     End Structure
 

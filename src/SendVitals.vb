@@ -217,7 +217,7 @@ Module SendVitals
                 'write out the "response form the ADMINISTRATIVE Server.
                 DownloadFile("\dordalia\DORDALIA.TMP", "http://" + GetCharVal(SendVitalsIP1) + "/Vitals/CITEMAINT" + GetCharVal(PrintUnitNumber) + ".R")
 
-                'flag to note that this is the last file on vitals
+                'no first line read yet
                 FirstLineLength = 0
 
                 If File.Exists("\dordalia\DORDALIA.TMP") Then
